@@ -1,0 +1,51 @@
+Partial Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents rgMainUpdate As Janus.Windows.Ribbon.RibbonGroup
+    Friend WithEvents bcInternetUpdate As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents Imltree16 As System.Windows.Forms.ImageList
+    Friend WithEvents sbPanelServer As Janus.Windows.Ribbon.StatusBarPanel
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents tbsearch As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents BTN_Search As Janus.Windows.EditControls.UIButton
+    Friend WithEvents bcSearch As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents btTimeline As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents bcUpdatePath As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents RibbonGroup7 As Janus.Windows.Ribbon.RibbonGroup
+    Friend WithEvents RibbonGroup8 As Janus.Windows.Ribbon.RibbonGroup
+    Friend WithEvents RibbonGroupWF As Janus.Windows.Ribbon.RibbonGroup
+    Friend WithEvents RibbonGroup11 As Janus.Windows.Ribbon.RibbonGroup
+    Friend WithEvents rcmdnew As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents LabelCommand1 As Janus.Windows.Ribbon.LabelCommand
+    Friend WithEvents bclastview As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents bcCNOUSelector As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents ContainerControlCommand1 As Janus.Windows.Ribbon.ContainerControlCommand
+    Friend WithEvents uiPanel0 As Janus.Windows.UI.Dock.UIPanel
+    Friend WithEvents uiPanel0Container As Janus.Windows.UI.Dock.UIPanelInnerContainer
+    Friend WithEvents uiPanelht As Janus.Windows.UI.Dock.UIPanelGroup
+    Friend WithEvents GridEX1 As Janus.Windows.GridEX.GridEX
+    Friend WithEvents bcADUserSelector As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents bcADGroupSelector As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents bcOUSelector As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents btLanguage As Janus.Windows.Ribbon.BackstageTab
+    Friend WithEvents BackstageTabControl1 As Janus.Windows.Ribbon.BackstageTabControl
+    Friend WithEvents uibEnglish As Janus.Windows.EditControls.UIButton
+    Friend WithEvents uibGerman As Janus.Windows.EditControls.UIButton
+    Friend WithEvents bcOptions As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents bcexit As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents rgHelp As Janus.Windows.Ribbon.RibbonGroup
+    Friend WithEvents bcHelp As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents bcIgnoreAbsenceUsers As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents bcViewJustGroupsWithOutTemplates As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents ddcMultiSelect As Janus.Windows.Ribbon.DropDownCommand
+    Friend WithEvents bcJustSelected As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents ebTemplate As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents ContainerControlCommand2 As Janus.Windows.Ribbon.ContainerControlCommand
+    Friend WithEvents SeparatorCommand1 As Janus.Windows.Ribbon.SeparatorCommand
+    Friend WithEvents SeparatorCommand3 As Janus.Windows.Ribbon.SeparatorCommand
+    Friend WithEvents SeparatorCommand4 As Janus.Windows.Ribbon.SeparatorCommand
+    Friend WithEvents rtTask As Janus.Windows.Ribbon.RibbonTab
+    Friend WithEvents rgMainAutomatic As Janus.Windows.Ribbon.RibbonGroup
+    Friend WithEvents SeparatorCommand6 As Janus.Windows.Ribbon.SeparatorCommand
+End Class

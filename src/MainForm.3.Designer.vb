@@ -1,0 +1,56 @@
+Partial Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents SeparatorCommand5 As Janus.Windows.Ribbon.SeparatorCommand
+    Friend WithEvents RGLogon As Janus.Windows.Ribbon.RibbonGroup
+    Friend WithEvents bcLogon As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents rgMigrate As Janus.Windows.Ribbon.RibbonGroup
+    Friend WithEvents bcAD2Contact As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents cccSyncFrom As Janus.Windows.Ribbon.ContainerControlCommand
+    Friend WithEvents DateTimePicker1 As Janus.Windows.CalendarCombo.CalendarCombo
+    Friend WithEvents bcSyncAD2Contact As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents tbcCategory As Janus.Windows.Ribbon.TextBoxCommand
+    Friend WithEvents cbcState As Janus.Windows.Ribbon.ComboBoxCommand
+    Friend WithEvents bcSetCategoryState As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents SeparatorCommand7 As Janus.Windows.Ribbon.SeparatorCommand
+    Friend WithEvents LabelCommand2 As Janus.Windows.Ribbon.LabelCommand
+    Friend WithEvents rgEWSInfo As Janus.Windows.Ribbon.RibbonGroup
+    Friend WithEvents LabelCommand3 As Janus.Windows.Ribbon.LabelCommand
+    Friend WithEvents LabelCommand4 As Janus.Windows.Ribbon.LabelCommand
+    Friend WithEvents LabelCommand5 As Janus.Windows.Ribbon.LabelCommand
+    Friend WithEvents cbAutoUpdateOOFStateInTree As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents cbDoNotShowUsers As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents Gallery1 As Janus.Windows.Ribbon.Gallery
+    Friend WithEvents bcShowMe As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents bcViewUsers As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents lblLanguages As System.Windows.Forms.Label
+    Friend WithEvents cboLanguages As Janus.Windows.EditControls.UIComboBox
+    Friend WithEvents uibAcceptOther As Janus.Windows.EditControls.UIButton
+    Friend WithEvents lblLngInfo As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents gbLanguages As Janus.Windows.EditControls.UIGroupBox
+    Friend WithEvents bcGroupEdit As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents bcParamReorg As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents rgUser As Janus.Windows.Ribbon.RibbonGroup
+    Friend WithEvents bcUsers As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents ctUpdate As Janus.Windows.Ribbon.RibbonContextualTab
+    Friend WithEvents rtUpdate As Janus.Windows.Ribbon.RibbonTab
+    Friend WithEvents rgUpdate As Janus.Windows.Ribbon.RibbonGroup
+    Friend WithEvents lblcmdUpdate1 As Janus.Windows.Ribbon.LabelCommand
+    Friend WithEvents lblcmdUpdate2 As Janus.Windows.Ribbon.LabelCommand
+    Friend WithEvents sc1 As Janus.Windows.Ribbon.SeparatorCommand
+    Friend WithEvents lblcmdUpdate3 As Janus.Windows.Ribbon.LabelCommand
+    Friend WithEvents lblcmdUpdate4 As Janus.Windows.Ribbon.LabelCommand
+    Friend WithEvents sc2 As Janus.Windows.Ribbon.SeparatorCommand
+    Friend WithEvents rcmdUpdate2 As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents bcUpdatePath2 As Janus.Windows.Ribbon.ButtonCommand
+    Friend WithEvents BGWUpdater As System.ComponentModel.BackgroundWorker
+    Friend WithEvents uipEditor As Janus.Windows.UI.Dock.UIPanel
+    Friend WithEvents uipEditorContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+    Friend WithEvents BGWOOFUsersInTree As System.ComponentModel.BackgroundWorker
+    Friend WithEvents TreeView1 As System.Windows.Forms.TreeView
+    Friend WithEvents BTN_Filter As Janus.Windows.EditControls.UIButton
+    Friend WithEvents uiPanelErr As Janus.Windows.UI.Dock.UIPanel
+    Friend WithEvents uiPanelErrContainer As Janus.Windows.UI.Dock.UIPanelInnerContainer
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+End Class

@@ -1,0 +1,54 @@
+Partial Class frmConfig
+    Inherits DevComponents.DotNetBar.Metro.MetroAppForm
+
+    Friend WithEvents gvDeleteIfEmpty As OOFManager.myGrid
+    Friend WithEvents gvReplaceByDay As OOFManager.myGrid
+    Friend WithEvents gvReplace As OOFManager.myGrid
+    Friend WithEvents gvRbCfG As OOFManager.myGrid
+    Friend WithEvents gvRACfG As OOFManager.myGrid
+    Friend WithEvents gvReplaceInVarAtRuntime As OOFManager.myGrid
+    Friend WithEvents gvAutoGroup As OOFManager.myGrid
+    Friend WithEvents gvRbcFormat As OOFManager.myGrid
+    Friend WithEvents gvRacFormat As OOFManager.myGrid
+    Friend WithEvents bnSpecialVarNew As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents bnSpecialVarEdit As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents bnSpecialVarDelete As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents pnlVarDetails As DevComponents.DotNetBar.PanelEx
+    Friend WithEvents Label11 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents TextBox1 As DevComponents.DotNetBar.Controls.TextBoxX
+    Friend WithEvents lblVarDesc As DevComponents.DotNetBar.LabelX
+    Friend WithEvents Label14 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents DateTimePicker2 As DateTimePicker
+    Friend WithEvents Label18 As DevComponents.DotNetBar.LabelX
+    Friend WithEvents DateTimePicker1 As DateTimePicker
+    Friend WithEvents ButtonX5 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ButtonX12 As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents bnSpecialVarSave As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents lblFileName As DevComponents.DotNetBar.LabelX
+    Friend WithEvents Panel6 As DevComponents.DotNetBar.PanelEx
+    Friend WithEvents Panel7 As DevComponents.DotNetBar.PanelEx
+    Friend WithEvents Panel8 As DevComponents.DotNetBar.PanelEx
+    Friend WithEvents PanelEx1 As DevComponents.DotNetBar.PanelEx
+    Friend WithEvents PanelEx2 As DevComponents.DotNetBar.PanelEx
+    Friend WithEvents PanelEx3 As DevComponents.DotNetBar.PanelEx
+    Friend WithEvents sgSpecialVarList As DevComponents.DotNetBar.SuperGrid.SuperGridControl
+    Friend WithEvents GridColumn7 As DevComponents.DotNetBar.SuperGrid.GridColumn
+    Friend WithEvents GridColumn8 As DevComponents.DotNetBar.SuperGrid.GridColumn
+    Friend WithEvents GridColumn9 As DevComponents.DotNetBar.SuperGrid.GridColumn
+    Friend WithEvents GridColumn10 As DevComponents.DotNetBar.SuperGrid.GridColumn
+    Friend WithEvents GridColumn11 As DevComponents.DotNetBar.SuperGrid.GridColumn
+    Friend WithEvents menuHomePage As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents lbOnlineStatus As DevComponents.DotNetBar.LabelItem
+    Friend WithEvents ItemContainer1 As DevComponents.DotNetBar.ItemContainer
+    Friend WithEvents ItemContainer2 As DevComponents.DotNetBar.ItemContainer
+    Friend WithEvents ItemContainer3 As DevComponents.DotNetBar.ItemContainer
+    Friend WithEvents ItemContainer4 As DevComponents.DotNetBar.ItemContainer
+    Friend WithEvents ItemContainer5 As DevComponents.DotNetBar.ItemContainer
+    Friend WithEvents ItemContainer6 As DevComponents.DotNetBar.ItemContainer
+    Friend WithEvents ItemContainer7 As DevComponents.DotNetBar.ItemContainer
+    Friend WithEvents GridCell1 As DevComponents.DotNetBar.SuperGrid.GridCell
+    Friend WithEvents bnrefresh As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents bnCopyDisclaimer As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents bnCopySvar As DevComponents.DotNetBar.ButtonX
+    Friend WithEvents ddButton As DevComponents.DotNetBar.ButtonItem
+End Class

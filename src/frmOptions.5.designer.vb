@@ -1,0 +1,52 @@
+Partial Class frmOptions
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents txtName As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents VisualStyleManager1 As Janus.Windows.Common.VisualStyleManager
+    Friend WithEvents chkSendDelegateReport As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents chkAllowCalendar As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents chkShowOUSelector As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents chkShowADGroupSelector As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents chkShowCNOUSelector As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents chkAllowTask As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents txtDelegateConfig As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents gbButtons As Janus.Windows.EditControls.UIGroupBox
+    Friend WithEvents chkShowADPickerBn As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents lbltxtDelegateConfig As System.Windows.Forms.Label
+    Friend WithEvents lblhlptxtGroupDelegate As System.Windows.Forms.Label
+    Friend WithEvents chkAllowDelegate As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents txtGroupDelegate As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lbltxtGroupDelegate As System.Windows.Forms.Label
+    Friend WithEvents lblhlptxtHideCategoryMail As System.Windows.Forms.Label
+    Friend WithEvents txtHideCategoryMail As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lbltxtHideCategoryMail As System.Windows.Forms.Label
+    Friend WithEvents lbltbextension As System.Windows.Forms.Label
+    Friend WithEvents lblhlptxtGroup As System.Windows.Forms.Label
+    Friend WithEvents chkAllowEMail As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents chkLowerCaseMail As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents chkShowCalendarOptions As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents UiTabPage6 As Janus.Windows.UI.Tab.UITabPage
+    Friend WithEvents txtGroup As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lbltxtGroup As System.Windows.Forms.Label
+    Friend WithEvents chkAllowTemplateInDate As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents cbHideUserPreview As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents UiTabPage3 As Janus.Windows.UI.Tab.UITabPage
+    Friend WithEvents cbLng As Janus.Windows.EditControls.UIComboBox
+    Friend WithEvents tbextension As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents chkSaveOOFState As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents txtTemplateDir As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lbltxtTemplateDir As System.Windows.Forms.Label
+    Friend WithEvents bnSubjectList As Janus.Windows.EditControls.UIButton
+    Friend WithEvents chkSubjectFromList As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents chkAllowTimelineforEveryone As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents txtAdminpass As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents txtEMail As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lblName As System.Windows.Forms.Label
+    Friend WithEvents lblEMail As System.Windows.Forms.Label
+    Friend WithEvents lblAdminpass As System.Windows.Forms.Label
+    Friend WithEvents chkSendLogsbyMail As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents lblhlpMailTo As System.Windows.Forms.Label
+    Friend WithEvents UiTabPage4 As Janus.Windows.UI.Tab.UITabPage
+    Friend WithEvents gbUsersList As Janus.Windows.EditControls.UIGroupBox
+    Friend WithEvents btDeleteUser As Janus.Windows.EditControls.UIButton
+End Class

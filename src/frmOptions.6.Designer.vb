@@ -1,0 +1,54 @@
+Partial Class frmOptions
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents btNewUser As Janus.Windows.EditControls.UIButton
+    Friend WithEvents btEditUser As Janus.Windows.EditControls.UIButton
+    Friend WithEvents tbeMailTo As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents tbeMailSrv As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lblMailSrv As System.Windows.Forms.Label
+    Friend WithEvents lblMailTo As System.Windows.Forms.Label
+    Friend WithEvents lblMailUsr As System.Windows.Forms.Label
+    Friend WithEvents tbeMailUsr As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lblhlpMailSubject As System.Windows.Forms.Label
+    Friend WithEvents lblMailPass As System.Windows.Forms.Label
+    Friend WithEvents lblhlpMailFrom As System.Windows.Forms.Label
+    Friend WithEvents tbeMailPass As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents tbeMailSubject As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lblMailFrom As System.Windows.Forms.Label
+    Friend WithEvents lblMailSubject As System.Windows.Forms.Label
+    Friend WithEvents tbeMailFrom As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents btnSendNow As Janus.Windows.EditControls.UIButton
+    Friend WithEvents UiTabPage8 As Janus.Windows.UI.Tab.UITabPage
+    Friend WithEvents chkPublicFolderIsRessource As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents lblPassword As System.Windows.Forms.Label
+    Friend WithEvents TextBoxName As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents NumericUpDown1 As Janus.Windows.GridEX.EditControls.IntegerUpDown
+    Friend WithEvents TextBoxSerial As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lblNumericUpDown1 As System.Windows.Forms.Label
+    Friend WithEvents lblTextBoxName As System.Windows.Forms.Label
+    Friend WithEvents lblDateTimePicker1 As System.Windows.Forms.Label
+    Friend WithEvents lblTextBoxSerial As System.Windows.Forms.Label
+    Friend WithEvents UiTabPage2 As Janus.Windows.UI.Tab.UITabPage
+    Friend WithEvents chkAllowScheduledDate As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents lblhlptxtDFStr As System.Windows.Forms.Label
+    Friend WithEvents lbltxtDFStr As System.Windows.Forms.Label
+    Friend WithEvents txtDFStr As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents chkSetLocal As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents cboWeekstart As Janus.Windows.EditControls.UIComboBox
+    Friend WithEvents chkSetPublic As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents lbltxtPublicArt As System.Windows.Forms.Label
+    Friend WithEvents tbDaydifference As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents txtPublicArt As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lblDaydifference As System.Windows.Forms.Label
+    Friend WithEvents lbltxtPublic As System.Windows.Forms.Label
+    Friend WithEvents tbWorkingdays As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents txtPublic As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lblWorkingday As System.Windows.Forms.Label
+    Friend WithEvents chkSetOnly As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents lblWeekstart As System.Windows.Forms.Label
+    Friend WithEvents DateTimePicker1 As Janus.Windows.CalendarCombo.CalendarCombo
+    Friend WithEvents btTest As Janus.Windows.EditControls.UIButton
+    Friend WithEvents btOk As Janus.Windows.EditControls.UIButton
+    Friend WithEvents lblTextBoxUsers As System.Windows.Forms.Label
+    Friend WithEvents lblExchangeVersion As Label
+End Class

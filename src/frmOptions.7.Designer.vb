@@ -1,0 +1,57 @@
+Partial Class frmOptions
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblColorRequired As System.Windows.Forms.Label
+    Friend WithEvents bnDefaultColor As Janus.Windows.EditControls.UIButton
+    Friend WithEvents cbShowMeButton As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents lblparaminfo4 As System.Windows.Forms.Label
+    Friend WithEvents tbClpAdmin As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lblparaminfo6 As System.Windows.Forms.Label
+    Friend WithEvents tbClpUser As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lblparaminfo7 As System.Windows.Forms.Label
+    Friend WithEvents lblparaminfo5 As System.Windows.Forms.Label
+    Friend WithEvents lblparaminfo2 As System.Windows.Forms.Label
+    Friend WithEvents lblparaminfo3 As System.Windows.Forms.Label
+    Friend WithEvents lblMonth As System.Windows.Forms.Label
+    Friend WithEvents iudDuration As Janus.Windows.GridEX.EditControls.IntegerUpDown
+    Friend WithEvents lblMaxAppLength As System.Windows.Forms.Label
+    Friend WithEvents cbLogsJustOnError As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents lbl1LoadAfterMonth As System.Windows.Forms.Label
+    Friend WithEvents lblLoadBevoreItems As System.Windows.Forms.Label
+    Friend WithEvents lblLoadAfterMonth As System.Windows.Forms.Label
+    Friend WithEvents lblLoadBevoreMonth As System.Windows.Forms.Label
+    Friend WithEvents lbl1LoadBevoreItems As System.Windows.Forms.Label
+    Friend WithEvents iudLoadBevoreItems As Janus.Windows.GridEX.EditControls.IntegerUpDown
+    Friend WithEvents iudLoadAfterMonth As Janus.Windows.GridEX.EditControls.IntegerUpDown
+    Friend WithEvents iudLoadBevoreMonth As Janus.Windows.GridEX.EditControls.IntegerUpDown
+    Friend WithEvents gbCloud As Janus.Windows.EditControls.UIGroupBox
+    Friend WithEvents tbCServer As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lblcserver As System.Windows.Forms.Label
+    Friend WithEvents lblcdomain As System.Windows.Forms.Label
+    Friend WithEvents tbCPass As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents tbCDomain As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lblcpass As System.Windows.Forms.Label
+    Friend WithEvents tbCUser As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lblcuser As System.Windows.Forms.Label
+    Friend WithEvents cbCloudMode As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents gbLocalExchange As Janus.Windows.EditControls.UIGroupBox
+    Friend WithEvents gbActiveDirectory As Janus.Windows.EditControls.UIGroupBox
+    Friend WithEvents tbcGroup As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lblcGroup As System.Windows.Forms.Label
+    Friend WithEvents lblhlpGroup As System.Windows.Forms.Label
+    Friend WithEvents lblGroup3 As System.Windows.Forms.Label
+    Friend WithEvents tbGroupADFilter3 As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lblGroup2 As System.Windows.Forms.Label
+    Friend WithEvents tbGroupADFilter2 As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lblGroup1 As System.Windows.Forms.Label
+    Friend WithEvents tbGroupADFilter1 As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lblReCreate As System.Windows.Forms.Label
+    Friend WithEvents bnStartRecreate As Janus.Windows.EditControls.UIButton
+    Friend WithEvents chkAllowRecurrenceApps As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents lblMoreDomains As System.Windows.Forms.Label
+    Friend WithEvents tbMoreDomains As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents cbAllowUserDelegate As Janus.Windows.EditControls.UICheckBox
+    Friend WithEvents lblhlptxtGroupTemplates As System.Windows.Forms.Label
+    Friend WithEvents txtGroupTemplates As Janus.Windows.GridEX.EditControls.EditBox
+    Friend WithEvents lbltxtGroupTemplates As System.Windows.Forms.Label
+End Class
