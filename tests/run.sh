@@ -1,0 +1,17 @@
+#!/usr/bin/env bash
+# Builds the program, its stand-ins and the tests, starts the AD stand-in, runs the tests under Mono and Xvfb.
+# Ends with one line "N passed, N failed".
+set -u
+cd "$(dirname "$0")/.."
+dotnet build tests/OOFManager.Tests/OOFManager.Tests.vbproj -nologo -v q 2>&1 | grep -E "error|Build succeeded" | sort -u
+[ "${PIPESTATUS[0]}" = 0 ] || { echo "0 passed, 1 failed"; exit 1; }
+[ -x stubs/ldap/start.sh ] && bash stubs/ldap/start.sh >/dev/null
+export MONO_IOMAP=all OOF_EXCHANGE_STORE="${OOF_EXCHANGE_STORE:-$(mktemp -d)}"
+out=$(mktemp)
+xvfb-run -a mono ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe \
+  tests/OOFManager.Tests/bin/Debug/net48/OOFManager.Tests.dll -noshadow -parallel none 2>&1 | tee "$out" | grep -E "\[FAIL\]|Assert|Exception|at OOFManager" | head -100
+total=$(grep -oE "Total: [0-9]+" "$out" | awk '{s+=$2} END {print s+0}')
+failed=$(grep -oE "(Failed|Errors): [0-9]+" "$out" | awk '{s+=$2} END {print s+0}')
+[ "$total" -gt 0 ] || failed=$((failed + 1))
+echo "$((total - failed)) passed, $failed failed"
+[ "$failed" = 0 ]
