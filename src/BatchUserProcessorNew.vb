@@ -284,7 +284,7 @@ Public Class BatchUserProcessorNew
         Return user
     End Function
 
-    Private Shared Function FetchCIUserUser(item As CIUser) As OofUser
+    Friend Shared Function FetchCIUserUser(item As CIUser) As OofUser
 
         Dim citem As New OofUser(item.Mail)
 

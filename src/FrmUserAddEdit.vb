@@ -216,6 +216,9 @@ Public Class frmUserAddEdit
     ''' </summary>
     Private Sub frmUserAddEdit_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
+        cbLanguage.Items.Add("DE")
+        cbLanguage.Items.Add("EN")
+
         If Not Addmode Then
             'Edit User
             'Load User from selected user
@@ -261,11 +264,8 @@ Public Class frmUserAddEdit
             CheckBox1.Checked = True
             CheckBox2.Checked = True
             cbUserIsAdmin.Checked = False
+            cbLanguage.SelectedIndex = 0
         End If
-
-        cbLanguage.Items.Add("DE")
-        cbLanguage.Items.Add("EN")
-        cbLanguage.SelectedIndex = 0
 
         Call SetLanguage()
 

@@ -10,6 +10,19 @@ Partial Public Class MainForm
 
 #Region "Declarations"
 
+    Private _isLoading As Boolean
+    Private _currentItem As Object
+    Private _currentView As ItemView
+    Private _processView As New ProcessView
+    ''' <summary>
+    ''' Nodes the filter collected for removal.
+    ''' </summary>
+    Private tns As New List(Of TreeNode)
+    ''' <summary>
+    ''' Set while a search or filter result is shown; the next click on its button clears it.
+    ''' </summary>
+    Private bSearchDelete, bFilterDelete As Boolean
+
 
     ''' <summary>
     ''' Only sets Visible to False on these commands. Nothing in this method shows them again.

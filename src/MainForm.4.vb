@@ -386,6 +386,16 @@ Partial Public Class MainForm
         Return view
     End Function
 
+    ''' <summary>
+    ''' After the first successful Exchange login (CheckSettings) the authenticated mailbox is the
+    ''' logged-in user of this session.
+    ''' </summary>
+    Private Sub InitGlobaalsAfterFirstLoginOkay()
+        If String.IsNullOrEmpty(WorkModeEWSAuthenticatedUser) Then Exit Sub
+        strLoggedInUser = WorkModeEWSAuthenticatedUser
+        blnAuthenticated = True
+    End Sub
+
 #Region "Methods related to item loading"
 
     Private Sub itemLoaderWorker_DoWork(sender As Object, e As DoWorkEventArgs) Handles itemLoadWorker.DoWork

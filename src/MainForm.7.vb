@@ -7,6 +7,8 @@ Partial Public Class MainForm
 
     Public Enum NodeSearch
         ByText
+        ' The search code names the node-text search ByName.
+        ByName = ByText
         ByPath
     End Enum
 

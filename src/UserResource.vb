@@ -1342,16 +1342,16 @@ Public Class UserResource
 
         ' Both calls return the user object, which is reassigned so that the template replacement
         ' below sees the updated values.
-        User = clsReplacements.AutoAddGroupAtRuntime(User, CylaVikSettings)
-        User = clsReplacements.ReplaceInVariable(User, CylaVikSettings)
+        User = clsReplacements.AutoAddGroupAtRuntime(User, CISignSettings)
+        User = clsReplacements.ReplaceInVariable(User, CISignSettings)
 
         If hasBody Then
             Dim si As String = oReplacements.ReplaceHTMVariable(User, source, MessageIsForExternal, cSettings)
-            si = MakeReplacementsAfterConvert(myFormat.htm, STemplateName, si, User, CylaVikSettings)
+            si = MakeReplacementsAfterConvert(myFormat.htm, STemplateName, si, User, CISignSettings)
             Return si
         Else
             Dim si As String = oReplacements.ReplaceTxTVariable(User, source, MessageIsForExternal, cSettings)
-            si = MakeReplacementsAfterConvert(myFormat.txt, source, si, User, CylaVikSettings)
+            si = MakeReplacementsAfterConvert(myFormat.txt, source, si, User, CISignSettings)
             Return si
         End If
     End Function
@@ -1360,7 +1360,7 @@ Public Class UserResource
     ''' Same file-name parts as MakeReplacementsAfterConvert, followed by the "before" replacement
     ''' set. Here a file name without "." is used whole.
     ''' </summary>
-    Private Function MakeReplacementsBevoreConvert(myExtension As myFormat, FilenameSave As String, g As String, cUser As OofUser, mySettings As clsCylaVikSettings) As String
+    Private Function MakeReplacementsBevoreConvert(myExtension As myFormat, FilenameSave As String, g As String, cUser As OofUser, mySettings As clsCISignSettings) As String
         Dim XYZDateiI As String = FilenameSave.Substring(FilenameSave.LastIndexOf("\") + 1)
         If XYZDateiI.Contains(".") Then XYZDateiI = XYZDateiI.Substring(0, XYZDateiI.LastIndexOf("."))
 
@@ -1455,7 +1455,7 @@ Public Class UserResource
     ''' "C:\T\ab_cd-ef.htm" gives "ab_cd-ef". A name without "." makes Substring throw, and the
     ''' outer catch returns g unchanged.
     ''' </summary>
-    Private Function MakeReplacementsAfterConvert(myExtension As myFormat, FilenameSave As String, g As String, cUser As OofUser, mySettings As clsCylaVikSettings) As String
+    Private Function MakeReplacementsAfterConvert(myExtension As myFormat, FilenameSave As String, g As String, cUser As OofUser, mySettings As clsCISignSettings) As String
         Try
             Dim XYZDateiI As String = FilenameSave.Substring(FilenameSave.LastIndexOf("\") + 1)
             XYZDateiI = XYZDateiI.Substring(0, XYZDateiI.LastIndexOf("."))

@@ -229,7 +229,6 @@ Public Class clsOoFXML
                 .WriteEndElement()
 
                 .WriteStartElement("Option")
-                ' The reader below matches this setting under "CloudServerDomain".
                 .WriteAttributeString("oofl_CloudServerDomain", settings.INI_CloudServerDomain)
                 .WriteEndElement()
 
@@ -653,7 +652,7 @@ Public Class clsOoFXML
                                                 XMLReaderOof.INI_CloudServerPass = ""
                                             End Try
 
-                                        Case "CloudServerDomain"
+                                        Case "oofl_CloudServerDomain"
                                             Try
                                                 XMLReaderOof.INI_CloudServerDomain = Convert.ToString(Attributevalue)
                                             Catch ex As Exception

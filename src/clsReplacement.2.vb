@@ -1,4 +1,4 @@
-Partial Public Class clsReplacement
+Partial Public Class clsOoFReplacement
 #Region "Replace Formatted Variables"
 
 	''' <summary>
@@ -6,7 +6,7 @@ Partial Public Class clsReplacement
 	''' oofformatback with the user's matching date in the bracketed pattern. A token is only found
 	''' at index 2 or later, which the two-character marker before it provides.
 	''' </summary>
-	Private Function ReplaceFormattedHTMVariables(_user As User, g As String, cSettings As Settings) As String
+	Private Function ReplaceFormattedHTMVariables(_user As OofUser, g As String, cSettings As Settings) As String
 		Dim i7 As Integer = 0
 		' One pass handles one token text per kind, so differing patterns for the same kind need
 		' further passes. The cap of 100 ends the loop when an "oofformat" text can never be

@@ -3,9 +3,9 @@ Option Strict On
 
 Imports System.Drawing.Printing
 
-Partial Public Class clsReplacement
+Partial Public Class clsOoFReplacement
 
-    Public Function ReplaceTxTVariable(_user As User, s As String, MessageIsForExternal As Boolean, cSettings As Settings) As String
+    Public Function ReplaceTxTVariable(_user As OofUser, s As String, MessageIsForExternal As Boolean, cSettings As Settings) As String
         Try
 
             Dim DateFormatString As String

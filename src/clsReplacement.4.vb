@@ -1,7 +1,7 @@
-Partial Public Class clsReplacement
+Partial Public Class clsOoFReplacement
 #Region "Methods"
 
-    Private Function ReplaceInTXT(ByVal str_Source As String, ByVal str_Var As String) As String
+    Friend Function ReplaceInTXT(ByVal str_Source As String, ByVal str_Var As String) As String
         Try
             ' Each pass drops one whole line, and only CRLF counts as a line break.
             While InStr(str_Source, str_Var) > 0

@@ -5,7 +5,7 @@ Imports Independentsoft.Webdav.Exchange
 #End If
 
 
-Partial Public Class clsReplacement
+Partial Public Class clsOoFReplacement
 
     ''' <summary>
     ''' Fills every @@ and ## token in the template s from _user and cSettings and returns the
@@ -13,7 +13,7 @@ Partial Public Class clsReplacement
     ''' A caller therefore gets either the fully processed text or the original, never a partly
     ''' filled one.
     ''' </summary>
-    Public Function ReplaceHTMVariable(ByVal _user As User, ByVal s As String, ByVal MessageIsForExternal As Boolean, cSettings As Settings) As String
+    Public Function ReplaceHTMVariable(ByVal _user As OofUser, ByVal s As String, ByVal MessageIsForExternal As Boolean, cSettings As Settings) As String
         Try
             Dim s1 As String = s
             ' Returns String.Empty rather than Nothing for a Nothing template, so callers always

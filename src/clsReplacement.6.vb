@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports System.Text.RegularExpressions
 
 #Region "Methods"
-Partial Public Class clsReplacement
+Partial Public Class clsOoFReplacement
 
 #Region " Replace string(s) "
 
@@ -82,9 +82,9 @@ End Class
 #End Region
 #Region "Structures"
 ''' <summary>
-''' As a structure, copies share one Users list. A default instance has Nothing for Users and Name.
+''' A directory group with its member users.
 ''' </summary>
-Public Structure Group
+Public Class CIGroup
 
     Private _distinguishedName As String
 
@@ -97,12 +97,16 @@ Public Structure Group
         End Set
     End Property
 
+    Sub New()
+        Me.New(String.Empty)
+    End Sub
+
     Sub New(ByVal name As String)
         _name = name
         _description = String.Empty
         _hidden = False
         _xDataX = String.Empty
-        _users = New List(Of User)
+        _users = New List(Of OofUser)
     End Sub
     Private _xDataX As String
     Public Property xDataX() As String
@@ -141,8 +145,8 @@ Public Structure Group
         End Set
     End Property
 
-    Private _users As List(Of User)
-    Public ReadOnly Property Users() As List(Of User)
+    Private _users As List(Of OofUser)
+    Public ReadOnly Property Users() As List(Of OofUser)
         Get
             Return _users
         End Get
@@ -164,10 +168,10 @@ Public Structure Group
     Public Overrides Function ToString() As String
         Return _name
     End Function
-End Structure
+End Class
 
 
-Public Class GroupInfo
+Public Class GroupModel
     Public Sub New()
         _priority = 0
         _groupName = String.Empty
@@ -232,6 +236,11 @@ Public Class GroupInfo
             _PublicFolder = value
         End Set
     End Property
+
+    ''' <summary>
+    ''' Members keep a reply without a stored absence (open end): it is not switched back.
+    ''' </summary>
+    Public Property openEnd As Boolean
 
     Private _PublicFolderIsRessourceMailbox As Boolean
     Public Property PublicFolderIsRessourceMailbox() As Boolean

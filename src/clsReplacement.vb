@@ -1,13 +1,13 @@
 Imports System.DirectoryServices
 
-Partial Public Class clsReplacement
+Partial Public Class clsOoFReplacement
 
 #Region "replaceFormattedVariablesTXT"
     ''' <summary>
     ''' replace formatted variables
     '''  like oofformatfrom(dd.MM.yyyy)
     ''' </summary>
-    Private Function ReplaceFormattedTXTVariables(ByVal _user As User, ByVal g As String, ByVal sDateFormatString As String) As String
+    Private Function ReplaceFormattedTXTVariables(ByVal _user As OofUser, ByVal g As String, ByVal sDateFormatString As String) As String
         Dim i As Integer = 0
 
         Do

@@ -70,7 +70,7 @@ Partial Public Class clsWebService
                                 Dim ItemResults As MoveResponse
                                 ItemResults = myServiceService.MoveItem(mResponse.Items(iii).ItemId, IDMoveFolder)
                                 Dim MoveDone As MoveCopyResult = ItemResults.Items(0)
-                                Dim sResponse As String = MoveDone.ItemId
+                                Dim sResponse As String = MoveDone.ItemId.Id
                             End If
 
                         Catch axc As Exception
@@ -107,21 +107,40 @@ Partial Public Class clsWebService
     ''' Recurring series are expanded into one entry per occurrence.
     ''' </summary>
     Function Service_Appointments_GetOlder1Year(ByVal sUserMail As String) As List(Of UserPropertiesInfo)
+        Dim MinPath As UnindexedPropertyPath = AppointmentPropertyPath.StartTime
+        ' DateSerial drops the time of day, so with a setting of 12 this keeps items starting
+        ' on or before midnight twelve months ago.
+        Return Service_Appointments_Find(sUserMail, New IsLessThanOrEqualTo(MinPath, DateSerial(Today.Year, Today.Month, Today.Day).AddMonths(-gSettings.hk.maxLoadBevoreMonth)))
+    End Function
+
+    ''' <summary>
+    ''' The stored absences of one user (subject = sUserMail, ignoring case), or of all users for "".
+    ''' </summary>
+    Function Service_Appointments_Get(ByVal sUserMail As String) As List(Of UserPropertiesInfo)
+        Return Service_Appointments_Find(sUserMail, If(String.IsNullOrEmpty(sUserMail), Nothing, New IsEqualTo(ItemPropertyPath.Subject, sUserMail)))
+    End Function
+
+    ''' <summary>
+    ''' The absences in the service calendar that meet SearchFilter (Nothing = all), read page by
+    ''' page.
+    ''' </summary>
+    Private Function Service_Appointments_Find(ByVal sUserMail As String, ByVal SearchFilter As Restriction) As List(Of UserPropertiesInfo)
         InitServiceMailbox()
         Dim mUserProperties As List(Of UserPropertiesInfo) = New List(Of UserPropertiesInfo)
         Dim sourceId As StandardFolderId = New StandardFolderId(StandardFolder.Calendar, myServiceMailbox)
 
         Try
 
-            Dim MinPath As UnindexedPropertyPath = AppointmentPropertyPath.StartTime
-            ' DateSerial drops the time of day, so with a setting of 12 this keeps items starting
-            ' on or before midnight twelve months ago.
-            Dim SearchFilter As IsLessThanOrEqualTo = New IsLessThanOrEqualTo(MinPath, DateSerial(Today.Year, Today.Month, Today.Day).AddMonths(-gSettings.hk.maxLoadBevoreMonth))
             Dim OffsetCount As Integer = 0
             While (True)
                 Dim View As IndexedPageView = New IndexedPageView(OffsetCount, IndexBasePoint.Beginning, 100)
                 ' Identify the properties to retrieve for the matching CalendarItems.
-                Dim response As FindItemResponse = myServiceService.FindItem(sourceId, propertyPaths, SearchFilter, View)
+                Dim response As FindItemResponse
+                If SearchFilter Is Nothing Then
+                    response = myServiceService.FindItem(sourceId, propertyPaths, View)
+                Else
+                    response = myServiceService.FindItem(sourceId, propertyPaths, SearchFilter, View)
+                End If
                 For iii As Integer = 0 To response.Items.Count - 1
                     If TypeOf response.Items(iii) Is Appointment Then
                         Try

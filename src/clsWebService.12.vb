@@ -267,6 +267,16 @@ Partial Public Class clsWebService
 
     End Function
 
+    ''' <summary>
+    ''' Fallback of Service_Appointments_Get_DayView: reads all stored absences page by page and keeps
+    ''' those that overlap fromDate's day to toDate's day.
+    ''' </summary>
+    Public Function Service_Appointments_Get_DayView_SaveButSlow(ByVal fromDate As Date, ByVal toDate As Date) As List(Of UserPropertiesInfo)
+        Dim dayStart As Date = fromDate.Date
+        Dim dayEnd As Date = toDate.Date.AddDays(1)
+        Return Service_Appointments_Get(String.Empty).FindAll(Function(a) a.From < dayEnd AndAlso a.ScheduleControlTo > dayStart)
+    End Function
+
 
 #End Region
 #Region "Users"

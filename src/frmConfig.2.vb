@@ -41,13 +41,13 @@ Partial Public Class frmConfig
 
         ' Add initialization code after the call to InitializeComponent
 
-        If Not File.Exists(Path.Combine(PathForOpen, "CI-Sign.xml")) Then
+        If Not File.Exists(DBPath & "galveno-sign.xml") Then
             If mySettings Is Nothing Then mySettings = New clsCISignSettings
-            clsCISignXML.XMLWriterCISign(Path.Combine(PathForOpen, "CI-Sign.xml"), mySettings, True)
+            clsCISignXML.XMLWriterCISign(DBPath & "galveno-sign.xml", mySettings, True)
         End If
         ' Settings are always taken from the file, even right after it was created, so the form
         ' shows what is stored on disk.
-        mySettings = clsCISignXML.XMLReaderCISign(Path.Combine(PathForOpen, "CI-Sign.xml"))
+        mySettings = clsCISignXML.XMLReaderCISign(DBPath & "galveno-sign.xml")
 
         _initialized = True
     End Sub 'New
@@ -123,10 +123,18 @@ Partial Public Class frmConfig
 
 #Region "Variables"
     Public Sub FillVariablesList()
-
+        sgSVar.PrimaryGrid.Rows.Clear()
+        If Directory.Exists(SpecialVarPath) Then
+            For Each sFilename As String In Directory.GetFiles(SpecialVarPath, "*.htm")
+                If Not Path.GetFileNameWithoutExtension(sFilename).StartsWith("__") Then
+                    sgSVar.PrimaryGrid.Rows.Add(New GridRow(Path.GetFileNameWithoutExtension(sFilename)))
+                End If
+            Next
+        End If
     End Sub
 
     Public Function ReadSpecialVariables(sFilename As String) As String
+        Return File.ReadAllText(sFilename)
     End Function
 
 #End Region
@@ -219,14 +227,14 @@ Partial Public Class frmConfig
 
             FillValuesFromGrid()
 
-            clsCISignXML.XMLWriterCISign(Path.Combine(DBPath, "CI-Sign.xml"), mySettings, True)
+            clsCISignXML.XMLWriterCISign(DBPath & "galveno-sign.xml", mySettings, True)
 
             FillView()
             MakeSettingsClean()
 
             ShowLastSettingsDateInGUI()
 
-            Dim xmlFilename As String = Path.Combine(DBPath, "CI-Sign.xml")
+            Dim xmlFilename As String = DBPath & "galveno-sign.xml"
             If File.Exists(xmlFilename) Then
                 CISignSettings = New clsCISignSettings
                 CISignSettings = clsCISignXML.XMLReaderCISign(xmlFilename)

@@ -36,6 +36,7 @@ Public Class frmLogin
                 Else
                     bUsrAdmin = False
                     blnAuthenticated = False
+                    Me.DialogResult = DialogResult.None
                     Log.Debug("MBox 104")
                     System.Windows.Forms.MessageBox.Show(clr(gSettings.UserLanguage).ReturnLngString(clsLanguageStringContainer.LngString.UsernameOrPassWrong), clr(gSettings.UserLanguage).ReturnLngString(clsLanguageStringContainer.LngString.Loginfailedheader), MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Me.txtPassword.SelectAll()

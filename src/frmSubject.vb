@@ -180,6 +180,7 @@ Public Class frmSubject
             Dim save As New clsSubject With {.Recognition = LngValue.ToLower, .Subject = cboDefaultSubject.Text, .Category = String.Empty}
             gSettings.hk.DEFSubject.Add(save)
         End If
+        Me.DialogResult = DialogResult.OK
 
     End Sub
 

@@ -18,8 +18,6 @@ Module modLanguage
         CheckLngFiles(DBPath, "webpage", sLanguage)
 
         CheckLngFiles(DBPath, "base", sLanguage)
-        ' The name is lowercased only for matching; the file name keeps the casing given here, so
-        ' this call creates "<sLanguage>-frmTimeLine.xml".
         CheckLngFiles(DBPath, "frmTimeLine", sLanguage)
 
         CheckLngFiles(DBPath, "frmrecurrence", sLanguage)
@@ -39,7 +37,7 @@ Module modLanguage
 
     ''' <summary>
     ''' Writes the default English texts for one screen to
-    ''' "&lt;sLanguage&gt;-&lt;sFormsName&gt;.xml" in sPath, unless that file already exists. The
+    ''' "&lt;sLanguage&gt;-&lt;sFormsName&gt;.xml", lower case, in sPath, unless that file already exists. The
     ''' texts are the same for every sLanguage; only the file name changes. Returns True when the
     ''' file exists or was written, and False on any exception.
     ''' </summary>
@@ -49,7 +47,7 @@ Module modLanguage
             ' The entries are written in the order they are added, so this order is the order of
             ' the elements in the file.
             Dim clist As New List(Of clsControl)
-            Dim shortfile As String = sLanguage & "-" & sFormsName & ".xml"
+            Dim shortfile As String = (sLanguage & "-" & sFormsName & ".xml").ToLower
             ' The folder and file name are joined without a separator, so sPath must already end
             ' with one. Example: sPath "C:\Data\", sLanguage "en" and sFormsName "webpage" give
             ' "C:\Data\en-webpage.xml". Without the final "\" the result is

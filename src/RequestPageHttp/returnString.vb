@@ -1,4 +1,4 @@
-Namespace RequestPageHttp
+Namespace RequestTypes
 
 <System.Diagnostics.DebuggerStepThroughAttribute(),
  System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0"),

@@ -1,0 +1,6 @@
+''' <summary>
+''' Arguments of the SelectedUserChanged event.
+''' </summary>
+Public Class SelectedUserChangedEventArgs
+    Inherits EventArgs
+End Class

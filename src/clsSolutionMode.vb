@@ -1,0 +1,8 @@
+Public Class clsSolutionMode
+    Public Enum solutionModes
+        CloudOnly
+        HybridxInCloud
+        ExchangeEOP
+        HybridxOnPremise
+    End Enum
+End Class
