@@ -13,11 +13,12 @@ Public Class DateEditorForm
 
     ''' <summary>
     ''' Shows the editor; on OK a changed absence replaces the stored one (the old item is deleted,
-    ''' the edited copy created with globalRecurrence). Returns whether anything was stored.
+    ''' the edited copy created with globalRecurrence). Returns whether anything was stored. The
+    ''' lists of Service_Appointments_Get carry few fields, so a stored absence is read whole by its id.
     ''' </summary>
     Public Shared Function EditAndStore(owner As IWin32Window, user As OofUser, info As UserPropertiesInfo, dates As List(Of UserPropertiesInfo)) As Boolean
         fDateEdit = New DateEditorForm
-        fDateEdit.Init(user, info, dates)
+        fDateEdit.Init(user, If(String.IsNullOrEmpty(info.ExchangeID), info, gSettings.cWS.Service_Appointment_GetByExchangeID(info.ExchangeID)), dates)
         Dim stored As Boolean = fDateEdit.ShowDialog(owner) = DialogResult.OK
         If stored Then
             If Not String.IsNullOrEmpty(info.ExchangeID) Then gSettings.cWS.Service_Appointment_Delete(info.ExchangeID)
@@ -77,6 +78,13 @@ Public Class DateEditorForm
         btRecurrence.Visible = gSettings.hk.AllowRecurrenceApps
         UpdateEnabled()
     End Sub
+
+    ''' <summary>
+    ''' A date, with its time when it has one (absences scheduled by the hour).
+    ''' </summary>
+    Friend Shared Function DateText(value As Date) As String
+        Return If(value.TimeOfDay = TimeSpan.Zero, value.ToShortDateString, value.ToString("g"))
+    End Function
 
     ''' <summary>
     ''' "HH:mm" on today's date, or the given time when the text is empty.

@@ -3,8 +3,6 @@ Imports Janus.Windows.GridEX
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Public Delegate Sub SelectedUserChangedEventHandler(ByVal sender As Object, ByVal e As SelectedUserChangedEventArgs)
-
     Public Enum NodeSearch
         ByText
         ' The search code names the node-text search ByName.

@@ -383,7 +383,7 @@ Partial Class UserPreView
         Me.gxDates.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        gxDates_DesignTimeLayout.LayoutString = "From=From;To=To;Time=Time;Subject=Subject;Template=Template;Deputy=Deputy"
+        gxDates_DesignTimeLayout.LayoutString = "From=From;To=To;Subject=Subject"
         Me.gxDates.DesignTimeLayout = gxDates_DesignTimeLayout
         Me.gxDates.GroupByBoxVisible = False
         Me.gxDates.Location = New System.Drawing.Point(8, 18)

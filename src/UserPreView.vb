@@ -236,12 +236,9 @@ Public Class UserPreView
         For Each d As UserPropertiesInfo In _dates
             Dim r As GridEXRow = gxDates.AddItem()
             r.BeginEdit()
-            r.Cells("From").Value = d.From.ToShortDateString
-            r.Cells("To").Value = d.To.ToShortDateString
-            r.Cells("Time").Value = If(d.OutOfOffice, String.Empty, d.TFrom & " - " & d.TTo)
+            r.Cells("From").Value = DateEditorForm.DateText(d.From)
+            r.Cells("To").Value = DateEditorForm.DateText(d.To)
             r.Cells("Subject").Value = d.Notes
-            r.Cells("Template").Value = d.Template
-            r.Cells("Deputy").Value = d.Forward
             r.EndEdit()
         Next
     End Sub

@@ -134,6 +134,13 @@ Partial Public Class clsOoFReplacement
             temp = Replace(temp, "@@postOfficeBox", _user.postOfficeBox)
             temp = Replace(temp, "##postOfficeBox", _user.postOfficeBox)
 
+            ' Runs before l, because "@@l" is a prefix of "@@logonWorkstations".
+            If _user.logonWorkstations = "" Then
+                temp = Replace(temp, "@@logonWorkstations ", _user.logonWorkstations)
+                temp = ReplaceInTXT(temp, "##logonWorkstations")
+            End If
+            temp = Replace(temp, "@@logonWorkstations", _user.logonWorkstations)
+            temp = Replace(temp, "##logonWorkstations", _user.logonWorkstations)
             If _user.l = "" Then
                 temp = Replace(temp, "@@l ", _user.l)
                 temp = ReplaceInTXT(temp, "##l")
@@ -178,12 +185,6 @@ Partial Public Class clsOoFReplacement
             temp = Replace(temp, "@@sAMAccountName", _user.Login)
             temp = Replace(temp, "##sAMAccountName", _user.Login)
 
-            If _user.logonWorkstations = "" Then
-                temp = Replace(temp, "@@logonWorkstations ", _user.logonWorkstations)
-                temp = ReplaceInTXT(temp, "##logonWorkstations")
-            End If
-            temp = Replace(temp, "@@logonWorkstations", _user.logonWorkstations)
-            temp = Replace(temp, "##logonWorkstations", _user.logonWorkstations)
 
             If _user.profilePath = "" Then
                 temp = Replace(temp, "@@profilePath ", _user.profilePath)

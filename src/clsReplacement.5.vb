@@ -134,6 +134,13 @@ Partial Public Class clsOoFReplacement
                 End If
                 s1 = Replace(s1, "@@postOfficeBox", _user.postOfficeBox)
                 s1 = Replace(s1, "##postOfficeBox", _user.postOfficeBox)
+                ' Runs before l, because "@@l" is a prefix of "@@logonWorkstations".
+                If _user.logonWorkstations = "" Then
+                    s1 = Replace(s1, "@@logonWorkstations ", _user.logonWorkstations)
+                    s1 = ReplaceInHTM(s1, "##logonWorkstations")
+                End If
+                s1 = Replace(s1, "@@logonWorkstations", _user.logonWorkstations)
+                s1 = Replace(s1, "##logonWorkstations", _user.logonWorkstations)
                 If _user.l = "" Then
                     s1 = Replace(s1, "@@l ", _user.l)
                     s1 = ReplaceInHTM(s1, "##l")
@@ -172,12 +179,6 @@ Partial Public Class clsOoFReplacement
                 End If
                 s1 = Replace(s1, "@@sAMAccountName", _user.Login)
                 s1 = Replace(s1, "##sAMAccountName", _user.Login)
-                If _user.logonWorkstations = "" Then
-                    s1 = Replace(s1, "@@logonWorkstations ", _user.logonWorkstations)
-                    s1 = ReplaceInHTM(s1, "##logonWorkstations")
-                End If
-                s1 = Replace(s1, "@@logonWorkstations", _user.logonWorkstations)
-                s1 = Replace(s1, "##logonWorkstations", _user.logonWorkstations)
                 If _user.profilePath = "" Then
                     s1 = Replace(s1, "@@profilePath ", _user.profilePath)
                     s1 = ReplaceInHTM(s1, "##profilePath")

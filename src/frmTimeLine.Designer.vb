@@ -114,7 +114,7 @@ Partial Class frmTimeLine
         '
         Me.TimeLine1.AllowEdit = Janus.Windows.GridEX.InheritableBoolean.[False]
         Me.TimeLine1.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        TimeLine1_DesignTimeLayout.LayoutString = "User=User;From=From;To=To;Time=Time;Subject=Subject;Template=Template;Deputy=Deputy"
+        TimeLine1_DesignTimeLayout.LayoutString = "User=User;From=From;To=To;Subject=Subject"
         Me.TimeLine1.DesignTimeLayout = TimeLine1_DesignTimeLayout
         Me.TimeLine1.GroupByBoxVisible = False
         Me.TimeLine1.Location = New System.Drawing.Point(12, 72)

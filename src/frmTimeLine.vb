@@ -2,7 +2,8 @@ Imports Janus.Windows.GridEX
 
 ''' <summary>
 ''' All stored absences of all users, filtered: all, currently out of office, or touching a time
-''' range. New, Edit and Delete go through DateEditorForm.
+''' range. New, Edit and Delete go through DateEditorForm. The list's SAMAccountName holds the
+''' mail address the absence is stored under.
 ''' </summary>
 Public Class frmTimeLine
 
@@ -40,13 +41,10 @@ Public Class frmTimeLine
         For Each d As UserPropertiesInfo In _shown
             Dim r As GridEXRow = TimeLine1.AddItem()
             r.BeginEdit()
-            r.Cells("User").Value = d.eMail
-            r.Cells("From").Value = d.From.ToShortDateString
-            r.Cells("To").Value = d.To.ToShortDateString
-            r.Cells("Time").Value = If(d.OutOfOffice, String.Empty, d.TFrom & " - " & d.TTo)
+            r.Cells("User").Value = d.SAMAccountName
+            r.Cells("From").Value = DateEditorForm.DateText(d.From)
+            r.Cells("To").Value = DateEditorForm.DateText(d.To)
             r.Cells("Subject").Value = d.Notes
-            r.Cells("Template").Value = d.Template
-            r.Cells("Deputy").Value = d.Forward
             r.EndEdit()
         Next
     End Sub
@@ -67,9 +65,9 @@ Public Class frmTimeLine
     Private Sub btOpen_Click(sender As Object, e As EventArgs) Handles btOpen.Click, TimeLine1.DoubleClick
         Dim d As UserPropertiesInfo = SelectedDate()
         If d Is Nothing Then Exit Sub
-        Dim user As OofUser = UserFromAnyWhere.Instance.GetUserBysAmAccountName(d.eMail)
+        Dim user As OofUser = UserFromAnyWhere.Instance.GetUserBysAmAccountName(d.SAMAccountName)
         If user Is Nothing Then Exit Sub
-        If DateEditorForm.EditAndStore(Me, user, d, _all.FindAll(Function(x) x.eMail = d.eMail)) Then Reload()
+        If DateEditorForm.EditAndStore(Me, user, d, _all.FindAll(Function(x) x.SAMAccountName = d.SAMAccountName)) Then Reload()
     End Sub
 
     Private Sub btDelete_Click(sender As Object, e As EventArgs) Handles btDelete.Click

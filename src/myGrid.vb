@@ -10,4 +10,8 @@ Public Class myGrid
         OnClick(e)
     End Sub
 
+    Private Sub SuperGridControl1_CellValueChanged(sender As Object, e As EventArgs) Handles SuperGridControl1.CellValueChanged
+        RaiseEvent SomeChanged(Me, e)
+    End Sub
+
 End Class

@@ -479,7 +479,10 @@ Namespace DevComponents.DotNetBar.SuperGrid
             _view.DefaultCellStyle.DataSourceNullValue = ""
             Controls.Add(_view)
             PrimaryGrid = New GridPanel(_view)
+            AddHandler _view.CellValueChanged, Sub(sender, e) RaiseEvent CellValueChanged(Me, EventArgs.Empty)
         End Sub
+
+        Public Event CellValueChanged As EventHandler
 
         Public ReadOnly Property PrimaryGrid As GridPanel
         Public ReadOnly Property FilterExprColors As New FilterColors
