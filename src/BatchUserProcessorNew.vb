@@ -148,11 +148,20 @@ Public Class BatchUserProcessorNew
         'Add USERS
         AzureAppointments.Clear()
 
-        LogMe(LogLevel.Info, "START Normal Mode - Preparing groups")
-        PrepareGroups()
+        Try
+            If myAppAzureMode Or myAppAzureLike Then
+                LogMe(LogLevel.Info, "START Azure Mode - Reading the day view")
+                AzureAppointments = GetCalendarForDay(String.Empty)
+            Else
+                LogMe(LogLevel.Info, "START Normal Mode - Preparing groups")
+                PrepareGroups()
+            End If
+        Catch ex As Exception
+            LogMe(LogLevel.Error, "Addusers: " & ex.ToString)
+        End Try
 
-        ' Set last, including when PrepareGroups exits early with no groups. RunProcess polls this
-        ' flag before it touches UsersList.
+        ' Set last, including when PrepareGroups exits early with no groups or fails. RunProcess
+        ' polls this flag before it touches UsersList.
         AppointmentslistComplete = True
 
     End Sub
@@ -549,7 +558,7 @@ Public Class BatchUserProcessorNew
                         End If
                     End If
 
-                    If UsersBaseList.Count > gSettings.hk.INI_Quantity Then
+                    If UsersBaseList.Count >= gSettings.hk.INI_Quantity Then
                         MaxLicencesReached = True
                         LogMe(LogLevel.Error, String.Format("Licence count reached: {0} - Next users skipped.", gSettings.hk.INI_Quantity))
                         Exit For
@@ -585,7 +594,7 @@ Public Class BatchUserProcessorNew
                         End If
                     End If
 
-                    If UsersBaseList.Count > gSettings.hk.INI_Quantity Then
+                    If UsersBaseList.Count >= gSettings.hk.INI_Quantity Then
                         MaxLicencesReached = True
                         LogMe(LogLevel.Error, String.Format("Licence count reached: {0} - Next users skipped.", gSettings.hk.INI_Quantity))
                         Exit For
@@ -793,9 +802,9 @@ Public Class BatchUserProcessorNew
                         End If
                     End If
 
-                    ' Once UsersBaseList passes the licence quantity, this group's loop stops.
+                    ' Once UsersBaseList reaches the licence quantity, this group's loop stops.
                     ' Each following group stops at its first member the same way.
-                    If UsersBaseList.Count > gSettings.hk.INI_Quantity Then
+                    If UsersBaseList.Count >= gSettings.hk.INI_Quantity Then
                         MaxLicencesReached = True
                         LogMe(LogLevel.Error, String.Format("Licence count reached: {0} - Next users skipped.", gSettings.hk.INI_Quantity))
                         Exit For
@@ -831,7 +840,7 @@ Public Class BatchUserProcessorNew
                         End If
                     End If
 
-                    If UsersBaseList.Count > gSettings.hk.INI_Quantity Then
+                    If UsersBaseList.Count >= gSettings.hk.INI_Quantity Then
                         MaxLicencesReached = True
                         LogMe(LogLevel.Error, String.Format("Licence count reached: {0} - Next users skipped.", gSettings.hk.INI_Quantity))
                         Exit For

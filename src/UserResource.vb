@@ -755,7 +755,7 @@ Public Class UserResource
     ''' </summary>
     Private Function CreateForwardRule(info As ForwardInfo) As Rule
         Dim rule As New Rule With {
-            .DisplayName = "ObveZa-of-Office-Manager",
+            .DisplayName = "CI-Out-of-Office-Manager",
             .Actions = New RuleActions()
         }
         ' Der Aktionen-Teil
@@ -1105,7 +1105,7 @@ Public Class UserResource
         User.altsn = String.Empty
         User.altTitle = String.Empty
         User.altDisplayname = String.Empty
-        User.PhysicalDeliveryOfficeName = String.Empty
+        User.altPhysicalDeliveryOfficeName = String.Empty
 
         For i As Integer = 1 To 14
             User.xData(i) = String.Empty
@@ -1351,7 +1351,7 @@ Public Class UserResource
             Return si
         Else
             Dim si As String = oReplacements.ReplaceTxTVariable(User, source, MessageIsForExternal, cSettings)
-            si = MakeReplacementsAfterConvert(myFormat.txt, source, si, User, CISignSettings)
+            si = MakeReplacementsAfterConvert(myFormat.txt, STemplateName, si, User, CISignSettings)
             Return si
         End If
     End Function

@@ -185,7 +185,6 @@ Partial Public Class clsOoFReplacement
             temp = Replace(temp, "@@sAMAccountName", _user.Login)
             temp = Replace(temp, "##sAMAccountName", _user.Login)
 
-
             If _user.profilePath = "" Then
                 temp = Replace(temp, "@@profilePath ", _user.profilePath)
                 temp = ReplaceInTXT(temp, "##profilePath")

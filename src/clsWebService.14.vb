@@ -577,10 +577,10 @@ Partial Public Class clsWebService
         Try
             Log.Debug("DeleteDelegate 2")
 
-            If NotCompletedUsersDelete IsNot Nothing AndAlso NotCompletedUsers.Contains(arg.Mail) Then
+            If NotCompletedUsersDelete IsNot Nothing AndAlso NotCompletedUsersDelete.Contains(arg.Mail) Then
 
                 Log.Error("- EXIT, while READ impossible: " + arg.Mail)
-                NotCompletedUsers.Remove(arg.Mail)
+                NotCompletedUsersDelete.Remove(arg.Mail)
                 Return False
 
             End If

@@ -446,7 +446,7 @@ Partial Public Class clsWebService
     '#############################################################################
     Public Function DeleteWLBRule(sMailbox As String) As Boolean
         Log.Trace("DeleteDelegate over BGW")
-        Call DoWorkDeleteWLB(sMailbox)
+        Return DoWorkDeleteWLB(sMailbox)
     End Function
 
     Private Delegate Function WorkWLBDelete(ByVal arg As String) As Boolean
@@ -485,8 +485,8 @@ Partial Public Class clsWebService
         Try
             If NotCompletedUsersWLBDelete IsNot Nothing Then
                 'User in list: just fix the next time
-                If NotCompletedUsersWLB.Contains(arg) Then
-                    NotCompletedUsersWLB.Remove(arg)
+                If NotCompletedUsersWLBDelete.Contains(arg) Then
+                    NotCompletedUsersWLBDelete.Remove(arg)
                     Return False
                 End If
             End If
@@ -516,6 +516,7 @@ Partial Public Class clsWebService
                     ewsService.DeleteRule(ruleId)
                 End If
             Next
+            Return True
         Catch ex As Exception
 
 

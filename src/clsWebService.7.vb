@@ -10,7 +10,7 @@ Partial Public Class clsWebService
 
   ''' <summary>
   ''' Stores sContent as the HTML body of a hidden contact. The contact's address, subject and
-  ''' surname are all the fixed state address, and it is placed in the service mailbox's Calendar
+  ''' surname are all the fixed state address, and it is placed in the service mailbox's Contacts
   ''' folder.
   ''' </summary>
   Public Function Service_State_Create(sContent As String) As Boolean
@@ -18,7 +18,7 @@ Partial Public Class clsWebService
       InitServiceMailbox()
 
       Dim serviceMailbox As New Independentsoft.Exchange.Mailbox(gSettings.hk.EWSMail)
-      Dim ServiceMailboxCalendar As New Independentsoft.Exchange.StandardFolderId(StandardFolder.Calendar, serviceMailbox)
+      Dim ServiceMailboxCalendar As New Independentsoft.Exchange.StandardFolderId(StandardFolder.Contacts, serviceMailbox)
       Dim sSUBJECT As String = "_ci-oof-servicestate@defaultdomain.com"
       ' Removing the old contact first keeps a single state contact. Service_State_Read returns
       ' only the first match it finds.
@@ -61,7 +61,7 @@ Partial Public Class clsWebService
     Try
       Dim filter As Restriction = New IsEqualTo(ContactPropertyPath.Email1Address, sSUBJECT)
 
-      Dim findItemResponse As FindItemResponse = myServiceService.FindItem(StandardFolder.Calendar, ContactPropertyPath.AllPropertyPaths, filter)
+      Dim findItemResponse As FindItemResponse = myServiceService.FindItem(StandardFolder.Contacts, ContactPropertyPath.AllPropertyPaths, filter)
 
       Dim i As Integer
       For i = 0 To findItemResponse.Items.Count - 1
@@ -92,7 +92,7 @@ Partial Public Class clsWebService
       InitServiceMailbox()
 
       Dim serviceMailbox As New Independentsoft.Exchange.Mailbox(gSettings.hk.EWSMail)
-      Dim ServiceMailboxCalendar As New Independentsoft.Exchange.StandardFolderId(StandardFolder.Calendar, serviceMailbox)
+      Dim ServiceMailboxCalendar As New Independentsoft.Exchange.StandardFolderId(StandardFolder.Contacts, serviceMailbox)
       Dim sSUBJECT As String = "_ci-oof-tree@defaultdomain.com"
       ' As with the state, the old tree contact is removed first so reads find one copy.
       Service_Settings_Delete(sSUBJECT)
@@ -129,7 +129,7 @@ Partial Public Class clsWebService
     Try
       Dim filter As Restriction = New IsEqualTo(ContactPropertyPath.Email1Address, sSUBJECT)
 
-      Dim findItemResponse As FindItemResponse = myServiceService.FindItem(StandardFolder.Calendar, ContactPropertyPath.AllPropertyPaths, filter)
+      Dim findItemResponse As FindItemResponse = myServiceService.FindItem(StandardFolder.Contacts, ContactPropertyPath.AllPropertyPaths, filter)
 
       Dim i As Integer
       For i = 0 To findItemResponse.Items.Count - 1
@@ -597,7 +597,7 @@ Partial Public Class clsWebService
     Try
       InitServiceMailbox()
       Dim serviceMailbox As New Independentsoft.Exchange.Mailbox(gSettings.hk.EWSMail)
-      Dim ServiceMailboxCalendar As New Independentsoft.Exchange.StandardFolderId(StandardFolder.Calendar, serviceMailbox)
+      Dim ServiceMailboxCalendar As New Independentsoft.Exchange.StandardFolderId(StandardFolder.Contacts, serviceMailbox)
       Dim sSUBJECT As String = "_ci-oof-groups@defaultdomain.com"
       Dim restriction As New IsEqualTo(ContactPropertyPath.Email1Address, sSUBJECT)
       Dim contact As New Contact() With {

@@ -68,26 +68,26 @@ Partial Class frmTimeLine
         'rbAll
         '
         Me.rbAll.Location = New System.Drawing.Point(12, 44)
+        Me.rbAll.Size = New System.Drawing.Size(60, 20)
         Me.rbAll.Text = "All"
         Me.rbAll.Name = "rbAll"
         Me.rbAll.TabIndex = 4
-        Me.rbAll.AutoSize = True
         '
         'rbOOF
         '
         Me.rbOOF.Location = New System.Drawing.Point(80, 44)
+        Me.rbOOF.Size = New System.Drawing.Size(165, 20)
         Me.rbOOF.Text = "Currently out of office"
         Me.rbOOF.Name = "rbOOF"
         Me.rbOOF.TabIndex = 5
-        Me.rbOOF.AutoSize = True
         '
         'rbTimeRange
         '
         Me.rbTimeRange.Location = New System.Drawing.Point(260, 44)
+        Me.rbTimeRange.Size = New System.Drawing.Size(136, 20)
         Me.rbTimeRange.Text = "In time range from"
         Me.rbTimeRange.Name = "rbTimeRange"
         Me.rbTimeRange.TabIndex = 6
-        Me.rbTimeRange.AutoSize = True
         '
         'dtFrom
         '

@@ -6,12 +6,12 @@ Public Class myGrid
 
     Public Event SomeChanged As EventHandler
 
-    Private Sub SuperGridControl1_Click(sender As Object, e As EventArgs) Handles SuperGridControl1.Click
-        OnClick(e)
+    Private Sub SuperGridControl1_CellValueChanged(sender As Object, e As EventArgs) Handles SuperGridControl1.CellValueChanged
+        RaiseEvent SomeChanged(Me, EventArgs.Empty)
     End Sub
 
-    Private Sub SuperGridControl1_CellValueChanged(sender As Object, e As EventArgs) Handles SuperGridControl1.CellValueChanged
-        RaiseEvent SomeChanged(Me, e)
+    Private Sub SuperGridControl1_Click(sender As Object, e As EventArgs) Handles SuperGridControl1.Click
+        OnClick(e)
     End Sub
 
 End Class
