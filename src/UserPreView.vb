@@ -223,7 +223,7 @@ Public Class UserPreView
     End Sub
 
     Private Sub llDetails_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles llDetails.LinkClicked
-        ParentContainer.LoadCurrentItem(False)
+        CType(FindForm(), MainForm).LoadCurrentItem(False)
     End Sub
 
 #End Region

@@ -203,7 +203,7 @@ Namespace Janus.Windows.EditControls
         Public Property SelectedColor As Color
         Public Property ShowMoreColorsButton As Boolean = True
         Public Property MoreColorsButtonText As String
-        Public Shadows Property BorderStyle As BorderStyle
+        Public Property BorderStyle As Janus.Windows.UI.BorderStyle
         Public Property OfficeColorScheme As OfficeColorScheme
         Public Property VisualStyle As VisualStyle
         Public Property VisualStyleManager As Janus.Windows.Common.VisualStyleManager
