@@ -1878,7 +1878,7 @@ Public Class AdController
         Log.Debug("GetGroupByName2:" & groupName)
         ' Matches on cn only and returns the first hit. Returns Nothing when nothing is found, and
         ' also when FetchGroup fails.
-        directorySearcher.Filter = "(&(objectClass=group) (cn=" & EscapeLdapFilterValue(groupName) & "))"
+        directorySearcher.Filter = "(&(objectClass=group)(cn=" & EscapeLdapFilterValue(groupName) & "))"
 
 
         directorySearcher.SearchScope = SearchScope.Subtree

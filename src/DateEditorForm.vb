@@ -76,6 +76,9 @@ Public Class DateEditorForm
         rbSendAll.Checked = Not rbSendJustKnown.Checked
         cbUseSameMessage.Checked = True
         btRecurrence.Visible = gSettings.hk.AllowRecurrenceApps
+        jcbSched.Enabled = gSettings.hk.AllowScheduled
+        cboTemplate.Enabled = gSettings.hk.AllowDateTemplate OrElse AllowDateTemplateParam
+        If gSettings.hk.SubjectOnlyFromList Then cboNotes.ComboStyle = Janus.Windows.EditControls.ComboStyle.DropDownList
         UpdateEnabled()
     End Sub
 
