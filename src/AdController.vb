@@ -1928,7 +1928,7 @@ Public Class AdController
                 Dim xDefinedGroupsArr = MyDefinedGroups.Split(";")
                 Dim Hg As Integer = 0
                 For Hg = 0 To xDefinedGroupsArr.GetUpperBound(0) - 1 Step 2
-                    directorySearcher.Filter = xDefinedGroupsArr(1)
+                    directorySearcher.Filter = xDefinedGroupsArr(Hg + 1)
                 Next
 
             Else
@@ -2084,7 +2084,6 @@ Public Class AdController
                 Else
                     Log.Debug("Users count = 0")
                 End If
-                entry.Close()
             Next
         End If
 
@@ -2495,9 +2494,8 @@ Public Class AdController
 
         groupList.Add(AllusersGroup)
         AllusersGroup.Users.AddRange(GetAllExchangeServerUsers())
-        ' Members are read through the global myADcontroller, not this instance. A user already in
-        ' the all-users list can be added a second time.
-        Dim x As List(Of String) = myADcontroller.GetCnGroupMembers(ldap)
+        ' A user already in the all-users list can be added a second time.
+        Dim x As List(Of String) = GetCnGroupMembers(ldap)
         For i = 0 To x.Count - 1
             AllusersGroup.Users.Add(Get_UserBysAmAccountName(x.Item(i)))
 
@@ -2622,7 +2620,7 @@ Public Class AdController
         ' One full lookup per member. A member that cannot be found is added as Nothing.
         Dim userList As New List(Of OofUser)
 
-        Dim x As List(Of String) = myADcontroller.GetCnGroupMembers(ldap)
+        Dim x As List(Of String) = GetCnGroupMembers(ldap)
         For i = 0 To x.Count - 1
             userList.Add(Get_UserBysAmAccountName(x.Item(i)))
 

@@ -256,7 +256,7 @@ Friend Class EntryPoint
                             If File.Exists(strDownLoadFileName) Then
                                 Try
                                     mySettingsOof = clsOoFXML.XMLReaderOof(strDownLoadFileName)
-                                    File.Copy(strDownLoadFileName, IniFile)
+                                    File.Copy(strDownLoadFileName, IniFile, True)
                                     mySettingsOof = clsOoFXML.XMLReaderOof(IniFile)
                                 Catch ex As Exception
                                     Log.Debug("DownloadFile Ex1 - Load Exist Settings: " & ex.Message)
@@ -834,6 +834,7 @@ SerialChecked:
             End If
 
             If myAppRunManual Then
+                If _context Is Nothing Then _context = New ApplicationContext(New MainForm)
                 _context.MainForm.Enabled = False
                 CType(_context.MainForm, MainForm).SetManualData()
                 _context.MainForm.Enabled = True

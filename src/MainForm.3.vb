@@ -488,11 +488,11 @@ Partial Public Class MainForm
     End Sub
 
 
-    Private Sub ddcExit_Click(sender As Object, e As CommandEventArgs)
+    Private Sub ddcExit_Click(sender As Object, e As CommandEventArgs) Handles ddcExit.Click
         Me.Close()
     End Sub
 
-    Private Sub ddcProperties_Click(sender As Object, e As CommandEventArgs)
+    Private Sub ddcProperties_Click(sender As Object, e As CommandEventArgs) Handles ddcProperties.Click
         ShowOptions()
     End Sub
 

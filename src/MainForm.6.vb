@@ -620,7 +620,6 @@ Partial Public Class MainForm
     Private Sub AddChildNodes(XMLNode As XmlNode, ParentNode As TreeNode)
 
         For Each SelectedXMLNode As XmlNode In XMLNode.ChildNodes
-            Dim SecondNode As TreeNode = Nothing
             ' Each saved attribute must read "display name [login]": "Jane Doe [jdoe]" splits on
             ' "[" into "Jane Doe " and "jdoe]", and the last character is cut to give "jdoe". A
             ' name without "[" makes xXX(1) throw IndexOutOfRangeException.
@@ -647,7 +646,7 @@ Partial Public Class MainForm
                 TotalMailboxesNames.Add(User.Login)
             End If
             If SelectedXMLNode.ChildNodes.Count > 0 Then
-                AddChildNodes(SelectedXMLNode, SecondNode)
+                AddChildNodes(SelectedXMLNode, eNode)
             End If
         Next
 

@@ -235,6 +235,7 @@ Partial Class MainForm
         'TreeView1
         '
         Me.TreeView1.CheckBoxes = True
+        Me.TreeView1.ContextMenuStrip = Me.RibbonContextMenu1
         Me.TreeView1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TreeView1.ImageIndex = 0
         Me.TreeView1.ImageList = Me.Imltree16

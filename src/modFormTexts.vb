@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Texts of the views and dialogs whose key lists modLanguage writes (userpreview, groupview,
 ''' dateeditorform, adresslist, ...). English keeps the designer texts. For any other start-up
-''' language the file "&lt;lang&gt;-&lt;form&gt;.xml" in DBPath is read and each entry goes to the
+''' language the file "&lt;lang&gt;-&lt;form&gt;.xml" (lower case) in DBPath is read and each entry goes to the
 ''' control of that name: "Me" is the form itself, "Grid.Column" the caption of a GridEX column.
 ''' </summary>
 Module modFormTexts
@@ -16,7 +16,7 @@ Module modFormTexts
         If Not CheckLngFiles(DBPath, formName, lng) Then Return Nothing
 
         Dim texts As New SortedList(Of String, String)
-        For Each el As XElement In XDocument.Load(DBPath & lng & "-" & formName & ".xml").Root.Elements
+        For Each el As XElement In XDocument.Load(DBPath & (lng & "-" & formName & ".xml").ToLower).Root.Elements
             texts(el.Name.LocalName) = If(el.Value.ToLower = "@@empty", String.Empty, el.Value)
         Next
         For Each key As String In texts.Keys

@@ -6,7 +6,7 @@ cd "$(dirname "$0")/.."
 dotnet build tests/OOFManager.Tests/OOFManager.Tests.vbproj -nologo -v q 2>&1 | grep -E "error|Build succeeded" | sort -u
 [ "${PIPESTATUS[0]}" = 0 ] || { echo "0 passed, 1 failed"; exit 1; }
 [ -x stubs/ldap/start.sh ] && bash stubs/ldap/start.sh >/dev/null
-export MONO_IOMAP=all OOF_EXCHANGE_STORE="${OOF_EXCHANGE_STORE:-$(mktemp -d)}"
+export MONO_IOMAP=all OOF_EXCHANGE_STORE="${OOF_EXCHANGE_STORE:-$(mktemp -d)}" TZDIR=$(bash stubs/zoneinfo/make.sh)
 out=$(mktemp)
 xvfb-run -a mono ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe \
   tests/OOFManager.Tests/bin/Debug/net48/OOFManager.Tests.dll -noshadow -parallel none 2>&1 | tee "$out" | grep -E "\[FAIL\]|Assert|Exception|at OOFManager" | head -100
