@@ -480,6 +480,7 @@ Namespace DevComponents.DotNetBar.SuperGrid
             Controls.Add(_view)
             PrimaryGrid = New GridPanel(_view)
             AddHandler _view.CellValueChanged, Sub(sender, e) RaiseEvent CellValueChanged(Me, EventArgs.Empty)
+            AddHandler _view.Click, Sub(sender, e) OnClick(e)
         End Sub
 
         Public Event CellValueChanged As EventHandler

@@ -44,13 +44,23 @@ Namespace Janus.Windows.CalendarCombo
         Public Property MinuteIncrement As Integer
         Public Property ShowDropDown As Boolean = True
 
+        Public Sub New()
+            Format = DateTimePickerFormat.Short
+        End Sub
+
         Public Property DateFormat As DateFormat
             Get
                 Return _dateFormat
             End Get
             Set(value As DateFormat)
                 _dateFormat = value
-                Format = CType([Enum].Parse(GetType(DateTimePickerFormat), value.ToString()), DateTimePickerFormat)
+                If value = DateFormat.Time Then
+                    ' times show without seconds, as CustomFormat says where it is set
+                    If String.IsNullOrEmpty(CustomFormat) Then CustomFormat = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern
+                    Format = DateTimePickerFormat.Custom
+                Else
+                    Format = CType([Enum].Parse(GetType(DateTimePickerFormat), value.ToString()), DateTimePickerFormat)
+                End If
             End Set
         End Property
     End Class
