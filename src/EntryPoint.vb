@@ -835,6 +835,7 @@ SerialChecked:
 
             If myAppRunManual Then
                 If _context Is Nothing Then _context = New ApplicationContext(New MainForm)
+                CType(_context.MainForm, MainForm).Init()
                 _context.MainForm.Enabled = False
                 CType(_context.MainForm, MainForm).SetManualData()
                 _context.MainForm.Enabled = True

@@ -408,8 +408,7 @@ Public Class UserResource
 
     ''' <summary>
     ''' Acts only when the rule exists. It deletes the rule, moves the items back to the inbox and
-    ''' deletes the folder. The folder is found by gSettings.mySelected_user.Mail, not _user.Mail.
-    ''' The result reflects only the rule deletion.
+    ''' deletes the folder. The result reflects only the rule deletion.
     ''' </summary>
     Public Function ReleaseWLB(cSettings As Settings) As Boolean
         Dim retVal As Boolean = False
@@ -428,7 +427,7 @@ Public Class UserResource
             Dim xicount As Integer = cWS.WLBMoveToInbox(_user.Mail, False)
             Log.Info("Released WLB: " & xicount.ToString)
 
-            Dim sx As String = cWS.DeleteWLBFolder(gSettings.mySelected_user.Mail)
+            Dim sx As String = cWS.DeleteWLBFolder(_user.Mail)
             Log.Info("ReleaseWLB: " & sx)
         End If
         Return retVal

@@ -36,6 +36,31 @@ Friend Module TestEnvironment
         gSettings.cWS.InitServiceMailbox()
         CheckMySettings()
         ADConnected = myADcontroller.ConfigurationAdEntry IsNot Nothing
+        gSettings.cWS.Service_Template_Create(TemplateName, "<html><body>@@givenName @@sn ist abwesend bis @@oofto.</body></html>")
+        gSettings.hk.Templates = gSettings.cWS.Service_Template_List_All()
         ready = True
     End Sub
+
+    ''' <summary>
+    ''' EntryPoint's hidden run after its switch parsing, waiting for the end while pumping messages
+    ''' as EntryPoint does. Each run is a process of its own there: /groups: has not yet switched the
+    ''' selected-group mode on, and no user is selected.
+    ''' </summary>
+    Friend Function RunBatch() As BatchUserProcessorNew
+        SetJustSelectedGroups = False
+        gSettings.mySelected_user = Nothing
+        gSettings.ErrorMessages.Clear()
+        SaveOOFStateName = Format(Now(), "ddMMyyyy") & ".cus"
+        Dim batch As New BatchUserProcessorNew()
+        batch.Start()
+        While Not batch.bgwProcessCompleted
+            System.Windows.Forms.Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        End While
+        Return batch
+    End Function
+
+    Friend Function OofOf(login As String) As Independentsoft.Exchange.OutOfOffice
+        Return New UserResource(UserFromAnyWhere.Instance.GetUserBysAmAccountName(login)).GetOofSettings(False, gSettings.hk)
+    End Function
 End Module

@@ -1,0 +1,84 @@
+Imports Independentsoft.Exchange
+
+''' <summary>
+''' Runs the views and dialogs as the main window does: a view hosted in a shown form, its buttons
+''' clicked, and the modal dialogs they open answered from the message loop of their ShowDialog.
+''' </summary>
+Friend Module Dialogs
+
+    Friend Function Host(view As Control) As Form
+        Dim f As New Form With {.ClientSize = New Size(1100, 800)}
+        view.Dock = DockStyle.Fill
+        f.Controls.Add(view)
+        f.Show()
+        Return f
+    End Function
+
+    ''' <summary>
+    ''' Runs action; each modal dialog it opens gets the next answer, which fills and closes it. A
+    ''' dialog still open after its answer, or one beyond the answers, is cancelled, so none blocks.
+    ''' </summary>
+    Friend Sub Answering(action As Action, ParamArray answers As Action(Of Form)())
+        Dim pending As New Queue(Of Action(Of Form))(answers)
+        Dim seen As New HashSet(Of Form)
+        Dim onIdle As EventHandler =
+            Sub(s, e)
+                For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso seen.Add(x)).ToList()
+                    If pending.Count > 0 Then pending.Dequeue()(f)
+                    If f.DialogResult = DialogResult.None Then f.DialogResult = DialogResult.Cancel
+                Next
+            End Sub
+        AddHandler Application.Idle, onIdle
+        Try
+            action()
+        Finally
+            RemoveHandler Application.Idle, onIdle
+        End Try
+        Assert.Empty(pending)
+    End Sub
+
+    Friend ReadOnly Yes As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.Yes
+
+End Module
+
+''' <summary>
+''' Job 3, one user: the user view shows and saves the out-of-office state and stores absences
+''' through DateEditorForm.
+''' </summary>
+Public Class UserViewTests
+
+    <Fact>
+    Public Sub ViewSavesStateAndStoresAbsence()
+        Connect()
+        Dim user As OofUser = UserFromAnyWhere.Instance.GetUserBysAmAccountName("anna.berger")
+        Dim view As New UserViewHTM With {.Item = user}
+        Using Host(view)
+            view.LoadData(Nothing)
+            view.FillView()
+            view.rbOofEnabled.Checked = True
+            view.cbUseSameMessage.Checked = True
+            view.tbMessage.Text = "Bin im Urlaub"
+            view.SaveData(Nothing)
+            Dim oof As OutOfOffice = New UserResource(user).GetOofSettings(False, gSettings.hk)
+            Assert.Equal(OutOfOfficeState.Enabled, oof.State)
+            Assert.Contains("Bin im Urlaub", oof.ExternalReply.Message)
+            Assert.Contains("Bin im Urlaub", oof.InternalReply.Message)
+
+            Answering(AddressOf view.btDateNew.PerformClick,
+                Sub(f)
+                    Dim d = CType(f, DateEditorForm)
+                    d.jsccEndDate.Value = Today.AddDays(3)
+                    d.cboNotes.Text = "Urlaub"
+                    d.btOk.PerformClick()
+                End Sub)
+            Dim stored = gSettings.cWS.Service_Appointments_Get(user.Mail)
+            Assert.Equal(1, stored.Count)
+            Assert.Equal(1, view.gxDates.RowCount)
+
+            view.gxDates.Row = 0
+            Answering(AddressOf view.btDateDelete.PerformClick, Yes)
+            Assert.Empty(gSettings.cWS.Service_Appointments_Get(user.Mail))
+            Assert.Equal(0, view.gxDates.RowCount)
+        End Using
+    End Sub
+End Class
