@@ -1,4 +1,6 @@
 Imports Independentsoft.Exchange
+Imports System.Drawing
+Imports System.Windows.Forms
 
 ''' <summary>
 ''' Runs the views and dialogs as the main window does: a view hosted in a shown form, its buttons
@@ -79,6 +81,67 @@ Public Class UserViewTests
             Answering(AddressOf view.btDateDelete.PerformClick, Yes)
             Assert.Empty(gSettings.cWS.Service_Appointments_Get(user.Mail))
             Assert.Equal(0, view.gxDates.RowCount)
+        End Using
+    End Sub
+End Class
+
+''' <summary>
+''' Job 4, one group: template and priority saved from the group view are stored in the service
+''' mailbox, and the view's delete removes the group again.
+''' </summary>
+Public Class GroupViewTests
+
+    <Fact>
+    Public Sub ViewSavesAndDeletesGroup()
+        Connect()
+        Dim view As New GroupView With {.Item = New GroupModel With {.Groupname = "Engineering Team"}}
+        Using Host(view)
+            view.FillView()
+            view.cboTemplate.Text = TemplateName
+            view.iudPriority.Value = 3
+            view.SaveData(Nothing)
+            Dim stored As GroupModel = gSettings.cWS.Service_Group_Read_All().Find(Function(g) g.Groupname = "Engineering Team")
+            Assert.Equal(TemplateName, stored?.OOFTemplate)
+            Assert.Equal(3, stored.Priority)
+
+            view.FillView()
+            Answering(AddressOf view.btDeleteGroup.PerformClick, Yes)
+            Assert.DoesNotContain(gSettings.cWS.Service_Group_Read_All(), Function(g) g.Groupname = "Engineering Team")
+        End Using
+    End Sub
+End Class
+
+''' <summary>
+''' Job 9, templates: frmHandleTemplates creates one (name in the input box, text in Editor_frm),
+''' lists it, hands it out as SelectedTemplate, and deletes it.
+''' </summary>
+Public Class TemplateTests
+
+    <Fact>
+    Public Sub DialogCreatesListsAndDeletesTemplate()
+        Connect()
+        Dim name As String = "Dienstreise.htm"
+        Using f As New frmHandleTemplates
+            f.Show()
+            Answering(AddressOf f.btNew.PerformClick,
+                Sub(box)
+                    box.Controls.OfType(Of TextBox).First.Text = "Dienstreise"
+                    box.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                End Sub,
+                Sub(editor)
+                    CType(editor, Editor_frm).Editor.Text = "<p>Auf Dienstreise</p>"
+                    CType(editor, Editor_frm).btOk.PerformClick()
+                End Sub)
+            Dim row As Integer = Array.FindIndex(f.gxTemplates.GetRows(), Function(r) CStr(r.Cells("Template").Value) = name)
+            Assert.True(row >= 0)
+            f.gxTemplates.Row = row
+            f.btOk.PerformClick()
+            Assert.Equal(name, f.SelectedTemplate)
+            Assert.Contains("Auf Dienstreise", gSettings.cWS.Service_Template_Read(f.SelectedTemplate))
+
+            Answering(AddressOf f.btDelete.PerformClick, Yes)
+            Assert.DoesNotContain(name, gSettings.cWS.Service_Template_List_All())
+            Assert.DoesNotContain(f.gxTemplates.GetRows(), Function(r) CStr(r.Cells("Template").Value) = name)
         End Using
     End Sub
 End Class
