@@ -565,6 +565,8 @@ Namespace Janus.Windows.Ribbon
             _menu.Items.Add(_file)
             BackstageMenu.Bind(_file, Sub() _file.Text = If(BackstageMenu.Text = "", "File", BackstageMenu.Text))
             AddHandler BackstageCommands.ItemAdded, Sub(c) _file.DropDownItems.Add(c.CreateMenuItem())
+            AddHandler ControlBoxMenu.LeftCommands.ItemAdded, Sub(c) _file.DropDownItems.Add(c.CreateMenuItem())
+            AddHandler ControlBoxMenu.BottomCommands.ItemAdded, Sub(c) _file.DropDownItems.Add(c.CreateMenuItem())
             AddHandler QuickAccessCommands.ItemAdded, Sub(c) _menu.Items.Add(c.CreateMenuItem())
             Dim help = HelpButton.CreateMenuItem()
             help.Alignment = ToolStripItemAlignment.Right

@@ -45,4 +45,6 @@ for i in $(seq 50); do
   sleep 0.2
 done
 ldapadd -x -H "$URI" -D "$ROOTDN" -w "$ROOTPW" -f "$HERE/seed.ldif" >/dev/null
+# the domain name resolves to its domain controller, as in AD (AdController falls back to it: Mono can't read RootDSE)
+grep -q '[[:space:]]oof\.local$' /etc/hosts 2>/dev/null || echo '127.0.0.1 oof.local' >> /etc/hosts || echo "add '127.0.0.1 oof.local' to /etc/hosts" >&2
 echo "slapd pid $(cat "$D/slapd.pid") on $URI"

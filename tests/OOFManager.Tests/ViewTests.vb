@@ -65,6 +65,11 @@ Public Class UserViewTests
             Assert.Equal(OutOfOfficeState.Enabled, oof.State)
             Assert.Contains("Bin im Urlaub", oof.ExternalReply.Message)
             Assert.Contains("Bin im Urlaub", oof.InternalReply.Message)
+            Dim reopened As New UserViewHTM With {.Item = user}
+            reopened.LoadData(Nothing)
+            reopened.FillView()
+            Assert.True(reopened.rbOofEnabled.Checked)
+            Assert.Equal("Bin im Urlaub", reopened.tbMessage.Text)
 
             Answering(AddressOf view.btDateNew.PerformClick,
                 Sub(f)
@@ -73,8 +78,9 @@ Public Class UserViewTests
                     d.cboNotes.Text = "Urlaub"
                     d.btOk.PerformClick()
                 End Sub)
-            Dim stored = gSettings.cWS.Service_Appointments_Get(user.Mail)
-            Assert.Equal(1, stored.Count)
+            Dim stored As UserPropertiesInfo = gSettings.cWS.Service_Appointments_Get(user.Mail).Single
+            Assert.Equal("Urlaub", stored.Notes)
+            Assert.Equal(Today.AddDays(3), stored.To.Date)
             Assert.Equal(1, view.gxDates.RowCount)
 
             view.gxDates.Row = 0
