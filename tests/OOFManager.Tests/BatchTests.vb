@@ -72,8 +72,14 @@ Public Class BatchTests
         Dim id As String = gSettings.cWS.Service_Appointment_Create(New UserPropertiesInfo With {.eMail = "clara.hoffmann@oof.local",
                 .From = Today, .To = Today, .UserTimezone = "Europe/Berlin"}, Nothing)
         SetOOFState = True
-        Using frm As New BatchFormNew With {.AutoMode = True}
-            Assert.Equal(System.Windows.Forms.DialogResult.OK, frm.ShowDialog())
+        Using frm As New BatchFormNew   ' MainForm's "Run Task"
+            frm.Show()
+            frm.btOk.PerformClick()
+            While Not frm.userProcessor.bgwProcessCompleted
+                System.Windows.Forms.Application.DoEvents()
+                Threading.Thread.Sleep(50)
+            End While
+            Assert.Contains("Process finished", frm.EditBox1.Text)
         End Using
         gSettings.cWS.Service_Appointment_Delete(id)
         Assert.Equal(OutOfOfficeState.Enabled, OofOf("clara.hoffmann").State)
