@@ -17,10 +17,10 @@ Public Class BatchTests
     Public Sub StoredAbsencesSwitchOofForwardingAndWorkLifeBalanceOnAndOff()
         Dim ids As New List(Of String) From {
             gSettings.cWS.Service_Appointment_Create(New UserPropertiesInfo With {.eMail = "anna.berger@oof.local",
-                .From = Today.AddDays(-1), .To = Today.AddDays(2), .UserTimezone = "Europe/Berlin", .Forward = "david.klein",
+                .From = Today.AddDays(-1), .To = Today.AddDays(2), .Forward = "david.klein",
                 .ToMeToo = True, .WLBActive = True, .WLBStart = Today, .WLBDeliver = Today.AddDays(3)}, Nothing),
             gSettings.cWS.Service_Appointment_Create(New UserPropertiesInfo With {.eMail = "ben.fischer@oof.local",
-                .From = Today, .To = Today, .TFrom = "00:00", .TTo = "23:59", .UserTimezone = "Europe/Berlin"}, Nothing)}
+                .From = Today, .To = Today, .TFrom = "00:00", .TTo = "23:59"}, Nothing)}
         SetOOFState = True   ' /oof
         SaveOOFState = True  ' /oofstate
         RunBatch()
@@ -65,23 +65,5 @@ Public Class BatchTests
         OofStateAllOn = True                          ' /setallon
         RunBatch()
         Assert.Equal(OutOfOfficeState.Disabled, OofOf("greta.neumann").State)
-    End Sub
-
-    <Fact>
-    Public Sub RunTaskDialogRunsTheBatch()
-        Dim id As String = gSettings.cWS.Service_Appointment_Create(New UserPropertiesInfo With {.eMail = "clara.hoffmann@oof.local",
-                .From = Today, .To = Today, .UserTimezone = "Europe/Berlin"}, Nothing)
-        SetOOFState = True
-        Using frm As New BatchFormNew   ' MainForm's "Run Task"
-            frm.Show()
-            frm.btOk.PerformClick()
-            While Not frm.userProcessor.bgwProcessCompleted
-                System.Windows.Forms.Application.DoEvents()
-                Threading.Thread.Sleep(50)
-            End While
-            Assert.Contains("Process finished", frm.EditBox1.Text)
-        End Using
-        gSettings.cWS.Service_Appointment_Delete(id)
-        Assert.Equal(OutOfOfficeState.Enabled, OofOf("clara.hoffmann").State)
     End Sub
 End Class

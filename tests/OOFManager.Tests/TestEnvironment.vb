@@ -9,11 +9,6 @@ Friend Module TestEnvironment
 
     Friend Sub Connect()
         If ready Then Return
-        If Environment.GetEnvironmentVariable("OOF_TEST_LOG") IsNot Nothing Then
-            Dim cfg As New NLog.Config.LoggingConfiguration
-            cfg.AddRuleForAllLevels(New NLog.Targets.FileTarget("f") With {.FileName = Environment.GetEnvironmentVariable("OOF_TEST_LOG")})
-            NLog.LogManager.Configuration = cfg
-        End If
         mySettingsOof = New clsCIOofSettings With {.INI_ADController = "localhost"}
         CISignSettings = New clsCISignSettings
         gSettings = New GlobalSettings

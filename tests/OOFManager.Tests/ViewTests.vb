@@ -23,8 +23,10 @@ Friend Module Dialogs
     Friend Sub Answering(action As Action, ParamArray answers As Action(Of Form)())
         Dim pending As New Queue(Of Action(Of Form))(answers)
         Dim seen As New HashSet(Of Form)
+        Dim uiThread As Threading.Thread = Threading.Thread.CurrentThread
         Dim onIdle As EventHandler =
             Sub(s, e)
+                If Threading.Thread.CurrentThread IsNot uiThread Then Return ' Mono raises Idle on every thread's loop (the splash's too)
                 For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso seen.Add(x)).ToList()
                     If pending.Count > 0 Then pending.Dequeue()(f)
                     If f.DialogResult = DialogResult.None Then f.DialogResult = DialogResult.Cancel
@@ -75,6 +77,7 @@ Public Class UserViewTests
                 Sub(f)
                     Dim d = CType(f, DateEditorForm)
                     d.jsccEndDate.Value = Today.AddDays(3)
+                    d.cboTimezone.Text = TimeZoneInfo.Local.Id
                     d.cboNotes.Text = "Urlaub"
                     d.btOk.PerformClick()
                 End Sub)
@@ -87,6 +90,8 @@ Public Class UserViewTests
             Answering(AddressOf view.btDateDelete.PerformClick, Yes)
             Assert.Empty(gSettings.cWS.Service_Appointments_Get(user.Mail))
             Assert.Equal(0, view.gxDates.RowCount)
+            view.rbOofDisabled.Checked = True
+            view.SaveData(Nothing)
         End Using
     End Sub
 End Class
