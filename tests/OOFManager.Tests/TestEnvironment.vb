@@ -30,6 +30,7 @@ Friend Module TestEnvironment
         gSettings.cWS = New clsWebService(gSettings.hk, False)
         gSettings.cWS.InitServiceMailbox()
         CheckMySettings()
+        Splasher.Close()
         ADConnected = myADcontroller.ConfigurationAdEntry IsNot Nothing
         gSettings.cWS.Service_Template_Create(TemplateName, "<html><body>@@givenName @@sn ist abwesend bis @@oofto.</body></html>")
         gSettings.hk.Templates = gSettings.cWS.Service_Template_List_All()

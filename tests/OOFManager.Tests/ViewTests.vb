@@ -1,6 +1,4 @@
 Imports Independentsoft.Exchange
-Imports System.Drawing
-Imports System.Windows.Forms
 
 ''' <summary>
 ''' Runs the views and dialogs as the main window does: a view hosted in a shown form, its buttons
@@ -105,19 +103,19 @@ Public Class GroupViewTests
     <Fact>
     Public Sub ViewSavesAndDeletesGroup()
         Connect()
-        Dim view As New GroupView With {.Item = New GroupModel With {.Groupname = "Engineering Team"}}
+        Dim view As New GroupView With {.Item = New GroupModel With {.Groupname = "Alle Benutzer"}}
         Using Host(view)
             view.FillView()
             view.cboTemplate.Text = TemplateName
             view.iudPriority.Value = 3
             view.SaveData(Nothing)
-            Dim stored As GroupModel = gSettings.cWS.Service_Group_Read_All().Find(Function(g) g.Groupname = "Engineering Team")
+            Dim stored As GroupModel = gSettings.cWS.Service_Group_Read_All().Find(Function(g) g.Groupname = "Alle Benutzer")
             Assert.Equal(TemplateName, stored?.OOFTemplate)
             Assert.Equal(3, stored.Priority)
 
             view.FillView()
             Answering(AddressOf view.btDeleteGroup.PerformClick, Yes)
-            Assert.DoesNotContain(gSettings.cWS.Service_Group_Read_All(), Function(g) g.Groupname = "Engineering Team")
+            Assert.DoesNotContain(gSettings.cWS.Service_Group_Read_All(), Function(g) g.Groupname = "Alle Benutzer")
         End Using
     End Sub
 End Class
