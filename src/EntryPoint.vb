@@ -840,6 +840,7 @@ SerialChecked:
                 CType(_context.MainForm, MainForm).SetManualData()
                 _context.MainForm.Enabled = True
                 _context.MainForm.Close()
+                Exit Sub
             End If
 
             If myAppRunHidden Then

@@ -583,10 +583,10 @@ Partial Public Class MainForm
                     BTN_Filter.Image = My.Resources.funnel_delete
                     FillTreeNode(tbsearch.Text, TreeView1)
 
-                    ' Each node collected in tns is removed from the tree's root collection.
+                    ' Each node collected in tns is removed from its group.
                     ' DoEvents keeps the window responsive during long removals.
                     For i As Integer = 0 To tns.Count - 1
-                        TreeView1.Nodes.Remove(tns.Item(i))
+                        tns.Item(i).Remove()
                         Application.DoEvents()
                     Next
                 End If
