@@ -1,5 +1,3 @@
-Imports System.Threading
-
 ''' <summary>
 ''' Lines of the splash window (frmInformation.StatusInfo).
 ''' </summary>
@@ -10,15 +8,12 @@ Public Enum StatusLine
 End Enum
 
 ''' <summary>
-''' Shows frmInformation as a splash window on a thread of its own, so it keeps painting while the
-''' caller's thread works. MySplashForm stays Nothing until the window is up; callers wait for it
-''' before they write Status.
+''' Shows frmInformation as a splash window on the thread that calls Show; it paints while the caller
+''' calls Application.DoEvents. Calls from other threads are passed to that thread.
 ''' </summary>
 Public NotInheritable Class Splasher
 
     Private Shared _splashForm As frmInformation
-    Private Shared _splashThread As Thread
-    Private Shared _hidden As Boolean
 
     Public Shared ReadOnly Property MySplashForm As frmInformation
         Get
@@ -27,44 +22,27 @@ Public NotInheritable Class Splasher
     End Property
 
     ''' <summary>
-    ''' Starts the window, or shows it again after Hide. A Hide or Close that comes before the
-    ''' window is up hides it as soon as it appears.
+    ''' Shows the window, or shows it again after Hide.
     ''' </summary>
     Public Shared Sub Show()
-        _hidden = False
-        If _splashThread IsNot Nothing AndAlso _splashThread.IsAlive Then
-            Dim frm As frmInformation = _splashForm
-            If frm IsNot Nothing Then frm.Invoke(New MethodInvoker(AddressOf frm.Show))
-            Return
-        End If
-        _splashThread = New Thread(AddressOf RunSplash) With {.IsBackground = True}
-        _splashThread.SetApartmentState(ApartmentState.STA)
-        _splashThread.Start()
-    End Sub
-
-    Private Shared Sub RunSplash()
-        Dim frm As New frmInformation
-        AddHandler frm.Shown, Sub()
-                                  _splashForm = frm
-                                  If _hidden Then frm.Hide()
-                              End Sub
-        Application.Run(frm)
-        If _splashForm Is frm Then _splashForm = Nothing
+        If _splashForm Is Nothing OrElse _splashForm.IsDisposed Then _splashForm = New frmInformation
+        Run(AddressOf _splashForm.Show)
     End Sub
 
     Public Shared Sub Hide()
-        _hidden = True
-        Dim frm As frmInformation = _splashForm
-        If frm IsNot Nothing Then frm.Invoke(New MethodInvoker(AddressOf frm.Hide))
+        If _splashForm IsNot Nothing Then Run(AddressOf _splashForm.Hide)
     End Sub
 
     Public Shared Sub Close()
-        _hidden = True
         Dim frm As frmInformation = _splashForm
         If frm Is Nothing Then Return
         _splashForm = Nothing
-        frm.Invoke(New MethodInvoker(AddressOf frm.Close))
-        _splashThread.Join()
+        Run(AddressOf frm.Close)
+    End Sub
+
+    Private Shared Sub Run(action As MethodInvoker)
+        Dim frm As Control = CType(action.Target, Control)
+        If frm.InvokeRequired Then frm.Invoke(action) Else action()
     End Sub
 
     ''' <summary>

@@ -309,12 +309,12 @@ Namespace Independentsoft.Exchange
             Return ResolveNames(unresolvedEntry, returnFullContactData, ResolveNamesSearchScope.ActiveDirectory)
         End Function
 
-        ''' <summary>Directory entries whose login, address or display name starts with the text.</summary>
+        ''' <summary>Directory entries whose login, address, display name or one of its names starts with the text.</summary>
         Public Function ResolveNames(unresolvedEntry As String, returnFullContactData As Boolean, searchScope As ResolveNamesSearchScope) As ResolveNamesResponse
             Account()
             Dim text = If(unresolvedEntry, "").Trim
             Dim r As New ResolveNamesResponse
-            For Each e In MailDirectory.Entries.Where(Function(x) text <> "" AndAlso {x.Login, x.Mail, x.DisplayName}.Any(Function(v) v.StartsWith(text, StringComparison.OrdinalIgnoreCase)))
+            For Each e In MailDirectory.Entries.Where(Function(x) text <> "" AndAlso {x.Login, x.Mail, x.DisplayName}.Concat(x.DisplayName.Split(" "c)).Any(Function(v) v.StartsWith(text, StringComparison.OrdinalIgnoreCase)))
                 Dim res As New Resolution With {.Mailbox = New Mailbox(e.Mail) With {.Name = e.DisplayName}}
                 If returnFullContactData Then
                     Dim cut = e.DisplayName.LastIndexOf(" ")
