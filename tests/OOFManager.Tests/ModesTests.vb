@@ -36,6 +36,17 @@ Public Class ModesTests
     End Sub
 
     ''' <summary>
+    ''' The login of /userselect (frmLogin with /lido:oof.local): a user's directory password passes, a wrong one
+    ''' or a login the directory doesn't know does not.
+    ''' </summary>
+    <Fact>
+    Public Sub UserSelectLoginChecksTheDirectoryPassword()
+        Assert.True(AuthenticateUser("oof.local", "anna.berger", "Passw0rd!"))
+        Assert.False(AuthenticateUser("oof.local", "anna.berger", "wrong"))
+        Assert.False(AuthenticateUser("oof.local", "nobody", "Passw0rd!"))
+    End Sub
+
+    ''' <summary>
     ''' The list of the day that /ccs and /reccs read and that /reccs stores again without the users
     ''' back in office.
     ''' </summary>
