@@ -1559,7 +1559,8 @@ Public Class BatchUserProcessorNew
     End Sub
 
     Private Sub RefreshGUI()
-        Windows.Forms.Application.DoEvents()
+        ' On a worker thread (RunProcess) there is no window to refresh; pumping there takes the UI thread's events under Mono.
+        If Not Threading.Thread.CurrentThread.IsThreadPoolThread Then Windows.Forms.Application.DoEvents()
     End Sub
     Private Sub IncProcessedState()
         ' The ten workers' completion handlers can run at the same time, so the shared counter is

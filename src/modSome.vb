@@ -838,7 +838,8 @@ l1:
     Public Function Delay(ByVal seconds As Integer) As Integer
         Dim startTime As DateTime = DateTime.Now
         Do
-            Application.DoEvents()
+            ' A worker thread (the batch run) only waits: it has no window events of its own to pump.
+            If Threading.Thread.CurrentThread.IsThreadPoolThread Then Threading.Thread.Sleep(50) Else Application.DoEvents()
         Loop Until DateTime.Now.Subtract(startTime).TotalSeconds >= seconds
         Return seconds
     End Function

@@ -47,6 +47,26 @@ Public Class BatchTests
         Assert.Equal(OutOfOfficeState.Disabled, OofOf("ben.fischer").State)
     End Sub
 
+    ''' <summary>
+    ''' "Run Task" (BatchFormNew from the Task tab), Start over the group: the run in the dialog ends and its
+    ''' log box holds the run's log.
+    ''' </summary>
+    <Fact>
+    Public Sub RunTaskDialogRunsTheGroupToTheEnd()
+        SetJustSelectedGroups = False
+        GroupsByParameter.Add("Sales Team")
+        Using frm As New BatchFormNew
+            frm.Show()
+            frm.btOk.PerformClick()
+            Dim started As Date = Now
+            While Not frm.EditBox1.Text.Contains("Process finished") AndAlso (Now - started).TotalSeconds < 60
+                System.Windows.Forms.Application.DoEvents()
+                Threading.Thread.Sleep(50)
+            End While
+            Assert.Contains("Licence-Information used 5 of 10", frm.EditBox1.Text)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub SetAllOffAndOnForSelectedGroupAndLetters()
         gSettings.hk.GroupInfoList.Add(New GroupModel With {.Groupname = "Engineering Team", .OOFTemplate = TemplateName})
