@@ -54,6 +54,7 @@ Public Class UserPreView
         If gSettings.cWS Is Nothing Then gSettings.cWS = New clsWebService(gSettings.hk, False)
         _resource = New UserResource(_user)
         _oof = _resource.GetOofSettings(False, gSettings.hk)
+        _user.OofSettings = _oof ' the forward rule ends with the reply's schedule
         _forward = _resource.GetForwardInfo()
         _dates = gSettings.cWS.Service_Appointments_Get(_user.Mail)
     End Sub
@@ -105,7 +106,8 @@ Public Class UserPreView
     End Sub
 
     ''' <summary>
-    ''' Writes state, audience and messages, then the forwarding when the user may change it.
+    ''' Writes state, audience and messages, then the forwarding when the user may change it (asked
+    ''' of the user: the main window has disabled the view before it saves).
     ''' </summary>
     Public Overrides Sub SaveData(notifier As IProcessNotifier)
         If rbOofDisabled.Checked Then
@@ -127,7 +129,7 @@ Public Class UserPreView
         _oof.InternalReply.Message = If(cbUseSameMessage.Checked, _extHtml, _intHtml)
         _resource.SetOofSettings(_oof, gSettings.hk)
 
-        If ForwardUserControl1.Enabled Then
+        If _user.CanChangeForwarding(gSettings.hk.xtensionAttribut) Then
             Dim info As ForwardInfo = ForwardUserControl1.GetForwardInfo()
             _user.fwdInfoOnly = info.InfoOnly
             _user.DeliverAndRedirect = info.DeliverAndRedirect

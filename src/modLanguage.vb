@@ -362,6 +362,7 @@ Module modLanguage
                     clist.Add(New clsControl("deleteAskAppointmentLine2", "!Note that deletes the entire appointment series with recurring appointments."))
 
                     clist.Add(New clsControl("UserNotFound", "!User not found."))
+                    clist.Add(New clsControl("UserAlreadyExists", "!User already exists"))
                     clist.Add(New clsControl("UserNotFoundCheckMail", "!User not found. Please check user name an primary e-mail address."))
                     clist.Add(New clsControl("UserNotFoundinContact", "!User not found in EWS Contact."))
 
@@ -463,6 +464,7 @@ Module modLanguage
                     clist.Add(New clsControl("sNewSerie", "!New Serie"))
                     clist.Add(New clsControl("sEdit", "!Edit"))
                     clist.Add(New clsControl("sDelete", "!Delete"))
+                    clist.Add(New clsControl("sDeleteQuery", "!Do you want to delete it?"))
                     clist.Add(New clsControl("sNoRecordToDisplay", "!No records to display."))
                     clist.Add(New clsControl("sStartDate", "!Startdate"))
                     clist.Add(New clsControl("sfromHeader", "!From"))

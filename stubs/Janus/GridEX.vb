@@ -561,6 +561,19 @@ Namespace Janus.Windows.GridEX.EditControls
         Inherits NumericUpDown
 
         Public Property VisualStyleManager As Janus.Windows.Common.VisualStyleManager
+
+        ''' <summary>
+        ''' The typed number is the value (Mono's NumericUpDown can keep the old one after typing).
+        ''' </summary>
+        Public Shadows Property Value As Integer
+            Get
+                ValidateEditText()
+                Return CInt(MyBase.Value)
+            End Get
+            Set(value As Integer)
+                MyBase.Value = value
+            End Set
+        End Property
     End Class
 
 End Namespace

@@ -12,7 +12,7 @@ Public Class LanguageTests
         Assert.Equal("Error", texts.ReturnLngString(clsLanguageStringContainer.LngString.MsgError))
         Assert.Equal("OK", texts.ReturnLngString(clsLanguageStringContainer.LngString.sOK))
         Assert.Equal("", texts.ReturnLngString(clsLanguageStringContainer.LngString.lblForwardTo_OL))
-        Assert.Equal("sDeleteQuery", texts.ReturnLngString(clsLanguageStringContainer.LngString.sDeleteQuery))
+        Assert.Equal("Do you want to delete it?", texts.ReturnLngString(clsLanguageStringContainer.LngString.sDeleteQuery))
         Directory.Delete(folder, True)
     End Sub
 End Class

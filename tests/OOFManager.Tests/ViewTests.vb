@@ -44,8 +44,8 @@ Friend Module Dialogs
 End Module
 
 ''' <summary>
-''' Job 3, one user: the user view shows and saves the out-of-office state and stores absences
-''' through DateEditorForm.
+''' Job 3, one user: the user view shows and saves the out-of-office state and the forwarding
+''' (saved as the main window does, on the frozen view) and stores absences through DateEditorForm.
 ''' </summary>
 Public Class UserViewTests
 
@@ -53,6 +53,7 @@ Public Class UserViewTests
     Public Sub ViewSavesStateAndStoresAbsence()
         Connect()
         Dim user As OofUser = UserFromAnyWhere.Instance.GetUserBysAmAccountName("anna.berger")
+        gSettings.mySelected_user = user
         Dim view As New UserViewHTM With {.Item = user}
         Using Host(view)
             view.LoadData(Nothing)
@@ -60,11 +61,23 @@ Public Class UserViewTests
             view.rbOofEnabled.Checked = True
             view.cbUseSameMessage.Checked = True
             view.tbMessage.Text = "Bin im Urlaub"
+            Answering(AddressOf view.ForwardUserControl1.bnSelectUser.PerformClick,
+                Sub(f)
+                    Dim list = CType(f, AdressList)
+                    list.tbSearch.Text = "Ben"
+                    list.bnSearch.PerformClick()
+                    list.bnOK.PerformClick()
+                End Sub)
+            view.Freeze()
             view.SaveData(Nothing)
-            Dim oof As OutOfOffice = New UserResource(user).GetOofSettings(False, gSettings.hk)
+            Dim res As New UserResource(user)
+            Dim oof As OutOfOffice = res.GetOofSettings(False, gSettings.hk)
             Assert.Equal(OutOfOfficeState.Enabled, oof.State)
             Assert.Contains("Bin im Urlaub", oof.ExternalReply.Message)
             Assert.Contains("Bin im Urlaub", oof.InternalReply.Message)
+            Assert.Equal("Fischer, Ben [ben.fischer@oof.local]", res.GetForwardInfo().AltRecipient)
+            res.ResetForwardInfo()
+            view.Unfreeze()
             Dim reopened As New UserViewHTM With {.Item = user}
             reopened.LoadData(Nothing)
             reopened.FillView()
@@ -107,11 +120,11 @@ Public Class GroupViewTests
         Using Host(view)
             view.FillView()
             view.cboTemplate.Text = TemplateName
-            view.iudPriority.Value = 3
+            view.iudPriority.Text = "5"
             view.SaveData(Nothing)
             Dim stored As GroupModel = gSettings.cWS.Service_Group_Read_All().Find(Function(g) g.Groupname = "Alle Benutzer")
             Assert.Equal(TemplateName, stored?.OOFTemplate)
-            Assert.Equal(3, stored.Priority)
+            Assert.Equal(5, stored.Priority)
 
             view.FillView()
             Answering(AddressOf view.btDeleteGroup.PerformClick, Yes)
