@@ -130,6 +130,7 @@ Public Class UserPreView
         _resource.SetOofSettings(_oof, gSettings.hk)
 
         If _user.CanChangeForwarding(gSettings.hk.xtensionAttribut) Then
+            If Not ForwardUserControl1.Forward Then _user.AltRecipient = String.Empty ' unticked: the forward is removed
             Dim info As ForwardInfo = ForwardUserControl1.GetForwardInfo()
             _user.fwdInfoOnly = info.InfoOnly
             _user.DeliverAndRedirect = info.DeliverAndRedirect

@@ -76,7 +76,11 @@ Public Class UserViewTests
             Assert.Contains("Bin im Urlaub", oof.ExternalReply.Message)
             Assert.Contains("Bin im Urlaub", oof.InternalReply.Message)
             Assert.Equal("Fischer, Ben [ben.fischer@oof.local]", res.GetForwardInfo().AltRecipient)
-            res.ResetForwardInfo()
+            view.Unfreeze()
+            view.ForwardUserControl1.Forward = False
+            view.Freeze()
+            view.SaveData(Nothing)
+            Assert.Equal("", res.GetForwardInfo().AltRecipient)
             view.Unfreeze()
             Dim reopened As New UserViewHTM With {.Item = user}
             reopened.LoadData(Nothing)
