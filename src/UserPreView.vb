@@ -135,6 +135,7 @@ Public Class UserPreView
             _user.fwdInfoOnly = info.InfoOnly
             _user.DeliverAndRedirect = info.DeliverAndRedirect
             _resource.SetForwardInfo(info, gSettings.hk)
+            If Not String.IsNullOrEmpty(info.AltRecipient) Then SaveSetting(My.Application.Info.AssemblyName, "Optionen", "LastDelegate", info.AltRecipient) ' read by the forward control's "last" link
         End If
     End Sub
 

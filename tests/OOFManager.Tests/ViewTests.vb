@@ -87,6 +87,18 @@ Public Class UserViewTests
             reopened.FillView()
             Assert.True(reopened.rbOofEnabled.Checked)
             Assert.Equal("Bin im Urlaub", reopened.tbMessage.Text)
+            Dim clara As OofUser = UserFromAnyWhere.Instance.GetUserBysAmAccountName("clara.hoffmann")
+            gSettings.mySelected_user = clara
+            Dim other As New UserViewHTM With {.Item = clara}
+            Using Host(other)
+                other.LoadData(Nothing)
+                other.FillView()
+                Dim last As LinkLabel = other.ForwardUserControl1.llLast ' "letzter" takes the deputy saved last (Ben)
+                GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(last, {New LinkLabelLinkClickedEventArgs(last.Links(0))})
+                Assert.True(other.ForwardUserControl1.Forward)
+                Assert.Equal("Fischer, Ben [ben.fischer@oof.local]", other.ForwardUserControl1.ForwardUserName)
+            End Using
+            gSettings.mySelected_user = user
 
             Answering(AddressOf view.btDateNew.PerformClick,
                 Sub(f)
