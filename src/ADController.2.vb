@@ -154,6 +154,10 @@ Public Class ADController
                 End If
             End If
         Catch ex As Exception
+        Finally
+            If oKey IsNot Nothing Then
+                oKey.Close()
+            End If
         End Try
 
         Return sRet
@@ -216,7 +220,14 @@ Public Class ADController
             TraceUtils.WriteLine(String.Format("{0} Start Find Domain Controller", DateTime.Now))
 
             'Preferred
-            Dim myDC As DirectoryServices.ActiveDirectory.DomainController = DomainOutput.FindDomainController(siteName, ActiveDirectory.LocatorOptions.WriteableRequired)
+            Dim myDC As DirectoryServices.ActiveDirectory.DomainController = Nothing
+            If Not String.IsNullOrEmpty(siteName) Then
+                Try
+                    myDC = DomainOutput.FindDomainController(siteName, ActiveDirectory.LocatorOptions.WriteableRequired)
+                Catch exSite As Exception
+                    myDC = Nothing
+                End Try
+            End If
             If myDC IsNot Nothing Then
                 sRet = myDC.Name
             End If
@@ -262,7 +273,7 @@ Public Class ADController
         Dim domainDn As String = String.Join(",", dn)
 
         ' The whole controller selection runs only when no controller is passed in; a passed value
-        ' goes straight to the binds below.
+        ' is checked through CheckAdController, which also sets the paths, before the binds below.
         If String.IsNullOrEmpty(adController) Then
 
             Try
@@ -497,6 +508,9 @@ Public Class ADController
 
                 End Try
             End Try
+        Else
+            CheckAdController(adController, domainDn, userName, password)
+            _rootADEntry = New DirectoryEntry("LDAP://" & adController & "/" & domainDn, _userName, _password, DirectoryServices.AuthenticationTypes.Secure)
         End If
 
         ShowSplasher("AD-Server: " & adController, "")
@@ -565,8 +579,8 @@ Public Class ADController
                     Dim myServer As String = CStr(storeResult.Properties("msExchOwningServer").Item(0))
 
                     ' Only stores whose owning server DN starts with "cn=" followed by the
-                    ' configured server name, compared in lower case, are kept.
-                    If myServer.ToLower.StartsWith("cn=" & _exchangeServer.ToLower) Then
+                    ' configured server name and a comma, compared in lower case, are kept.
+                    If myServer.ToLower.StartsWith("cn=" & _exchangeServer.ToLower & ",") Then
 
                         If Not String.IsNullOrEmpty(OnlyAddThisExchange) Then
                             Dim myDN As String = storeResult.Properties("distinguishedName").Item(0).ToString
@@ -1248,7 +1262,7 @@ Public Class ADController
             Return GetUserByMail(sAMAccountNameOrEMail)
         End If
 
-        Dim searchRoot As DirectoryEntry = New DirectoryEntry
+        Dim searchRoot As DirectoryEntry = Nothing
         ' A UseOtherLdap value starting with "cn=" is not taken as a search path; the bound root
         ' is searched instead.
         If String.IsNullOrEmpty(UseOtherLdap) Or UseOtherLdap.ToLower.StartsWith("cn=") Then
@@ -1275,6 +1289,7 @@ Public Class ADController
                 Dim tmpUser As User = FetchTheUser(uEntry)
                 TraceUtils.WriteLine("GetUserBysAMAccountName - 3")
                 searchRoot.Close()
+                userResults.Dispose()
                 Try
                     TraceUtils.WriteLine("GetUserBysAMAccountName - 4 " & tmpUser.Login)
                 Catch ex As Exception
@@ -1283,6 +1298,8 @@ Public Class ADController
                 Return tmpUser
             Next
         End If
+        userResults.Dispose()
+        searchRoot.Close()
         Return Nothing
     End Function
 
@@ -1416,14 +1433,16 @@ Public Class ADController
             searcher.SearchRoot = searchRoot
 
             Dim homeMBD As String = "(|"
-            For Each item As String In _homeMDB
-                homeMBD &= "(homeMDB=" & item & ")"
-            Next
+            If _homeMDB IsNot Nothing Then
+                For Each item As String In _homeMDB
+                    homeMBD &= "(homeMDB=" & item & ")"
+                Next
+            End If
             homeMBD &= ")"
             homeMBD = "(mail=*)"
             ' memberOf in a filter matches direct membership only, so members of nested groups are
             ' not found.
-            searcher.Filter = "(&(objectClass=user)(objectCategory=person)(memberOf=" & group.DistinguishedName & ")" & homeMBD & ")"
+            searcher.Filter = "(&(objectClass=user)(objectCategory=person)(memberOf=" & EscapeLdapFilterValue(group.DistinguishedName) & ")" & homeMBD & ")"
 
 
             TraceUtils.WriteLine("Search filter: {0}", searcher.Filter)
@@ -1864,15 +1883,17 @@ Public Class ADController
                     If value IsNot Nothing Then
                         Dim mu As User = GetUserBysAMAccountName(CStr(value))
 
-                        Dim wr As Boolean = modSome.CheckForAddUser(mu)
+                        If mu IsNot Nothing Then
+                            Dim wr As Boolean = modSome.CheckForAddUser(mu)
 
-                        If wr Then
-                            ' A duplicate Login makes Add throw, ending the whole loop in the
-                            ' outer Catch with the users gathered so far.
-                            retMe.Add(mu.Login, mu)
-                            TraceUtils.WriteLine("User {0} added", mu.Login)
-                        Else
-                            TraceUtils.WriteLine("User {0} not added", mu.Login)
+                            If wr Then
+                                ' A duplicate Login makes Add throw, ending the whole loop in the
+                                ' outer Catch with the users gathered so far.
+                                retMe.Add(mu.Login, mu)
+                                TraceUtils.WriteLine("User {0} added", mu.Login)
+                            Else
+                                TraceUtils.WriteLine("User {0} not added", mu.Login)
+                            End If
                         End If
                     End If
                 Next
