@@ -193,7 +193,7 @@ Public Class AdController
     Private Shared Function GetSiteNameFromRegistry() As String
         Dim siteName As String = String.Empty
         Try
-            Dim myKey As Microsoft.Win32.RegistryKey = _
+            Using myKey As Microsoft.Win32.RegistryKey = _
             Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Services\Netlogon\Parameters", False)
             If myKey IsNot Nothing Then
                 siteName = myKey.GetValue("DynamicSiteName", String.Empty).ToString()
@@ -204,6 +204,7 @@ Public Class AdController
                     siteName = siteName.Substring(0, index)
                 End If
             End If
+            End Using
         Catch
         End Try
         Return siteName
@@ -252,8 +253,13 @@ Public Class AdController
         Try
             Log.Debug(String.Format("{0} Start Find Domain Controller", Date.Now))
             ' A writable controller in the site is tried first, then any writable one in the
-            ' domain. Any exception from either lookup yields "".
-            Dim myDc As DomainController = myDomain.FindDomainController(siteName, LocatorOptions.WriteableRequired)
+            ' domain. A failed site lookup moves on to the domain lookup; a failed domain lookup
+            ' yields "".
+            Dim myDc As DomainController = Nothing
+            Try
+                myDc = myDomain.FindDomainController(siteName, LocatorOptions.WriteableRequired)
+            Catch
+            End Try
             If myDc IsNot Nothing Then
                 writeableAdController = myDc.Name
             End If
@@ -495,12 +501,13 @@ Public Class AdController
                     _rootAdEntry.RefreshCache()
                     LastSucessFullADController = adController
                 Catch
+                    Throw
                 End Try
             End Try
         End If
         ShowSplasher("AD-Server: " + adController, "")
 
-        Log.Debug("ADC Init - Active Directory root..." & _rootAdEntry.Path)
+        Log.Debug("ADC Init - Active Directory root..." & _rootAdEntry?.Path)
         _adController = adController
         Log.Debug("ADC Init - ADCONTROLLER..." & adController)
 
@@ -630,15 +637,17 @@ Public Class AdController
 
             Next
         End If
-        ' rootEntry may be the shared _rootAdEntry from GetDirectoryObject. In that case the Close
-        ' and Dispose below apply to that shared object.
+        ' rootEntry may be the shared _rootAdEntry from GetDirectoryObject. In that case it is
+        ' left open for the other methods.
         searchResults.Dispose()
         directorySearcher.Dispose()
         directorySearcher = Nothing
-        rootEntry.Close()
+        If rootEntry IsNot _rootAdEntry Then
+            rootEntry.Close()
 
 
-        rootEntry.Dispose()
+            rootEntry.Dispose()
+        End If
         GC.Collect()
 
         GC.SuppressFinalize(searchResults)
@@ -937,9 +946,10 @@ Public Class AdController
     Public Sub SetProperty(ByVal userDistinguishedName As String, ByVal propertyName As String, ByVal propertyValue As String)
         ' Properties.Add appends a value rather than replacing one. For a single-valued attribute
         ' that already holds a value, the directory rejects the commit.
-        Dim userEntry As DirectoryEntry = GetUserDirectoryEntry(userDistinguishedName)
-        userEntry.Properties(propertyName).Add(propertyValue)
-        userEntry.CommitChanges()
+        Using userEntry As DirectoryEntry = GetUserDirectoryEntry(userDistinguishedName)
+            userEntry.Properties(propertyName).Add(propertyValue)
+            userEntry.CommitChanges()
+        End Using
     End Sub
 
     '
@@ -1753,7 +1763,7 @@ Public Class AdController
 
             ' A memberOf filter matches direct members only; users who belong through nested
             ' groups are not found.
-            directorySearcher.Filter = "(&(objectClass=user)(objectCategory=person)(memberOf=" & group.DistinguishedName & ")" & mymail & ")"
+            directorySearcher.Filter = "(&(objectClass=user)(objectCategory=person)(memberOf=" & EscapeLdapFilterValue(group.DistinguishedName) & ")" & mymail & ")"
 
             Log.Debug("Search filter: {0}", directorySearcher.Filter)
 
