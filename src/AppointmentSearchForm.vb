@@ -34,7 +34,12 @@ Public Class AppointmentSearchForm
     End Property
 
     Private Sub searchButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles searchButton.Click
-        Call ShowDates()
+        Try
+            Call ShowDates()
+        Catch ex As Exception
+            Log.Error("ShowDates: " & ex.ToString)
+            MessageBox.Show(ex.Message, clr(gSettings.UserLanguage).ReturnLngString(clsLanguageStringContainer.LngString.Info), MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
 
     Public Sub ShowDates()
@@ -87,13 +92,13 @@ Public Class AppointmentSearchForm
 
 
         Catch ex As ServiceRequestException
-            ' Both handlers rethrow a plain Exception carrying only the message, so callers lose
-            ' the original type and stack. The WebException reaches only the console, not the log.
+            ' Both handlers rethrow a plain Exception that carries the original as its inner
+            ' exception. The WebException reaches only the console, not the log.
             Log.Error("SRE: " & ex.Message)
-            Throw New Exception(ex.Message.ToString)
+            Throw New Exception(ex.Message.ToString, ex)
         Catch ex As System.Net.WebException
             Console.WriteLine("Error: " + ex.Message)
-            Throw New Exception(ex.Message.ToString)
+            Throw New Exception(ex.Message.ToString, ex)
         End Try
     End Sub
 
@@ -208,12 +213,11 @@ Public Class AppointmentSearchForm
 
         End Try
 
-        ' SetLanguage runs after this. For English it overwrites tbCat and tbDays with fixed
-        ' values.
+        ' SetLanguage runs before this. For English it sets tbCat and tbDays to fixed values,
+        ' and tbCat is then set from the configuration.
+        Call SetLanguage()
         tbCat.Text = gSettings.hk.HideCategoryMail
         tbCat.Enabled = False
-
-        Call SetLanguage()
         Log.Debug("userressource")
         _resource = New UserResource(gSettings.mySelected_user)
         Log.Debug("_resource.GetReadUserMailbox")
@@ -228,7 +232,7 @@ Public Class AppointmentSearchForm
             Button2.Text = "Weekview (7)"
             Button3.Text = "Workweek (5)"
             label1.Text = "Mailbox URL:"
-            Label2.Text = "Tage +/-:"
+            Label2.Text = "Days +/-:"
             Label3.Text = "Hide Category:"
             label5.Text = "Domain:"
             passwordLabel.Text = "Password:"
