@@ -149,6 +149,7 @@ Public Class BatchForm
 
         Dim allOOFAppointments_fromWS_ByUser As New List(Of UserPropertiesInfo)
 
+        Try
         allOOFAppointments_fromWS_ByUser = gSettings.cWS.Service_Appointments_Get("")
 
         For i As Integer = 0 To allOOFAppointments_fromWS_ByUser.Count - 1
@@ -194,7 +195,9 @@ Public Class BatchForm
             End Try
         Next
 
-        Splasher.Close()
+        Finally
+            Splasher.Close()
+        End Try
 
     End Sub
 End Class
