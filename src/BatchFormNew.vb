@@ -96,7 +96,7 @@ Public Class BatchFormNew
         If AutoMode Then
             btOk.Visible = False
             btCancel.Visible = False
-            btOk.PerformClick()
+            Call StartStopNew()
         End If
     End Sub
 
