@@ -244,6 +244,9 @@ Public Class BatchUserProcessor
     Private Function CheckedNames() As List(Of String)
         Dim mylist As New List(Of String)
         Dim frmx As MainForm = EntryPoint._context.MainForm
+        If frmx.InvokeRequired Then
+            Return CType(frmx.Invoke(New Func(Of List(Of String))(AddressOf CheckedNames)), List(Of String))
+        End If
         For Each xnode As TreeNode In frmx.adTree.Nodes()
             If xnode.Checked Then
                 mylist.Add(xnode.Text)
@@ -498,6 +501,7 @@ Public Class BatchUserProcessor
     Private Sub backgroundWorker_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles backgroundWorker.DoWork
         ' Cleared before preparing. The fast prepare methods set it again.
         IgnoreTemplateCheck = False
+        _CurrentOutOfOffice.Clear()
         'Prepare List of Users0
         Dim myAllProcessedUsers As New Dictionary(Of String, Object)
 
@@ -643,18 +647,17 @@ Public Class BatchUserProcessor
 
                             If xappointment.Categories.Contains(SelectedCategory_in_Mainform) Then
                                 Try
-                                    ' Counted before the update, so the total includes entries
-                                    ' whose update failed. Those failures are swallowed without a
-                                    ' log line.
-                                    countchange = countchange + 1
+                                    ' Counted after the update, so the total includes only
+                                    ' entries whose update succeeded. Failures are logged.
                                     Dim EWSappointment As Appointment = gSettings.cWS.ewsService.GetAppointment(xappointment.ItemID)
 
                                     Dim pro As New [Property](AppointmentPropertyPath.BusyStatus, ChangeCategory_to_in_Mainform)
                                     Dim updatedItemId As ItemId = gSettings.cWS.ewsService.UpdateItem(xappointment.ItemID, pro)
+                                    countchange = countchange + 1
                                     Log(String.Format("Changed User {0}. Appointment subject: {1} Starttime: {2}.", adUser.OurDisplayName, EWSappointment.Subject, EWSappointment.StartTime))
 
                                 Catch exex As Exception
-
+                                    Log(String.Format("ERROR changing appointment for user {0}: {1}", adUser.OurDisplayName, exex.Message))
                                 End Try
 
                             End If
@@ -775,14 +778,14 @@ Public Class BatchUserProcessor
                                 ' "new": a mail containing "old" gives origmail = mail and a
                                 ' newmail containing "new". A mail containing "new" gives an
                                 ' origmail containing "old" and newmail = mail. A mail with
-                                ' neither part also passes, with both addresses equal to its own.
-                                ' Only a mail containing both parts is left out.
+                                ' neither part is left out, since both addresses would equal its
+                                ' own, and so is a mail containing both parts.
                                 Dim splittneworig As String() = neworig.Split(";")
                                 If splittneworig.Length = 2 Then
                                     Dim origmail As String = adUser.Mail.Replace(splittneworig(1), splittneworig(0))
                                     Dim newmail As String = adUser.Mail.Replace(splittneworig(0), splittneworig(1))
 
-                                    If origmail = adUser.Mail Or newmail = adUser.Mail Then
+                                    If (origmail = adUser.Mail Or newmail = adUser.Mail) AndAlso origmail <> newmail Then
                                         Log(String.Format("Replace-Mail for {0} -- from: {1} to: {2}", adUser.OurDisplayName, origmail, newmail))
                                         ' Entries stored under the old address and under the new
                                         ' one are both rewritten, so entries moved by an earlier
@@ -1186,9 +1189,10 @@ Public Class BatchUserProcessor
                         End If
 
                         'Übergabe von Templine
+                        ' Emptied so ReplaceTextVariables gets no appointments left by an
+                        ' earlier step or user.
+                        UserAppointments.Clear()
                         Dim OutOfOfficeNewInternal As String = myUserResource.ReplaceTextVariables(Templine, UserAppointments, New ForwardInfo, myInfo, True, gSettings.d)
-                        ' UserAppointments is not reloaded here. It still holds whatever an
-                        ' earlier step, possibly for an earlier user, left in it.
                         Dim OutOfOfficeNewExternal As String = myUserResource.ReplaceTextVariables(Templine, UserAppointments, New ForwardInfo, myInfo, False, gSettings.d)
                         ' INITswitchDoNothing stays True unless IgnoreAbsenceUsers is set and the
                         ' user is not Disabled. True means the init is written.
@@ -2073,7 +2077,7 @@ Public Class BatchUserProcessor
                                             myUserResource.ResetForwardInfo()
                                         End If
                                     Else
-                                        If Not String.IsNullOrEmpty(currentForward.AltRecipient) Then Log(String.Format("Not set to In Office, While xData15 = x, i or s (ignored)"))
+                                        If currentForward IsNot Nothing AndAlso Not String.IsNullOrEmpty(currentForward.AltRecipient) Then Log(String.Format("Not set to In Office, While xData15 = x, i or s (ignored)"))
                                     End If
                                 Else
                                     'Nothing is to do...
@@ -2396,8 +2400,7 @@ Public Class BatchUserProcessor
                     Try
                         Log("Warning CheckIf_Appointment_IsInTime Handle 2 Ex with TIMEZONEINFO.LOCAL")
                         Dim tZ As DateTime = info.To
-                        Dim tZa = tZ.AddHours(23).AddMinutes(59)
-                        TUTC = TimeZoneInfo.ConvertTimeToUtc(tZa.AddSeconds(59), TimeZoneInfo.Local)
+                        TUTC = TimeZoneInfo.ConvertTimeToUtc(tZ, TimeZoneInfo.Local)
 
                     Catch ex As Exception
                         Log("ERROR CheckIf_Appointment_IsInTime 2: EX: " & experuserzone.Message)
@@ -2522,8 +2525,7 @@ Public Class BatchUserProcessor
                     Try
                         Log("Warning CheckIf_Appointment_IsInTime Handle 2 Ex with TIMEZONEINFO.LOCAL")
                         Dim tZ As DateTime = info.To
-                        Dim tZa = tZ.AddHours(23).AddMinutes(59)
-                        TUTC = TimeZoneInfo.ConvertTimeToUtc(tZa.AddSeconds(59), TimeZoneInfo.Local)
+                        TUTC = TimeZoneInfo.ConvertTimeToUtc(tZ, TimeZoneInfo.Local)
 
                     Catch ex As Exception
                         Log("ERROR CheckIf_Appointment_IsInTime 2: EX: " & experuserzone.Message)
