@@ -3,6 +3,7 @@ Imports System.IO
 Public Class Description
     Dim DisclaimerPath As String
     Private filedescriptionName As String = "__description.txt"
+    Private bLoadFailed As Boolean = False
 
     Public Property Name As String = String.Empty
     Public Property hj As String = String.Empty
@@ -11,6 +12,7 @@ Public Class Description
         Try
 
             Dim listDes As List(Of Description) = LoadDescription()
+            If bLoadFailed Then Return listDes
 
             'Name exists?
             For iIndex = 0 To listDes.Count - 1
@@ -45,20 +47,26 @@ Public Class Description
     End Function
     Public Function LoadDescription() As List(Of Description)
         Dim listObject As New List(Of Description)
+        bLoadFailed = False
         Try
             Dim sFileName As String = DisclaimerPath & "\" & filedescriptionName
             If Not File.Exists(sFileName) Then Return listObject
-            Dim _file As New StreamReader(sFileName, System.Text.Encoding.Default)
+            Using _file As New StreamReader(sFileName, System.Text.Encoding.Default)
             While _file.Peek > -1
                 Dim s As String = _file.ReadLine
+                If s.IndexOf(";") < 0 Then
+                    If listObject.Count > 0 Then listObject(listObject.Count - 1).hj &= Environment.NewLine & s
+                    Continue While
+                End If
                 Dim o As New Description
                 o.Name = s.Substring(0, s.IndexOf(";"))
                 o.hj = s.Substring(o.Name.Length + 1)
 
                 listObject.Add(o)
             End While
-            _file.Close()
+            End Using
         Catch ex As Exception
+            bLoadFailed = True
             MessageBox.Show(ex.ToString, clr(gSettings.UserLanguage).ReturnLngString(clsLanguageStringContainer.LngString.MsgError), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         Return listObject
