@@ -152,6 +152,7 @@ Public Class Editor_frm
                     ' pixel size.
                     imgHeight = oImg.Height
                     imgWidth = oImg.Width
+                    oImg.Dispose()
 
                     filename = filename.Replace(" ", "%20").Replace("&", "&amp;")
                     filename = "file:///" & filename.Replace("\", "/")
@@ -200,6 +201,7 @@ Public Class Editor_frm
             ' Marked handled so the control does not process the key itself.
             e.Handled = True
             Dim s As String = System.Windows.Forms.Clipboard.GetText
+            s = s.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;")
             ' Only a CRLF becomes <br>. A lone LF or CR is left as it is.
             s = s.Replace(Environment.NewLine, "<br>")
             Me.Editor.EditInsertHtml(s)
