@@ -432,8 +432,8 @@ Public Class ForwardUserControl
 
     Private Sub SelectForwardUser()
 
-        ' Cleared before the dialog opens, so cancelling it leaves no selected forward user.
-        gSettings.mySelected_user.AltRecipient = String.Empty
+        ' Set to the shown user before the dialog opens, so cancelling it keeps the current forward user.
+        gSettings.mySelected_user.AltRecipient = tbUser.Text
         Dim u_Exch As GALUser
 
         If UseOtherSelectionList Then
@@ -510,7 +510,7 @@ Public Class ForwardUserControl
 
         If String.IsNullOrEmpty(tbUser.Text) Then cbForward.Checked = False
 
-        If cbForward.Checked And String.IsNullOrEmpty(tbUser.Text) Then
+        If cbForward.Checked And Not String.IsNullOrEmpty(tbUser.Text) Then
             Try
                 If CheckInfoOnlyAndDisable Then
                     cbfwdInfoOnly.Checked = True
