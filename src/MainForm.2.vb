@@ -240,6 +240,7 @@ Partial Public Class MainForm
                         ' stored under it. Indentation arrives as Whitespace nodes, not Text, so
                         ' it falls to Case Else. For nested elements, only the innermost name is
                         ' the key.
+                        Try
                         Do While .Read
                             Select Case .NodeType
                                 Case XmlNodeType.Element
@@ -259,7 +260,9 @@ Partial Public Class MainForm
                                     ' weitere Knotentypen werden vorerst nicht untersucht
                             End Select
                         Loop
-                        .Close()
+                        Finally
+                            .Close()
+                        End Try
                     End With
 
                     ' Every caption in this block comes from the file, including the ones German
