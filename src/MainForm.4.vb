@@ -92,10 +92,9 @@ Partial Public Class MainForm
         Init()
         ' myAppShowUsersOOF is true only while Init runs.
         myAppShowUsersOOF = False
-        If TreeView1.Nodes.Count = 0 Then
-            ' Unfreeze is called here only when Init left the tree empty.
-            Unfreeze()
-        End If
+        ' The form is unfrozen and the ribbon enabled again once Init has run.
+        Unfreeze()
+        Ribbon1.Enabled = True
     End Sub
 
     Private Sub ddcCloseAll_Click(sender As Object, e As Janus.Windows.Ribbon.CommandEventArgs) Handles ddcCloseAll.Click
@@ -259,8 +258,8 @@ Partial Public Class MainForm
     Private Sub ShowProcess()
         ' The process view is added to the container once. Later calls only refill it and bring it
         ' to the front, and HideProcess just hides it.
+        _processView.SetProcess(String.Empty, String.Empty)
         If Not uipContentViewContainer.Controls.Contains(_processView) Then
-            _processView.SetProcess(String.Empty, String.Empty)
             uipContentViewContainer.Controls.Add(_processView)
         End If
         _processView.Dock = DockStyle.Fill
@@ -466,10 +465,10 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub MainForm_CurrentItemSaveFinished(sender As Object, e As AsyncCompletedEventArgs) Handles Me.CurrentItemSaveFinished
+        ' The view was frozen in SaveCurrentItem. It is unfrozen whether or not the save
+        ' succeeded.
+        CurrentView.Unfreeze()
         If e.Error Is Nothing Then
-            ' The view was frozen in SaveCurrentItem. It is unfrozen only on success, so after a
-            ' failed save the view stays frozen.
-            CurrentView.Unfreeze()
             ' Reassigning the same item runs the setter again, which reloads the saved item
             ' through CurrentItemChanged.
             CurrentItem = CurrentItem
