@@ -258,11 +258,11 @@ Partial Public Class MainForm
         ' Go through results
         If wmiNamespace.IsConnected Then
             ' Get WmiObjectCollection and initialize the ObjectSearcher
-            Dim searcher As New _
+            Using searcher As New _
              ManagementObjectSearcher(wmiNamespace.Path.ToString, _
              "Select * From Win32_Group")
 
-            Dim col As ManagementObjectCollection = searcher.Get
+            Using col As ManagementObjectCollection = searcher.Get
 
             For Each wmiObj As Management.ManagementObject In col
 
@@ -274,6 +274,8 @@ Partial Public Class MainForm
                 GridRow.EndEdit()
 
             Next
+            End Using
+            End Using
         End If
 
         ' The panel stays open only while the selector button is checked.
@@ -288,7 +290,7 @@ Partial Public Class MainForm
             ' The default naming context is read from RootDSE on every call. If either step
             ' fails, the function returns Nothing.
             If srtDefaultContext = "" Then
-                Dim rootEntry As New DirectoryEntry
+                Dim rootEntry As DirectoryEntry = Nothing
                 Try
                     rootEntry = New DirectoryEntry("LDAP://RootDSE")
                 Catch
@@ -299,12 +301,14 @@ Partial Public Class MainForm
                     srtDefaultContext = rootEntry.Properties("DefaultNamingContext").Value.ToString
                 Catch
                     Return Result
+                Finally
+                    rootEntry.Dispose()
                 End Try
 
             End If
-            Dim entry As New DirectoryEntry("LDAP://" + srtDefaultContext)
+            Using entry As New DirectoryEntry("LDAP://" + srtDefaultContext)
             'create new searcher...
-            Dim searcher As New DirectorySearcher(entry)
+            Using searcher As New DirectorySearcher(entry)
             'set page size to 9k...
             searcher.PageSize = 9000
             'set cache results to false...
@@ -314,12 +318,15 @@ Partial Public Class MainForm
             ' replacements would be escaped again. A null group name becomes the filter
             ' "(CN=)".
             searcher.Filter = "(CN=" + If(strGroup, "").Replace("\", "\5c").Replace("*", "\2a").Replace("(", "\28").Replace(")", "\29").Replace(ChrW(0), "\00") + ")"
-            Dim results As SearchResultCollection = searcher.FindAll()
+            Using results As SearchResultCollection = searcher.FindAll()
 
             ' If nothing matches, indexing the empty collection throws. The catch only logs
             ' it, so the function returns Nothing, and callers must expect that.
             Dim it As SearchResult = results(0)
             Result = it.Path
+            End Using
+            End Using
+            End Using
         Catch ex As Exception
             Log.Error("GetGroupName: " & ex.Message)
         End Try
@@ -339,6 +346,7 @@ Partial Public Class MainForm
             ' the double-clicked entry is turned into a search base.
             If uiPanel0.Text.ToLower = "cn" Then
                 Dim ret As String = GetGroupName(newUse)
+                If ret Is Nothing Then Return
 
                 Try
                     UseOtherLdap = ret.ToLower.Replace("ldap://", "")
@@ -398,6 +406,7 @@ Partial Public Class MainForm
             If selOofUser Is Nothing Then
                 Cursor = Cursors.Default
                 Application.DoEvents()
+                ShowOnlyUserdialog = False
                 Exit Sub
             End If
 
@@ -409,6 +418,7 @@ Partial Public Class MainForm
                     Cursor = Cursors.Default
                     Application.DoEvents()
                     MessageBox.Show(clr(gSettings.UserLanguage).ReturnLngString(clsLanguageStringContainer.LngString.JustWithFullAccess) & Environment.NewLine & clr(gSettings.UserLanguage).ReturnLngString(clsLanguageStringContainer.LngString.ContactServiceDesk), clr(gSettings.UserLanguage).ReturnLngString(clsLanguageStringContainer.LngString.Info), MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    ShowOnlyUserdialog = False
                     Exit Sub
                 Else
                     DelegateSelected = True
@@ -573,10 +583,11 @@ Partial Public Class MainForm
 #Region "Document Handler"
 
     Private Sub ebTemplate_ButtonClick(sender As Object, e As EventArgs) Handles ebTemplate.ButtonClick
-        Dim f As New frmHandleTemplates
-        If f.ShowDialog = Windows.Forms.DialogResult.OK Then
-            ebTemplate.TextBox.Text = f.SelectedTemplate
-        End If
+        Using f As New frmHandleTemplates
+            If f.ShowDialog = Windows.Forms.DialogResult.OK Then
+                ebTemplate.TextBox.Text = f.SelectedTemplate
+            End If
+        End Using
     End Sub
 
 #End Region
@@ -584,10 +595,11 @@ Partial Public Class MainForm
 #Region "Exchange-account"
 
     Private Sub bcLogon_Click(sender As Object, e As CommandEventArgs) Handles bcLogon.Click
-        Dim f As New frmAuthenticateExternal
-        If f.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Init()
-        End If
+        Using f As New frmAuthenticateExternal
+            If f.ShowDialog = Windows.Forms.DialogResult.OK Then
+                Init()
+            End If
+        End Using
     End Sub
 #End Region
 
@@ -675,7 +687,7 @@ Partial Public Class MainForm
                 Log.Debug("BindActiveDirectoryUser: user is nothing: " & mySender.Text)
             End If
 
-            TreeView1.SelectedNode = TreeView1.Nodes(0)
+            If TreeView1.Nodes.Count > 0 Then TreeView1.SelectedNode = TreeView1.Nodes(0)
 
             ShowOnlyUserdialog = False
             Me.Cursor = Cursors.Default
@@ -687,11 +699,11 @@ Partial Public Class MainForm
                 UserDialog_User = gSettings.mySelected_user.Login
                 DelegateSelected = True
                 Init()
-
-                ShowOnlyUserdialog = False
-                Me.Cursor = Cursors.Default
-                Application.DoEvents()
             End If
+
+            ShowOnlyUserdialog = False
+            Me.Cursor = Cursors.Default
+            Application.DoEvents()
         End If
     End Sub
 
