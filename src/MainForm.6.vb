@@ -267,8 +267,8 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub BGWOOFUsersInTree_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) _
-    Handles BGWOOFUsersInTree.DoWork
+    Private Sub BGWOOFUsersInTree_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) _
+    Handles BGWOOFUsersInTree.RunWorkerCompleted
 
         UpdateUserInTree()
 
