@@ -34,6 +34,7 @@ Public Class MessageView
                     Dim key As String = String.Empty
                     Dim value As String = String.Empty
                     Dim reader2 As System.Xml.XmlReader = reader
+                    Try
                     While reader2.Read()
                         Select Case reader2.NodeType
                             Case Xml.XmlNodeType.Element
@@ -49,7 +50,9 @@ Public Class MessageView
                                 Console.WriteLine("Es folgt ein Kommentar: " + reader2.Value)
                         End Select
                     End While
-                    reader2.Close()
+                    Finally
+                        reader2.Close()
+                    End Try
                     reader2 = Nothing
 
                     ' Keys are the control names, with "Me" for the window caption.
