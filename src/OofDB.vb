@@ -195,6 +195,7 @@ Module OofDb
             Exit Function
         End Try
 
+        Try
         While dAten.Read()
 
             Dim u As New UserPropertiesInfo
@@ -223,7 +224,9 @@ Module OofDb
 
             myAppointmentList.Add(u)
         End While
-        dAten.Close()
+        Finally
+            dAten.Close()
+        End Try
         Return myAppointmentList
 
     End Function
