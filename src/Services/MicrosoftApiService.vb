@@ -108,6 +108,7 @@ Public Class MicrosoftApiService
     ''' <param name="forceUpdate">For refresh the token.</param>
     ''' <returns>JObject of the updated token.</returns>
     Public Shared Function GetUpdaterToken(customer As Customer, forceUpdate As Boolean) As JObject
+        SyncLock obj
         Log.Debug("Updating updater token for customer:{0}", customer.Id)
 
         Dim tokenNew As JObject
@@ -149,6 +150,7 @@ Public Class MicrosoftApiService
         End Try
 
         Return Nothing
+        End SyncLock
     End Function
 
     Shared Function GetTokenFileName(customer As Customer) As String
