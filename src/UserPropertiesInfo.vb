@@ -405,8 +405,12 @@ Public Class UserPropertiesInfo
             ._eMail = _eMail
             ._IsReadComplete = _IsReadComplete
             ._Switchfrom = _Switchfrom
+            ._extSend = _extSend
+            ._AppointmentType = _AppointmentType
             ._wlbActive = _wlbActive
+            ._WLBJustWLB = _WLBJustWLB
             ._wlbAllowPrivate = _wlbAllowPrivate
+            ._wlbStart = _wlbStart
             ._wlbdeliver = _wlbdeliver
         End With
         Return upi
