@@ -92,7 +92,11 @@ Public Class WorkLifeBalance
     End Sub
 
     Private Sub bnWLBDeleteFolder_Click(sender As Object, e As EventArgs) Handles bnWLBDeleteFolder.Click
-        lblWLBInfo.Text = gSettings.cWS.DeleteWLBFolder(gSettings.mySelected_user.Mail)
+        Try
+            lblWLBInfo.Text = gSettings.cWS.DeleteWLBFolder(gSettings.mySelected_user.Mail)
+        Catch ex As Exception
+            MessageBox.Show(ex.ToString, clr(gSettings.UserLanguage).ReturnLngString(clsLanguageStringContainer.LngString.ErrorInfo), MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
     Private Sub bnWLBShowFolder_Click(sender As Object, e As EventArgs) Handles bnWLBShowFolder.Click
         Try
@@ -148,7 +152,7 @@ Public Class WorkLifeBalance
 
     Private Sub bnWLBGetRule_Click(sender As Object, e As EventArgs) Handles bnWLBGetRule.Click
         Try
-            gSettings.cWS.GetWLBRule(gSettings.mySelected_user.Mail)
+            lblWLBInfo.Text = gSettings.cWS.GetWLBRule(gSettings.mySelected_user.Mail).ResponceValue
         Catch ex As Exception
             MessageBox.Show(ex.ToString, clr(gSettings.UserLanguage).ReturnLngString(clsLanguageStringContainer.LngString.ErrorInfo), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -175,8 +179,9 @@ Public Class WorkLifeBalance
                 lblPriority.Text = msgPriority & ": " & bRV.Priority
                 lblWLBInfo.Text = bRV.ResponceValue
             Else
-                ' cbWLBRuleExist.Checked is not cleared here, so a previous true value stays
+                ' cbWLBRuleExist.Checked is cleared here, so a previous true value does not stay
                 ' visible.
+                cbWLBRuleExist.Checked = False
                 jsccWLBStartDate.Enabled = False
                 jsccWLBStartTime.Enabled = False
                 jsccWLBEndDate.Enabled = False
