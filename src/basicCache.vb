@@ -58,6 +58,7 @@ Public Class FileCache
         _fileInfo = New FileInfo(_fileName)
         If _fileInfo.Exists Then
             ReadFile()
+            OnRead()
         End If
         Refresh()
     End Sub
