@@ -644,7 +644,7 @@ Public Class clsHandleUser
 
     End Sub
 
-    Private oSyncTemplate As New Object
+    Private Shared oSyncTemplate As New Object
 
     ''' <summary>
     ''' Each template is read from the service once. Later calls with the same name return the
@@ -978,11 +978,12 @@ Public Class clsHandleUser
 
                             Try
                                 If TargetTimeZoneInfo.Id <> TimeZoneInfo.Local.Id Then
-                                    ' The value is relabelled Unspecified so that
+                                    ' The value is turned back into the wall time set above and
+                                    ' relabelled Unspecified so that
                                     ' ConvertTimeBySystemTimeZoneId reads it as wall time in
                                     ' UserTimezone. If the conversion fails, the previous value is
                                     ' restored.
-                                    appointment.From = DateTime.SpecifyKind(appointment.From, DateTimeKind.Unspecified)
+                                    appointment.From = DateTime.SpecifyKind(appointment.From.ToLocalTime, DateTimeKind.Unspecified)
                                     appointment.From = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(appointment.From, TargetTimeZoneInfo.Id, TimeZoneInfo.Utc.Id)
                                 End If
 
@@ -995,7 +996,7 @@ Public Class clsHandleUser
                             Dim bcto = appointment.To
                             Try
                                 If TargetTimeZoneInfo.Id <> TimeZoneInfo.Local.Id Then
-                                    appointment.To = DateTime.SpecifyKind(appointment.To, DateTimeKind.Unspecified)
+                                    appointment.To = DateTime.SpecifyKind(appointment.To.ToLocalTime, DateTimeKind.Unspecified)
                                     appointment.To = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(appointment.To, TargetTimeZoneInfo.Id, TimeZoneInfo.Utc.Id)
                                 End If
 
@@ -1038,9 +1039,11 @@ Public Class clsHandleUser
 
                         Dim InfoOFSTATE As Boolean = True
                         ' With ResetOOFState False, SetOofSettings is skipped when audience,
-                        ' replies, languages and state all match the snapshot.
+                        ' replies, languages, start and end times and state all match the snapshot.
                         If ResetOOFState = False Then
                             Dim AllSettingsEqual As Boolean = True
+                            If OOFSetting.Duration.StartTime <> user.OofSettings.Duration.StartTime Then AllSettingsEqual = False
+                            If OOFSetting.Duration.EndTime <> user.OofSettings.Duration.EndTime Then AllSettingsEqual = False
                             If OOFSetting.ExternalAudience <> user.OofSettings.ExternalAudience Then AllSettingsEqual = False
                             If OOFSetting.ExternalReply.Language <> user.OofSettings.ExternalReply.Language Then AllSettingsEqual = False
                             If OOFSetting.ExternalReply.Message <> user.OofSettings.ExternalReply.Message Then AllSettingsEqual = False
@@ -1138,7 +1141,7 @@ Public Class clsHandleUser
                     resource.ResetForwardInfo()
                 End If
             Else
-                If Not String.IsNullOrEmpty(userForwardinfo.AltRecipient) Then
+                If userForwardinfo IsNot Nothing AndAlso Not String.IsNullOrEmpty(userForwardinfo.AltRecipient) Then
                     Log.Debug($"Not set to In Office, While xData15 = x, i or s (ignored)")
                 End If
             End If
