@@ -25,10 +25,10 @@ Partial Public Class clsOoFReplacement
                 Dim s_EndPos As Integer, s_StartPos As Integer
                 s_EndPos = InStr(str_Source, str_Var) - 1
 
-                ' Searching starts at the character just before the placeholder, so only a break
-                ' after it can end the cut.
-                s_StartPos = InStr(s_EndPos, str_Source, "<br>")
-                Dim s_StartPosHr = InStr(s_EndPos, str_Source, "<hr>")
+                ' Searching starts at the character just before the placeholder (or at the first
+                ' character), so only a break after it can end the cut.
+                s_StartPos = InStr(Math.Max(s_EndPos, 1), str_Source, "<br>")
+                Dim s_StartPosHr = InStr(Math.Max(s_EndPos, 1), str_Source, "<hr>")
                 ' An "<hr>" nearer than the next "<br>" ends the cut instead, and only when a
                 ' "<br>" also follows. The -4 cancels the +4 below, so the rule itself stays in
                 ' the text.
@@ -37,7 +37,7 @@ Partial Public Class clsOoFReplacement
                     s_StartPos -= 4
                 End If
                 ' Stepping past the "<br>" makes that break go with the removed line.
-                If s_StartPos > 0 Then s_StartPos += 4
+                If s_StartPos > 0 Then s_StartPos += 4 Else s_StartPos = Len(str_Source) + 1
                 str_Dest = str_Source
                 str_Source = Left(str_Dest, s_EndPos)
 
