@@ -516,11 +516,11 @@ Partial Public Class clsOoFReplacement
             Loop
 
         Catch ex As Exception
-            ' After any exception the function returns Nothing rather than the text.
+            ' After any exception the function returns the text as built so far.
             TraceUtils.WriteLine("ERROR FuncFormat: " & ex.Message)
         End Try
 
-        Return Nothing
+        Return g
 
     End Function
 
