@@ -17,10 +17,10 @@ Partial Public Class clsWebService
 
 
     Public Function Service_Contact_Create(user As OofUser, z As Integer) As Boolean
+        Dim oldMail = user.Mail
+        Dim oldLogin As String = user.Login
         Try
             ' Info: Service_UpdateUser() uses the contacts BodyText to save the user as xml
-            Dim oldMail = user.Mail
-            Dim oldLogin As String = user.Login
             user.Mail = user.Mail & "-" & z.ToString
             user.Login = user.Login & "-" & z.ToString
 
@@ -175,6 +175,9 @@ Partial Public Class clsWebService
         Catch ex As Net.WebException
             Log.Error(If(ex.Message, ""))
             Throw New Exception(ex.Message.ToString)
+        Finally
+            user.Mail = oldMail
+            user.Login = oldLogin
         End Try
 
     End Function
@@ -278,8 +281,8 @@ Partial Public Class clsWebService
                     RaiseEvent BgwInfo(i, myResponse.Items.Count - 1)
                     If TypeOf myResponse.Items(i) Is Independentsoft.Exchange.Contact Then
                         Try
-                            Dim user As OofUser = Service_Contact_Read(myResponse.Items(i).Subject)
                             If Not String.IsNullOrEmpty(myResponse.Items(i).Subject) Then
+                                Dim user As OofUser = Service_Contact_Read(myResponse.Items(i).Subject)
                                 If Not user Is Nothing Then
                                     users.Add(user)
                                 Else
@@ -289,7 +292,7 @@ Partial Public Class clsWebService
                                 Log.Debug("USER Subject is empty= " & myResponse.Items(i).Subject)
                             End If
                         Catch ex As Exception
-
+                            Log.Error("Contact read failed (Subject)= " & myResponse.Items(i).Subject & " Ex: " & ex.Message)
                         End Try
 
                     End If
