@@ -35,6 +35,7 @@ Partial Public Class clsWebService
                 ' This flag is declared inside the While loop, so it resets on every page and the
                 ' folder lookup runs once per page of 100, not once per call.
                 Dim PropertyFoundOnce As Boolean = False 'the folder lookup shall be done only once
+                Dim MovedCount As Integer = 0
                 For iii As Integer = 0 To mResponse.Items.Count - 1
                     ' Loop through each item in the response and move each matching CalendarItem.
                     If TypeOf mResponse.Items(iii) Is Appointment Then
@@ -71,6 +72,7 @@ Partial Public Class clsWebService
                                 ItemResults = myServiceService.MoveItem(mResponse.Items(iii).ItemId, IDMoveFolder)
                                 Dim MoveDone As MoveCopyResult = ItemResults.Items(0)
                                 Dim sResponse As String = MoveDone.ItemId.Id
+                                MovedCount += 1
                             End If
 
                         Catch axc As Exception
@@ -80,13 +82,14 @@ Partial Public Class clsWebService
                     End If
 
                 Next 'iii
-                ' The response offset is where the next page starts. Paging stops once it reaches
-                ' the total, so BgwInfo is never raised for the last page.
+                ' The next page starts at the response offset less the items moved out of the view.
+                ' Paging stops once the offset reaches the total, so BgwInfo is never raised for
+                ' the last page.
                 If mResponse.IndexedPagingOffset >= mResponse.TotalItemsInView Then
 
                     Exit While
                 Else
-                    OffsetCount = mResponse.IndexedPagingOffset
+                    OffsetCount = mResponse.IndexedPagingOffset - MovedCount
                     RaiseEvent BgwInfo(mResponse.IndexedPagingOffset, mResponse.TotalItemsInView)
                 End If
             End While
@@ -264,12 +267,12 @@ Partial Public Class clsWebService
                                             ' ExchangeID is the occurrence's own id, but ChangeKey
                                             ' is the master's.
                                             uProp2.ChangeKey = mID.ChangeKey
-                                            If Not String.IsNullOrEmpty(uProp2.TFrom) Then
-                                                Dim sSplitTime() As String = Split(uProp2.TFrom, ":")
+                                            If Not String.IsNullOrEmpty(mAppointment2.TFrom) Then
+                                                Dim sSplitTime() As String = Split(mAppointment2.TFrom, ":")
                                                 Dim iHours As Integer = CInt(sSplitTime(0))
                                                 Dim iMinutes As Integer = CInt(sSplitTime(1))
                                                 ' Switchfrom is the occurrence date at midnight plus
-                                                ' the master offset, plus TFrom if the copy has one.
+                                                ' the master offset, plus TFrom if the master has one.
                                                 ' Example: offset 90 and no TFrom give 01:30 on the
                                                 ' occurrence day.
                                                 uProp2.Switchfrom = New Date(uProp2.From.Ticks).Date.AddMinutes(mTimeDiff).AddHours(iHours).AddMinutes(iMinutes)
