@@ -145,7 +145,7 @@ Partial Public Class clsWebService
                                 End Try
                             Next
 
-                            Dim uMaster As UserPropertiesInfo
+                            Dim uMaster As UserPropertiesInfo = UserPropertiesInfoX
 
                             If Not String.IsNullOrEmpty(strXmlMaster) Then
                                 uMaster = modXMLHelperOoF.xmlService_XmlToAppointment(strXmlMaster)
@@ -216,7 +216,7 @@ Partial Public Class clsWebService
                                         ' 8:30 = D 07:00.
                                         UserPropertiesInfoAppo.Switchfrom = New Date(UserPropertiesInfoAppo.From.Ticks).Date.AddMinutes(MasterTimeDiff).AddHours(SwitchFromHour).AddMinutes(SwitchFromMinute)
                                     Else
-                                        UserPropertiesInfoAppo.Switchfrom = New Date(uMaster.From.Ticks).Date.AddMinutes(MasterTimeDiff).AddHours(0).AddMinutes(0)
+                                        UserPropertiesInfoAppo.Switchfrom = New Date(UserPropertiesInfoAppo.From.Ticks).Date.AddMinutes(MasterTimeDiff).AddHours(0).AddMinutes(0)
                                     End If
 
                                     If Not UserPropertiesInfoAppo Is Nothing Then
