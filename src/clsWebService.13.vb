@@ -87,9 +87,10 @@ Partial Public Class clsWebService
                 Next
                 If Not bFound Then
                     UserPropInfo.UserTimezone = "W. Europe Standard Time"
+                    bNeedUpdate = True
                 End If
                 Log.Debug("Service_Appointment_GetByExchangeID: LOCAL Displayname..." & TimeZoneInfo.Local.DisplayName)
-            ElseIf UserPropInfo.UserTimezone <> _appointment.StartTimeZone.Id Then
+            ElseIf _appointment.StartTimeZone Is Nothing OrElse UserPropInfo.UserTimezone <> _appointment.StartTimeZone.Id Then
                 bNeedUpdate = True
             End If
             ' Dates before 2 January 1980 count as unset and are taken from the appointment.
@@ -135,14 +136,14 @@ Partial Public Class clsWebService
                             Dim itemIdMaster = New Independentsoft.Exchange.RecurringMasterItemId(_appointment.ItemId.Id, _appointment.ItemId.ChangeKey)
                             Dim _appointmentM As Independentsoft.Exchange.Appointment = Service_Get_Item_Appointment(itemIdMaster)
                             Dim propTimezoneStart = New Independentsoft.Exchange.Property(AppointmentPropertyPath.StartTimeZone, mytz)
-                            myServiceService.UpdateItem(updItemId, propTimezoneStart)
+                            updItemId = myServiceService.UpdateItem(updItemId, propTimezoneStart)
                             Try
                                 Dim propTimezoneEnd = New Independentsoft.Exchange.Property(AppointmentPropertyPath.EndTimeZone, mytz)
-                                myServiceService.UpdateItem(updItemId, propTimezoneEnd)
+                                updItemId = myServiceService.UpdateItem(updItemId, propTimezoneEnd)
                             Catch ex As Exception
                                 Log.Debug("EX End-Timezone Service_Appointment_GetByExchangeID: " & ex.ToString)
                             End Try
-                            myServiceService.UpdateItem(updItemId, fastProp)
+                            updItemId = myServiceService.UpdateItem(updItemId, fastProp)
                             Dim myprop As List(Of ExtendedProperty) = New List(Of ExtendedProperty)
                             For i As Integer = 0 To 9
                                 If i <= serializedSplitted.Count - 1 Then
