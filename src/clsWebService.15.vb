@@ -108,7 +108,7 @@ Partial Public Class clsWebService
             ' without a check.
             ar.AsyncWaitHandle.WaitOne(30000, True)
             If ar.IsCompleted = False Then
-                NotCompletedUsers.Add(ewsMailbox.EmailAddress)
+                NotCompletedUsers.Add(arg.Mail)
                 Throw New ApplicationException("ERROR - Timeout RuleForwardingUser CHECK/DELETE corrupt rules for user: " & arg.Mail)
             End If
         End If
@@ -128,6 +128,7 @@ Partial Public Class clsWebService
                 frR = ewsService.GetRules()
             Catch ext As TimeoutException
                 Log.Debug("TIMEOUT RuleForwardingUser Ex:" & ext.ToString())
+                If NotCompletedUsers IsNot Nothing Then NotCompletedUsers.Remove(arg.Mail)
                 Exit Function
             End Try
             Log.Debug("RuleForwardingUser 2")
@@ -157,7 +158,7 @@ Partial Public Class clsWebService
                     Dim AltR As String = String.Empty
                     If arg.ForwardInRuleAsAttachent Then
                         'get the mail from attachent
-                        AltR = _RLst.Actions.ForwardAsAttachmentToRecipients(0).EmailAddress
+                        If _RLst.Actions.ForwardAsAttachmentToRecipients.Count > 0 Then AltR = _RLst.Actions.ForwardAsAttachmentToRecipients(0).EmailAddress
                         Try
                             ' In attachment mode the attachment address wins. The direct forward
                             ' address is used only when the attachment address is empty.
@@ -203,6 +204,7 @@ Partial Public Class clsWebService
 
         Catch exF As Exception
             Log.Debug("RuleForwardingUser Ex:" & exF.ToString())
+            If NotCompletedUsers IsNot Nothing Then NotCompletedUsers.Remove(arg.Mail)
 
         End Try
         Return clsret
@@ -483,8 +485,8 @@ Partial Public Class clsWebService
             Dim response As AvailabilityResponse
 
             ' At most two attempts. The first uses ewsService. If it is Nothing or its call
-            ' throws, the second goes through a delegate session. If that throws too, the loop
-            ' exits and response stays Nothing.
+            ' throws, the second goes through a delegate session. If that throws too, its
+            ' message is passed on as a plain Exception.
             Do
 
                 _mailboxad = New MailboxData(sMailbox)
@@ -526,7 +528,8 @@ Partial Public Class clsWebService
                         switchUser = True
                         Continue Do
                     Else
-                        Exit Do
+                        Log.Error("GetFreeBusy: " & ex.Message.ToString)
+                        Throw New Exception(ex.Message.ToString)
                     End If
                 End Try
 
