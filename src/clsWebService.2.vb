@@ -367,7 +367,7 @@ Partial Public Class clsWebService
             End If
 
             ' This comparison is case-sensitive, unlike the mailbox check below.
-            If ewsDelegateService.ExchangeImpersonation.PrimarySmtpAddress <> sMailbox Then
+            If ewsDelegateService.ExchangeImpersonation IsNot Nothing AndAlso ewsDelegateService.ExchangeImpersonation.PrimarySmtpAddress <> sMailbox Then
                 Log.Debug(String.Format("InitSession2010Delegate CHECKMAILBOX Setting impersonation to {0}", sMailbox))
                 ewsDelegateService.Headers("X-AnchorMailbox") = sMailbox
                 ewsDelegateService.ExchangeImpersonation = New Identity(sMailbox)
