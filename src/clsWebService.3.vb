@@ -270,7 +270,7 @@ Partial Public Class clsWebService
                             Dim sTestUrl As String = GetAutoDiscoverOutlookInfoNWCred(nwCred, sServer, gSettings.hk.EWSMail)
 
                             If Not String.IsNullOrEmpty(sTestUrl) Then
-                                sUrl = sTestUrl
+                                sUrl = sTestUrl.Replace("|iscloud", "")
                             End If
                         End If
                     End If
@@ -509,7 +509,10 @@ Partial Public Class clsWebService
 
                 If gSettings.hk.MultiServer = True Then
                     If ADConnected = True Then
-                        sUrl = GetAutoDiscoverOutlookInfoNWCred(nwCred, sServer, sMailbox)
+                        Dim sTestUrl As String = GetAutoDiscoverOutlookInfoNWCred(nwCred, sServer, sMailbox)
+                        If Not String.IsNullOrEmpty(sTestUrl) Then
+                            sUrl = sTestUrl.Replace("|iscloud", "")
+                        End If
                     End If
                 End If
 
@@ -573,6 +576,7 @@ Partial Public Class clsWebService
                 CurrentServer = sUrl
 
                 tService = New Service(sUrl, defCred)
+                tMailbox = New Mailbox(sMailbox)
 
             Else
                 Dim nwCred As NetworkCredential = Nothing
