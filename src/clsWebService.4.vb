@@ -27,14 +27,14 @@ Partial Public Class clsWebService
                 cred = New System.Net.NetworkCredential(sUser, sPass)
             End If
 
-            ' sEWSurl2 is read before the fallback below. On this call the URL is built from
-            ' whatever ExchangeServer held at this point. The fallback only changes what later
-            ' reads of ExchangeServer see.
-            Dim sEWSurl2 As String = gSettings.hk.ExchangeServer
-
+            ' sEWSurl2 is read after the fallback below, so on this call the URL is built from
+            ' ExchangeServer with the fallback already applied. The fallback also changes what
+            ' later reads of ExchangeServer see.
             If String.IsNullOrEmpty(gSettings.hk.ExchangeServer) Then
                 gSettings.hk.ExchangeServer = gSettings.hk.EWSServerUrl
             End If
+
+            Dim sEWSurl2 As String = gSettings.hk.ExchangeServer
 
             Dim sEWSUrl As String = String.Empty
             sEWSUrl = CStr(IIf(gSettings.hk.UseSSL2010, "https", "http")) & "://" & sEWSurl2 & "/ews/Exchange.asmx"
@@ -137,7 +137,7 @@ Partial Public Class clsWebService
 
     ''' <summary>
     ''' Returns one of four things: an EWS URL from on-premises autodiscovery, a cloud EWS URL or
-    ''' the configured cloud server with "|iscloud" appended, an empty string, or Nothing. The
+    ''' an EWS URL built from the configured cloud server with "|iscloud" appended, an empty string, or Nothing. The
     ''' caller strips the marker and treats empty or Nothing as "keep the current URL".
     ''' </summary>
     Private Function GetAutoDiscoverOutlookInfoNWCred(credential As System.Net.NetworkCredential, server As String, mailbox As String) As String
@@ -191,8 +191,9 @@ Partial Public Class clsWebService
                 Log.Debug("redirect clsWebservice->GetAutoDiscoverOutlookInfoNWCred - get AutodiscoverOutlookProvider for Mailbox: " & outlookProvider.Account.RedirectEmailAddress)
                 ' mailbox is replaced by the redirect address only if this second lookup succeeds.
                 ' sMail keeps the original address for the retry below.
-                outlookProvider = autodService.AutodiscoverOutlookProvider(outlookProvider.Account.RedirectEmailAddress)
-                mailbox = outlookProvider.Account.RedirectEmailAddress
+                Dim sRedirectAddress As String = outlookProvider.Account.RedirectEmailAddress
+                outlookProvider = autodService.AutodiscoverOutlookProvider(sRedirectAddress)
+                mailbox = sRedirectAddress
             Catch ex As Exception
                 Log.Debug("redirect ERROR: clsWebservice->GetAutoDiscoverOutlookInfoNWCred - Exception in get AutodiscoverOutlookProvider: " & ex.ToString)
             End Try
@@ -228,10 +229,10 @@ Partial Public Class clsWebService
 
             Else
                 Log.Debug("redirect clsWebservice->GetAutoDiscoverOutlookInfoNWCred - Return: AutoDiscoverServer is Nothing - Use Settings")
-                ' This is the last resort: the configured cloud server value is returned
-                ' unchanged, with the cloud marker.
+                ' This is the last resort: an EWS URL built from the configured cloud server
+                ' host is returned, with the cloud marker.
                 If Not String.IsNullOrEmpty(mySettingsOof.INI_CloudServerServer) Then
-                    Return mySettingsOof.INI_CloudServerServer & "|iscloud"
+                    Return CStr(IIf(gSettings.hk.UseSSL2010, "https", "http")) & "://" & mySettingsOof.INI_CloudServerServer & "/ews/Exchange.asmx" & "|iscloud"
                 Else
                     Return Nothing
                 End If
@@ -277,7 +278,7 @@ Partial Public Class clsWebService
                         Else
                             Log.Debug("clsWebservice->GetAutoDiscoverOutlookInfoNWCred - Return: AutoDiscoverServer is Nothing")
                             If Not String.IsNullOrEmpty(mySettingsOof.INI_CloudServerServer) Then
-                                Return mySettingsOof.INI_CloudServerServer & "|iscloud"
+                                Return CStr(IIf(gSettings.hk.UseSSL2010, "https", "http")) & "://" & mySettingsOof.INI_CloudServerServer & "/ews/Exchange.asmx" & "|iscloud"
                             Else
                                 Return Nothing
                             End If
