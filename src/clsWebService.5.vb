@@ -264,6 +264,8 @@ Partial Public Class clsWebService
                 End If
             Next
 
+            Return True
+
         Catch ex As Independentsoft.Exchange.ServiceRequestException
             Log.Error("ERROR SRE WebServiceGet: " & ex.Message.ToString)
             Throw New Exception(ex.Message.ToString)
