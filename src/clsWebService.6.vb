@@ -95,6 +95,8 @@ Partial Public Class clsWebService
                 If Not app.OutOfOffice Then
                     Dim fromTs As String() = app.TFrom.Split(CType(":", Char))
                     Dim toTs As String() = app.TTo.Split(CType(":", Char))
+                    Dim startConverted As DateTime = appointment.StartTime
+                    Dim endConverted As DateTime = appointment.EndTime
                     Try
                         appointment.StartTime = DateSerial(appointment.StartTime.Year, appointment.StartTime.Month, appointment.StartTime.Day)
                         appointment.StartTime = appointment.StartTime.AddHours(fromTs(0)).AddMinutes(fromTs(1))
@@ -105,6 +107,8 @@ Partial Public Class clsWebService
                             appointment.EndTime = appointment.EndTime.AddHours(toTs(0)).AddMinutes(toTs(1))
                         End If
                     Catch ex As Exception
+                        appointment.StartTime = startConverted
+                        appointment.EndTime = endConverted
                     End Try
                 End If
 
@@ -280,15 +284,17 @@ Partial Public Class clsWebService
                                                                      AppointmentPropertyPath.AllPropertyPaths, _
                                                                      filter2, _
                                                                      myPageView)
+                Dim deleted As Integer = 0
                 For i As Integer = 0 To findFolderResponse.Items.Count - 1
                     If TypeOf findFolderResponse.Items(i) Is Contact Then
                         myServiceService.DeleteItem(findFolderResponse.Items(i).ItemId, DeleteType.HardDelete)
+                        deleted += 1
                     End If
                 Next
                 ' Paging stops once the offset reached by the server is no longer below the total.
                 ' BgwInfo reports the progress of each further page.
                 If findFolderResponse.IndexedPagingOffset < findFolderResponse.TotalItemsInView Then
-                    offset = findFolderResponse.IndexedPagingOffset
+                    offset = findFolderResponse.IndexedPagingOffset - deleted
                     RaiseEvent BgwInfo(findFolderResponse.IndexedPagingOffset, findFolderResponse.TotalItemsInView)
                 Else
                     Exit Do
