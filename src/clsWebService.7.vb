@@ -291,11 +291,16 @@ Partial Public Class clsWebService
                     format = System.Drawing.Imaging.ImageFormat.Png
                     format_Name = "png"
                   Case ".emf"
-                    format = System.Drawing.Imaging.ImageFormat.Emf
-                    format_Name = "emf"
+                    format = System.Drawing.Imaging.ImageFormat.Png
+                    format_Name = "png"
                 End Select
 
-                Dim sImageBase64 As String = ImageToBase64(img_File, format)
+                Dim sImageBase64 As String
+                Try
+                  sImageBase64 = ImageToBase64(img_File, format)
+                Finally
+                  img_File.Dispose()
+                End Try
                 file_Name = "data:image/" & format_Name & ";base64," & sImageBase64
 
                 strNew = strNew.Replace(file_Path, file_Name)
@@ -450,6 +455,7 @@ Partial Public Class clsWebService
       Do
         Dim indexPageView As New IndexedPageView(iOffset, IndexBasePoint.Beginning, 100)
         findItemResponse = myServiceService.FindItem(ServiceMailboxCalendar, AppointmentPropertyPath.AllPropertyPaths, restriction, indexPageView)
+        Dim iDeleted As Integer = 0
         If findItemResponse.Items.Count = 0 Then
           result = True
         End If
@@ -459,6 +465,7 @@ Partial Public Class clsWebService
 
           If contact IsNot Nothing Then
             myServiceService.DeleteItem(findItemResponse.Items(i).ItemId, DeleteType.HardDelete)
+            iDeleted += 1
             result = True
           End If
         Next i
@@ -468,7 +475,7 @@ Partial Public Class clsWebService
         If findItemResponse.IndexedPagingOffset >= findItemResponse.TotalItemsInView Then
           Exit Do
         Else
-          iOffset = findItemResponse.IndexedPagingOffset
+          iOffset = findItemResponse.IndexedPagingOffset - iDeleted
           RaiseEvent BgwInfo(findItemResponse.IndexedPagingOffset, findItemResponse.TotalItemsInView)
         End If
       Loop
@@ -501,16 +508,18 @@ Partial Public Class clsWebService
         Dim indexPageView As New IndexedPageView(iOffset, IndexBasePoint.Beginning, 100)
         findItemResponse = myServiceService.FindItem(ServiceMailboxCalendar, AppointmentPropertyPath.AllPropertyPaths, restriction, indexPageView)
         Dim i As Integer
+        Dim iDeleted As Integer = 0
         For i = 0 To findItemResponse.Items.Count - 1
           Dim contact As Independentsoft.Exchange.Contact = TryCast(findItemResponse.Items(i), Independentsoft.Exchange.Contact)
           If contact IsNot Nothing Then
             myServiceService.DeleteItem(findItemResponse.Items(i).ItemId, DeleteType.HardDelete)
+            iDeleted += 1
           End If
         Next i
         If findItemResponse.IndexedPagingOffset >= findItemResponse.TotalItemsInView Then
           Exit Do
         Else
-          iOffset = findItemResponse.IndexedPagingOffset
+          iOffset = findItemResponse.IndexedPagingOffset - iDeleted
           RaiseEvent BgwInfo(findItemResponse.IndexedPagingOffset, findItemResponse.TotalItemsInView)
         End If
       Loop
@@ -576,7 +585,7 @@ Partial Public Class clsWebService
     Try
       Log.Debug("UploadTemplates")
       Service_Group_Delete()
-      Service_Group_Create(groups)
+      Return Service_Group_Create(groups)
 
     Catch ex As Exception
       Log.Error("Exception in Delete DEBUG-Files: " & ex.ToString)
