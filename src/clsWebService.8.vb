@@ -65,18 +65,20 @@ Partial Public Class clsWebService
             While True
                 Dim myIndexPageView As New Independentsoft.Exchange.IndexedPageView(myOffset, 0, 100)
                 Dim myItemResponse As Independentsoft.Exchange.FindItemResponse = myServiceService.FindItem(myFolderId, AppointmentPropertyPath.AllPropertyPaths, myIsEqualTo, myIndexPageView)
+                Dim deleted As Integer = 0
                 For i As Integer = 0 To myItemResponse.Items.Count - 1
                     If TypeOf myItemResponse.Items(i) Is Independentsoft.Exchange.Contact Then
                         myServiceService.DeleteItem(myItemResponse.Items(i).ItemId, DeleteType.HardDelete)
+                        deleted += 1
                     End If
                 Next
                 Dim r As Integer = myItemResponse.IndexedPagingOffset
                 Dim m As Integer = myItemResponse.TotalItemsInView
                 ' Paging ends once the offset returned by the server reaches the total in the
-                ' view. Otherwise the next page starts at that offset and progress is reported
-                ' through BgwInfo as (offset, total).
+                ' view. Otherwise the next page starts at that offset less the items deleted
+                ' from this page, and progress is reported through BgwInfo as (offset, total).
                 If r >= m Then Exit While
-                myOffset = myItemResponse.IndexedPagingOffset
+                myOffset = myItemResponse.IndexedPagingOffset - deleted
                 RaiseEvent BgwInfo(myItemResponse.IndexedPagingOffset, myItemResponse.TotalItemsInView)
             End While
 
@@ -211,15 +213,17 @@ Partial Public Class clsWebService
             While True
                 Dim myIndexPageView As New Independentsoft.Exchange.IndexedPageView(myOffset, 0, 100)
                 Dim myItemResponse As Independentsoft.Exchange.FindItemResponse = myServiceService.FindItem(myFolderId, AppointmentPropertyPath.AllPropertyPaths, myIsEqualTo, myIndexPageView)
+                Dim deleted As Integer = 0
                 For i As Integer = 0 To myItemResponse.Items.Count - 1
                     If TypeOf myItemResponse.Items(i) Is Independentsoft.Exchange.Contact Then
                         myServiceService.DeleteItem(myItemResponse.Items(i).ItemId, DeleteType.HardDelete)
+                        deleted += 1
                     End If
                 Next
                 Dim r As Integer = myItemResponse.IndexedPagingOffset
                 Dim m As Integer = myItemResponse.TotalItemsInView
                 If r >= m Then Exit While
-                myOffset = myItemResponse.IndexedPagingOffset
+                myOffset = myItemResponse.IndexedPagingOffset - deleted
                 RaiseEvent BgwInfo(myItemResponse.IndexedPagingOffset, myItemResponse.TotalItemsInView)
             End While
 
@@ -369,6 +373,7 @@ Partial Public Class clsWebService
             While True
                 Dim myIndexPageView As New Independentsoft.Exchange.IndexedPageView(myOffset, 0, 100)
                 Dim myItemResponse As Independentsoft.Exchange.FindItemResponse = myServiceService.FindItem(myFolderId, AppointmentPropertyPath.AllPropertyPaths, myIsEqualTo, myIndexPageView)
+                Dim deleted As Integer = 0
                 For i As Integer = 0 To myItemResponse.Items.Count - 1
                     If TypeOf myItemResponse.Items(i) Is Independentsoft.Exchange.Contact Then
                         ' Each item is handled on its own. A name that is too short or holds no
@@ -385,6 +390,7 @@ Partial Public Class clsWebService
                             ' day.
                             If dd > Today().AddDays(-xDays) Then Continue For
                             myServiceService.DeleteItem(myItemResponse.Items(i).ItemId, DeleteType.HardDelete)
+                            deleted += 1
                         Catch ex As Exception
                             Log.Error("Service_CUS_DeleteOlder: " & ex.Message)
                         End Try
@@ -393,7 +399,7 @@ Partial Public Class clsWebService
                 Dim r As Integer = myItemResponse.IndexedPagingOffset
                 Dim m As Integer = myItemResponse.TotalItemsInView
                 If r >= m Then Exit While
-                myOffset = myItemResponse.IndexedPagingOffset
+                myOffset = myItemResponse.IndexedPagingOffset - deleted
                 RaiseEvent BgwInfo(myItemResponse.IndexedPagingOffset, myItemResponse.TotalItemsInView)
             End While
         Catch ex As Independentsoft.Exchange.ServiceRequestException
