@@ -373,11 +373,11 @@ Partial Public Class clsWebService
                 Else
                     Log.Debug("InitSession2010 - mySelectedUser is NOTHING. Can't set IsCloudUser")
                 End If
-                ' When the URL is unchanged, the saved version is reset to -1. That sends the
+                ' When the URL has changed, the saved version is reset to -1. That sends the
                 ' version block below to its non-cached branch, so the version is set again rather
                 ' than reused.
                 If Not ewsService Is Nothing Then
-                    If ewsService.Url = xDated Then
+                    If ewsService.Url <> xDated Then
                         gSettings.rRequestServerVersion = -1
                     End If
                 End If
@@ -393,9 +393,9 @@ Partial Public Class clsWebService
                         End If
 
 
-                        ' A new token is requested from the portal only when none is held and the
+                        ' A new token is requested from the portal only when none is held or the
                         ' held one is no longer valid.
-                        If bGetOauthToken AndAlso gSettings.token4Oauth Is Nothing AndAlso Not gSettings.TokenIsStillValid Then useAlwaysOauthToken = True
+                        If bGetOauthToken AndAlso (gSettings.token4Oauth Is Nothing OrElse Not gSettings.TokenIsStillValid) Then useAlwaysOauthToken = True
 
                         Dim myOffice As Object
                         ' The Office endpoint is fetched from the portal once and cached in
@@ -466,9 +466,9 @@ Partial Public Class clsWebService
                 Else
                     Dim spakeAccessService As Service = Nothing
                     If Not gSettings.cWS Is Nothing Then spakeAccessService = gSettings.cWS.ewsService
-                    ' An existing service object is kept as it is; a new one is built only when
-                    ' none exists yet.
-                    If ewsService Is Nothing Then ewsService = New Service(xDated, cred)
+                    ' An existing service object is kept as it is; a new one is built when none
+                    ' exists yet, its URL differs, or it was an OAuth service.
+                    If ewsService Is Nothing OrElse ewsService.Url <> xDated OrElse ewsService.OAuthToken IsNot Nothing Then ewsService = New Service(xDated, cred)
 
                     ' The timer is Shared, so only the first instance on this path creates it. It
                     ' calls TimerElapsed every 60000 ms (one minute).
@@ -588,6 +588,7 @@ Partial Public Class clsWebService
         Catch ex As Exception
             Log.Error("InitSession2010: " & sMailbox & " - " & ex.ToString)
             Me.ewsService = Nothing
+            Me.LastMailBox = Nothing
             Throw New Exception(String.Format("ERROR InitSession2010: {0} - {1}", sMailbox, ex.ToString))
         End Try
         Log.Debug("Leave Initsession - Return True")
