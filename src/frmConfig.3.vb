@@ -53,7 +53,7 @@ Partial Public Class frmConfig
                 Dim oRow As DevComponents.DotNetBar.SuperGrid.GridRow = gvReplace.SuperGridControl1.PrimaryGrid.Rows(xrow)
                 ' Only the first cell decides whether a row is kept. A whitespace-only key drops
                 ' the row, while the other cells may be blank and still count as fields.
-                If Not String.IsNullOrEmpty(oRow.Cells(0).Value.Trim) Then
+                If Not String.IsNullOrEmpty(Convert.ToString(oRow.Cells(0).Value).Trim) Then
                     ' Four fields joined by three semicolons; readers of this list split on ";" by
                     ' position.
                     mySettings.INI_3_DefReplaceByMemberOrOU.Add(oRow.Cells(0).Value & ";" & oRow.Cells(1).Value & ";" & oRow.Cells(2).Value & ";" & oRow.Cells(3).Value)
