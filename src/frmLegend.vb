@@ -190,7 +190,7 @@ Public Class frmLegend
             ' keeps the last selected colour.
             e.EditControl = cbeBackColor
 
-            If Not row.Cells("Farbe").Value Is Nothing Then
+            If Not row.Cells("Farbe").Value Is Nothing AndAlso Not IsDBNull(row.Cells("Farbe").Value) Then
                 Dim s As String = (row.Cells("Farbe").Value).ToString
                 Try
                     cbeBackColor.SelectedColor = Color.FromArgb(s)
