@@ -49,10 +49,10 @@ Public Class frmLogin
 
             If OtherLoginDomain = String.Empty Then
                 Log.Debug("auth 1a")
-                blnAuthenticated = AuthenticateUser(GetDomainName, txtUserName.Text.Trim, txtPassword.Text.Trim)
+                blnAuthenticated = AuthenticateUser(GetDomainName, txtUserName.Text.Trim, txtPassword.Text)
             Else
                 Log.Debug("auth 1b")
-                blnAuthenticated = AuthenticateUser(OtherLoginDomain, txtUserName.Text.Trim, txtPassword.Text.Trim)
+                blnAuthenticated = AuthenticateUser(OtherLoginDomain, txtUserName.Text.Trim, txtPassword.Text)
             End If
 
             bUsrAdmin = False
