@@ -39,7 +39,7 @@ Public Class frmSubject
         Else
             GridEX2.RootTable.Columns("Subject").Caption = "Betreff"
             GridEX2.RootTable.Columns("Category").Caption = "Exchange-Kategory"
-            Me.Text = "Betreff" & ControlChars.Tab
+            Me.Text = "Betreff"
             bnCopyadd.Text = "Hinzufügen"
             bnDelete.Text = "Löschen"
             bnOk.Text = "OK"
