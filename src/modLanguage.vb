@@ -389,7 +389,7 @@ Module modLanguage
                     clist.Add(New clsControl("lblNote_OL", "!@@empty"))
 
                     clist.Add(New clsControl("msgDeleteAppointment", "!Are you sure you want to delete this record(s)?"))
-                    clist.Add(New clsControl("msgNoAppointmensFound", "!The software ends now."))
+                    clist.Add(New clsControl("msgNoAppointmensFound", "!No appointments found."))
                     clist.Add(New clsControl("msgNoDataFound", "!No data found."))
                     clist.Add(New clsControl("lblmsgOtherMailBox", "!Select mailbox:"))
                     clist.Add(New clsControl("lblmsgNoOtherMailBox", "!You haven't access to any other mailbox."))
