@@ -445,6 +445,7 @@ Module modSome
         If myADcontroller Is Nothing Then
             myADcontroller = New AdController(gSettings.hk.Domain, gSettings.hk.User, gSettings.hk.Password, gSettings.hk.ExchangeServer, "")
         End If
+        Try
         oUsers = myADcontroller.GetAllUsers
         For Each user As OofUser In oUsers
             Try
@@ -473,11 +474,14 @@ Module modSome
                     Log.Debug("User {0} not added", user.Login)
                 End If
             Catch ex As Exception
+                Log.Error(String.Format("ERROR in AD2Contact User {0} of {1}: {2}", userCount, oUsers.Count, ex.ToString))
             End Try
         Next
-        Splasher.Close()
-        ReadDelegateBL = False
-        ReadPublicDelegatesBL = False
+        Finally
+            Splasher.Close()
+            ReadDelegateBL = False
+            ReadPublicDelegatesBL = False
+        End Try
         Log.Debug(String.Format("AD2Contact Read all-users done: {0}", Now.ToString))
         Return True
     End Function
@@ -937,11 +941,10 @@ l1:
         If gSettings.hk.StartDayOfWeek = 4 Then firstDayOfWeek = 6 ' fThu
         If gSettings.hk.StartDayOfWeek = 5 Then firstDayOfWeek = 7 ' fFri
 
-        ' The window runs from firstDayOfWeek to 1 + DaysOfWeek, and its upper end does not depend
-        ' on the start day. With StartDayOfWeek 0 and DaysOfWeek 5 the window is Weekday 2 to 6. A
+        ' The window holds DaysOfWeek days starting at firstDayOfWeek, wrapping past Saturday.
+        ' With StartDayOfWeek 0 and DaysOfWeek 5 the window is Weekday 2 to 6. A
         ' result on Weekday 7 then moves to 2 when shifting forward, or to 6 when shifting back.
-        ' If firstDayOfWeek exceeds 1 + DaysOfWeek, no day qualifies and the loop does not end.
-        Do Until Weekday(dTempDate, vbSunday) >= firstDayOfWeek And Weekday(dTempDate, vbSunday) <= (1 + gSettings.hk.DaysOfWeek)
+        Do Until ((Weekday(dTempDate, vbSunday) - firstDayOfWeek + 7) Mod 7) < gSettings.hk.DaysOfWeek
             dTempDate = dTempDate.AddDays(IIf(ShiftDate < 0, -1, 1))
         Loop
         Return dTempDate
@@ -1448,7 +1451,7 @@ l1:
                 Dim HTML_Inhalt As String = "<font face=""Arial"" size=""2"">" & Txt_Inhalt.Replace(System.Environment.NewLine, "<br />" & System.Environment.NewLine) & "</font>"
                 ' Replace removes ".txt" wherever it occurs in the name, e.g. "a.txt" becomes
                 ' "a.htm".
-                Dim sNewTemplate As String = oldTemplate.Replace(".txt", "") & ".htm"
+                Dim sNewTemplate As String = Regex.Replace(oldTemplate, "\.txt", "", RegexOptions.IgnoreCase) & ".htm"
                 Dim bResultCreate As Boolean = gSettings.cWS.Service_Template_Create(sNewTemplate, HTML_Inhalt)
                 If bResultCreate Then
                     bResult = True
