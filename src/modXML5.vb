@@ -60,7 +60,8 @@ Module modXML5
 
             Dim encoding As New System.Text.UnicodeEncoding
             'open the stream to be written
-            With New System.Xml.XmlTextWriter(IniFile, encoding)
+            Using iniWriter As New System.Xml.XmlTextWriter(IniFile, encoding)
+            With iniWriter
 
                 'this is just for readability as it is not necessary
                 .Formatting = System.Xml.Formatting.Indented
@@ -212,8 +213,8 @@ Module modXML5
                 .WriteAttributeString("CloudServerPass", INI_CloudServerPass)
                 .WriteEndElement()
                 .WriteStartElement("Option")
-                ' The attribute is written under this name. XMLReader's Select matches the exact
-                ' name "CloudServerDomain".
+                ' The attribute is written under this name. XMLReader's Select matches this name
+                ' as well as "CloudServerDomain".
                 .WriteAttributeString("oofl_CloudServerDomain", INI_CloudServerDomain)
                 .WriteEndElement()
                 .WriteStartElement("Option")
@@ -227,6 +228,7 @@ Module modXML5
                 .WriteEndElement()
                 .Close()
             End With
+            End Using
         Catch ex As Exception
             ' Callers receive a plain Exception that carries only the original message, not the
             ' original exception type.
@@ -246,6 +248,7 @@ Module modXML5
         Dim value As String
         Dim el As String
         Dim textReader As New System.Xml.XmlTextReader(IniFile)
+        Try
         ' With no resolver, DTDs and external entities named in the file are not fetched while
         ' reading.
         textReader.XmlResolver = Nothing
@@ -500,7 +503,7 @@ Module modXML5
                                                 Catch ex As Exception
                                                     INI_CloudServerPass = ""
                                                 End Try
-                                            Case "CloudServerDomain"
+                                            Case "CloudServerDomain", "oofl_CloudServerDomain"
                                                 Try
                                                     INI_CloudServerDomain = Convert.ToString(value)
                                                 Catch ex As Exception
@@ -568,6 +571,9 @@ Module modXML5
             ' Closing releases the file so XMLWriter can overwrite it later.
             .Close()
         End With
+        Finally
+            textReader.Close()
+        End Try
     End Sub
 
 
