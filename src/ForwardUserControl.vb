@@ -68,6 +68,7 @@ Public Class ForwardUserControl
 
                 With reader
 
+                    Try
                     Do While reader.Read()
 
                         Select Case reader.NodeType
@@ -88,10 +89,12 @@ Public Class ForwardUserControl
 
 
                     Loop
+                    Finally
+                        reader.Close()
+                    End Try
 
                 End With
 
-                reader.Close()
                 reader = Nothing
 
 

@@ -130,6 +130,7 @@ Public Class frmLogin
                     Dim xread As XmlReader = xreader
 
                     'Im Dokument vorwärtsgehen
+                    Try
                     Do While xread.Read()
 
                         'Switch, nach Typ des Knotens
@@ -151,9 +152,10 @@ Public Class frmLogin
                                 Exit Select
                         End Select
                     Loop
-
-                    ' die Datei nach dem lesen schließen
-                    xread.Close()
+                    Finally
+                        ' die Datei nach dem lesen schließen
+                        xread.Close()
+                    End Try
                     xread = Nothing
 
                     Me.Text = GetLngValue(myValues, "Me")
