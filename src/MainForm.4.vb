@@ -14,18 +14,17 @@ Partial Public Class MainForm
         'Hauptform-Tree
         If GlobalShowOnlyUserdialog Then
             ' Clearing the selection first makes the reassignment to Nodes(0) a real change, so
-            ' the selection handlers run again even when that node was already selected. Nodes(0)
-            ' throws on an empty tree.
+            ' the selection handlers run again even when that node was already selected.
             TreeView1.SelectedNode = Nothing
             Application.DoEvents()
-            TreeView1.SelectedNode = TreeView1.Nodes(0)
+            If TreeView1.Nodes.Count > 0 Then TreeView1.SelectedNode = TreeView1.Nodes(0)
             Exit Sub
         End If
 
         If Not ReadOnStartup Then
             TreeView1.SelectedNode = Nothing
             Application.DoEvents()
-            TreeView1.SelectedNode = TreeView1.Nodes(0)
+            If TreeView1.Nodes.Count > 0 Then TreeView1.SelectedNode = TreeView1.Nodes(0)
             Exit Sub
         End If
 

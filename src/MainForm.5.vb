@@ -466,7 +466,7 @@ Partial Public Class MainForm
 
                 Init()
                 TreeView1.ExpandAll()
-                TreeView1.SelectedNode = TreeView1.Nodes(0)
+                If TreeView1.Nodes.Count > 0 Then TreeView1.SelectedNode = TreeView1.Nodes(0)
             End If
 
         End If
