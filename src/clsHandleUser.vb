@@ -58,18 +58,17 @@ Public Class clsHandleUser
             If AppointmentList(i).Categories.Contains(SelectedCategory_in_Mainform) Then
 
                 Try
-                    ' The count is raised before the update, so it counts matching items
-                    ' attempted, failed ones included.
-                    iCount += 1
                     ' The item is fetched only for its subject and start time in the log. The
                     ' update itself goes by ItemID.
                     Dim Appointment As Independentsoft.Exchange.Appointment = gSettings.cWS.ewsService.GetAppointment(AppointmentList(i).ItemID)
 
                     Dim prop As Exchange.Property = New Exchange.Property(Independentsoft.Exchange.AppointmentPropertyPath.BusyStatus, ChangeCategory_to_in_Mainform)
                     gSettings.cWS.ewsService.UpdateItem(AppointmentList(i).ItemID, prop)
+                    ' Counted after the update, so failed updates are not counted.
+                    iCount += 1
                     Log.Debug($"Changed User {user.OurDisplayName}. Appointment subject: {Appointment.Subject} Starttime: {Appointment.StartTime}.")
                 Catch ex As Exception
-
+                    Log.Error($"ERROR changing appointment for user {user.OurDisplayName}: {ex.Message}")
                 End Try
             End If
         Next
@@ -187,12 +186,11 @@ Public Class clsHandleUser
 
                 If Not String.IsNullOrEmpty(aCalendarChange(0)) AndAlso Not String.IsNullOrEmpty(aCalendarChange(1)) Then
                     ' If the user's mail is a@new and the parts are "old" and "new", then
-                    ' sfromMail is a@old and stoMail stays a@new. If the mail holds neither
-                    ' fragment, both equal user.Mail and both passes run on the user's own
-                    ' address.
+                    ' sfromMail is a@old and stoMail stays a@new. A mail holding neither
+                    ' fragment gives sfromMail = stoMail = user.Mail and is left out.
                     Dim sfromMail As String = user.Mail.Replace(aCalendarChange(1), aCalendarChange(0))
                     Dim stoMail As String = user.Mail.Replace(aCalendarChange(0), aCalendarChange(1))
-                    If sfromMail = user.Mail Or stoMail = user.Mail Then
+                    If (sfromMail = user.Mail Or stoMail = user.Mail) AndAlso sfromMail <> stoMail Then
 
                         Log.Debug($"Replace-Mail for {user.OurDisplayName} -- from: {sfromMail} to: {stoMail}")
 
