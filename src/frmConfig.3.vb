@@ -68,7 +68,7 @@ Partial Public Class frmConfig
             mySettings.INI_3_DefRacfG.Clear()
             For xrow As Integer = 0 To gvRACfG.SuperGridControl1.PrimaryGrid.Rows.Count - 1
                 Dim oRow As DevComponents.DotNetBar.SuperGrid.GridRow = gvRACfG.SuperGridControl1.PrimaryGrid.Rows(xrow)
-                If Not String.IsNullOrEmpty(oRow.Cells(0).Value.Trim) Then
+                If Not String.IsNullOrEmpty(Convert.ToString(oRow.Cells(0).Value).Trim) Then
                     mySettings.INI_3_DefRacfG.Add(oRow.Cells(0).Value & ";" & oRow.Cells(1).Value & ";" & oRow.Cells(2).Value & ";" & oRow.Cells(3).Value)
                 End If
             Next
@@ -80,7 +80,7 @@ Partial Public Class frmConfig
             mySettings.INI_3_DefRbcfG.Clear()
             For xrow As Integer = 0 To gvRbCfG.SuperGridControl1.PrimaryGrid.Rows.Count - 1
                 Dim oRow As DevComponents.DotNetBar.SuperGrid.GridRow = gvRbCfG.SuperGridControl1.PrimaryGrid.Rows(xrow)
-                If Not String.IsNullOrEmpty(oRow.Cells(0).Value.Trim) Then
+                If Not String.IsNullOrEmpty(Convert.ToString(oRow.Cells(0).Value).Trim) Then
                     mySettings.INI_3_DefRbcfG.Add(oRow.Cells(0).Value & ";" & oRow.Cells(1).Value & ";" & oRow.Cells(2).Value & ";" & oRow.Cells(3).Value)
                 End If
             Next
@@ -92,7 +92,7 @@ Partial Public Class frmConfig
             mySettings.INI_5_DefReplaceByDate.Clear()
             For xrow As Integer = 0 To gvReplaceByDay.SuperGridControl1.PrimaryGrid.Rows.Count - 1
                 Dim oRow As DevComponents.DotNetBar.SuperGrid.GridRow = gvReplaceByDay.SuperGridControl1.PrimaryGrid.Rows(xrow)
-                If Not String.IsNullOrEmpty(oRow.Cells(0).Value.Trim) Then
+                If Not String.IsNullOrEmpty(Convert.ToString(oRow.Cells(0).Value).Trim) Then
                     ' Eight fields with seven separators, so the columns must stay in this order
                     ' for the reader of INI_5_DefReplaceByDate.
                     mySettings.INI_5_DefReplaceByDate.Add(oRow.Cells(0).Value & ";" & oRow.Cells(1).Value & ";" & oRow.Cells(2).Value & ";" & oRow.Cells(3).Value & ";" & oRow.Cells(4).Value & ";" & oRow.Cells(5).Value & ";" & oRow.Cells(6).Value & ";" & oRow.Cells(7).Value)
@@ -106,7 +106,7 @@ Partial Public Class frmConfig
             mySettings.INI_5_DefFormatRBC.Clear()
             For xrow As Integer = 0 To gvRbcFormat.SuperGridControl1.PrimaryGrid.Rows.Count - 1
                 Dim oRow As DevComponents.DotNetBar.SuperGrid.GridRow = gvRbcFormat.SuperGridControl1.PrimaryGrid.Rows(xrow)
-                If Not String.IsNullOrEmpty(oRow.Cells(0).Value.Trim) Then
+                If Not String.IsNullOrEmpty(Convert.ToString(oRow.Cells(0).Value).Trim) Then
                     ' Five fields; INI_5_DefFormatRAC below uses the same layout.
                     mySettings.INI_5_DefFormatRBC.Add(oRow.Cells(0).Value & ";" & oRow.Cells(1).Value & ";" & oRow.Cells(2).Value & ";" & oRow.Cells(3).Value & ";" & oRow.Cells(4).Value)
                 End If
@@ -119,7 +119,7 @@ Partial Public Class frmConfig
             mySettings.INI_5_DefFormatRAC.Clear()
             For xrow As Integer = 0 To gvRacFormat.SuperGridControl1.PrimaryGrid.Rows.Count - 1
                 Dim oRow As DevComponents.DotNetBar.SuperGrid.GridRow = gvRacFormat.SuperGridControl1.PrimaryGrid.Rows(xrow)
-                If Not String.IsNullOrEmpty(oRow.Cells(0).Value.Trim) Then
+                If Not String.IsNullOrEmpty(Convert.ToString(oRow.Cells(0).Value).Trim) Then
                     mySettings.INI_5_DefFormatRAC.Add(oRow.Cells(0).Value & ";" & oRow.Cells(1).Value & ";" & oRow.Cells(2).Value & ";" & oRow.Cells(3).Value & ";" & oRow.Cells(4).Value)
                 End If
             Next
@@ -131,7 +131,7 @@ Partial Public Class frmConfig
             mySettings.INI_4_DefAutoGroup.Clear()
             For xrow As Integer = 0 To gvAutoGroup.SuperGridControl1.PrimaryGrid.Rows.Count - 1
                 Dim oRow As DevComponents.DotNetBar.SuperGrid.GridRow = gvAutoGroup.SuperGridControl1.PrimaryGrid.Rows(xrow)
-                If Not String.IsNullOrEmpty(oRow.Cells(0).Value.Trim) Then
+                If Not String.IsNullOrEmpty(Convert.ToString(oRow.Cells(0).Value).Trim) Then
                     ' Five fields, in the grid's column order.
                     mySettings.INI_4_DefAutoGroup.Add(oRow.Cells(0).Value & ";" & oRow.Cells(1).Value & ";" & oRow.Cells(2).Value & ";" & oRow.Cells(3).Value & ";" & oRow.Cells(4).Value)
                 End If
@@ -144,7 +144,7 @@ Partial Public Class frmConfig
             mySettings.INI_5_DefReplaceInVariables.Clear()
             For xrow As Integer = 0 To gvReplaceInVarAtRuntime.SuperGridControl1.PrimaryGrid.Rows.Count - 1
                 Dim oRow As DevComponents.DotNetBar.SuperGrid.GridRow = gvReplaceInVarAtRuntime.SuperGridControl1.PrimaryGrid.Rows(xrow)
-                If Not String.IsNullOrEmpty(oRow.Cells(0).Value.Trim) Then
+                If Not String.IsNullOrEmpty(Convert.ToString(oRow.Cells(0).Value).Trim) Then
                     mySettings.INI_5_DefReplaceInVariables.Add(oRow.Cells(0).Value & ";" & oRow.Cells(1).Value & ";" & oRow.Cells(2).Value & ";" & oRow.Cells(3).Value)
                 End If
             Next
