@@ -513,7 +513,7 @@ Friend Class EntryPoint
                     Dim GM As GroupModel = gSettings.hk.GroupInfoList(k)
                     If GM.OOFTemplate.ToLower.EndsWith(".txt") Then
                         blnTemplateChanged = True
-                        GM.OOFTemplate = GM.OOFTemplate.Replace(".txt", "") & ".htm"
+                        GM.OOFTemplate = System.Text.RegularExpressions.Regex.Replace(GM.OOFTemplate, "\.txt", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase) & ".htm"
                         Thread.Sleep(500)
                         gSettings.cWS.Service_Group_Create(gSettings.hk.GroupInfoList)
                     End If
