@@ -23,7 +23,7 @@ Public Class clsOoFXML
             ' The constructor creates the file or overwrites an existing one. UnicodeEncoding
             ' writes UTF-16 with a byte order mark. The content is XML even though the file is
             ' called an ini.
-            Dim xmlCon = New XmlTextWriter(IniFile, encoding)
+            Using xmlCon = New XmlTextWriter(IniFile, encoding)
 
             With xmlCon
                 .Formatting = Formatting.Indented
@@ -273,7 +273,7 @@ Public Class clsOoFXML
                 ' Close flushes the remaining end tags and releases the file.
                 .Close()
             End With
-            xmlCon = Nothing
+            End Using
             ' The function returns True only on success. Failures throw instead of returning
             ' False.
             XMLWriterOof = True
@@ -306,6 +306,7 @@ Public Class clsOoFXML
         xmlReader.XmlResolver = Nothing
         ' The reader does not catch exceptions, so malformed XML or a missing file throws out of
         ' this method. In that case, hk values already applied stay changed.
+        Try
         Do While (xmlReader.Read())
             Select Case xmlReader.NodeType
                 Case XmlNodeType.Element
@@ -805,9 +806,10 @@ Public Class clsOoFXML
 
         Loop
 
-        ' The reader is closed only after a full pass. An exception above leaves this line
-        ' unreached.
-        xmlReader.Close()
+        Finally
+            ' The reader is closed also when an exception above ends the read.
+            xmlReader.Close()
+        End Try
         xmlReader = Nothing
 
     End Function
