@@ -75,8 +75,12 @@ Partial Public Class clsWebService
 
                 Log.Debug("InitSession2010Delegate DEFCRED URL Exchange: " & sExchangeServer)
                 If gSettings.hk.MultiServer Then
-                    ' With MultiServer the autodiscover result replaces the URL built above.
-                    sExchangeServer = GetAutoDiscoverOutlookInfoICred(myCredDefault, ExchangeUrl, sMailbox)
+                    ' With MultiServer a non-empty autodiscover result replaces the URL built
+                    ' above.
+                    Dim sExchangeServerTMP As String = GetAutoDiscoverOutlookInfoICred(myCredDefault, ExchangeUrl, sMailbox)
+                    If Not String.IsNullOrEmpty(sExchangeServerTMP) Then
+                        sExchangeServer = sExchangeServerTMP
+                    End If
                 End If
                 CurrentServer = sExchangeServer
                 ewsDelegateService = New Independentsoft.Exchange.Service(sExchangeServer, myCredDefault)

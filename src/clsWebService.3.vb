@@ -482,7 +482,10 @@ Partial Public Class clsWebService
 
                 If gSettings.hk.MultiServer = True Then
                     If ADConnected = True Then
-                        sUrl = GetAutoDiscoverOutlookInfoICred(defCred, sServer, sMailbox)
+                        Dim sTestUrl As String = GetAutoDiscoverOutlookInfoICred(defCred, sServer, sMailbox)
+                        If Not String.IsNullOrEmpty(sTestUrl) Then
+                            sUrl = sTestUrl
+                        End If
                     End If
                 End If
 
@@ -566,7 +569,10 @@ Partial Public Class clsWebService
                     ' Autodiscover errors are swallowed and the built URL is kept.
                     Try
                         If ADConnected = True Then
-                            sUrl = GetAutoDiscoverOutlookInfoICred(defCred, sServer, sMailbox)
+                            Dim sTestUrl As String = GetAutoDiscoverOutlookInfoICred(defCred, sServer, sMailbox)
+                            If Not String.IsNullOrEmpty(sTestUrl) Then
+                                sUrl = sTestUrl
+                            End If
                         End If
                     Catch ex As Exception
 
@@ -613,7 +619,9 @@ Partial Public Class clsWebService
                                 bIsCloudUser = True
                             End If
 
-                            sUrl = sURLx.Replace("|iscloud", "")
+                            If Not String.IsNullOrEmpty(sURLx) Then
+                                sUrl = sURLx.Replace("|iscloud", "")
+                            End If
                         End If
                     Catch ex As Exception
 

@@ -52,7 +52,8 @@ Partial Public Class clsWebService
             If gSettings.hk.MultiServer Then
                 Try
                     If ADConnected Then
-                        sEWSUrl = GetAutoDiscoverOutlookInfoICred(cred, sEWSurl2, sMailbox)
+                        Dim sAutodiscSearchValue As String = GetAutoDiscoverOutlookInfoICred(cred, sEWSurl2, sMailbox)
+                        If Not String.IsNullOrEmpty(sAutodiscSearchValue) Then sEWSUrl = sAutodiscSearchValue
                     Else
                         'no Active Directory use native Webauthentication
                         Dim bIsCloudUser As Boolean = False

@@ -214,10 +214,11 @@ Partial Public Class clsWebService
                 Dim xDated As String = String.Empty
                 xDated = IIf(gSettings.hk.UseSSL2010, "https", "http") & "://" & EWS_URL & "/ews/Exchange.asmx"
                 Log.Debug("InitSession2010 - DEFCRED URL Exchange: " & xDated)
-                ' With MultiServer, autodiscover replaces the fixed URL, so each mailbox is
-                ' reached on its own server.
+                ' With MultiServer, a non-empty autodiscover result replaces the fixed URL, so
+                ' each mailbox is reached on its own server.
                 If gSettings.hk.MultiServer Then
-                    xDated = GetAutoDiscoverOutlookInfoICred(cred, EWS_URL, sMailbox)
+                    Dim xxDated As String = GetAutoDiscoverOutlookInfoICred(cred, EWS_URL, sMailbox)
+                    If Not String.IsNullOrEmpty(xxDated) Then xDated = xxDated
                 End If
 
                 Me.CurrentServer = xDated
