@@ -206,8 +206,8 @@ Partial Public Class clsWebService
                                     ' lookup.
                                     UserPropertiesInfoAppo.ChangeKey = AppointmentID.ChangeKey
 
-                                    If Not String.IsNullOrEmpty(UserPropertiesInfoAppo.TFrom) Then
-                                        Dim FromSplitted() As String = Split(UserPropertiesInfoAppo.TFrom, ":")
+                                    If Not String.IsNullOrEmpty(uMaster.TFrom) Then
+                                        Dim FromSplitted() As String = Split(uMaster.TFrom, ":")
                                         Dim SwitchFromHour As Integer = FromSplitted(0)
                                         Dim SwitchFromMinute As Integer = FromSplitted(1)
                                         ' Keeps the master's switch time relative to each
@@ -396,16 +396,18 @@ Partial Public Class clsWebService
                 Dim myResponseppp As Independentsoft.Exchange.FindItemResponse = myServiceService.FindItem(sourceFolderT, Independentsoft.Exchange.AppointmentPropertyPath.AllPropertyPaths, myRestrictionT, firstAppID)
 
 
+                Dim iDeleted As Integer = 0
                 For i As Integer = 0 To myResponseppp.Items.Count - 1
                     If TypeOf ((myResponseppp.Items.Item(i))) Is Independentsoft.Exchange.Contact Then
                         ' Contacts are moved to Deleted Items, not hard-deleted.
                         myServiceService.DeleteItem(myResponseppp.Items(i).ItemId, Independentsoft.Exchange.DeleteType.MoveToDeletedItems)
+                        iDeleted += 1
                     End If
                 Next
                 ' Stops once the paging offset reaches the total. Progress is raised only for
                 ' pages before the last.
                 If myResponseppp.IndexedPagingOffset >= myResponseppp.TotalItemsInView Then Exit Do
-                iStart = myResponseppp.IndexedPagingOffset
+                iStart = myResponseppp.IndexedPagingOffset - iDeleted
                 RaiseEvent BgwInfo(myResponseppp.IndexedPagingOffset, myResponseppp.TotalItemsInView)
             Loop
 

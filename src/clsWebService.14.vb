@@ -571,6 +571,7 @@ Partial Public Class clsWebService
         Catch ex As TimeoutException
             Log.Debug("TIMEOUT DeleteDelegate Ex:" + ex.ToString)
             ' Leaving here returns False, the Boolean default.
+            If NotCompletedUsersDelete IsNot Nothing Then NotCompletedUsersDelete.Remove(arg.Mail)
             Exit Function
         End Try
 

@@ -153,14 +153,17 @@ Partial Public Class clsWebService
             Dim initialViewOffset As Integer = 0
 
             While True
-                ' Reads the inbox in pages of 100 items from the offset the server returned last.
+                ' Reads the inbox in pages of 100 items from the offset the server returned last,
+                ' less the items moved out of it.
                 Dim inboxToWLBView As New Exchange.IndexedPageView(initialViewOffset, Exchange.IndexBasePoint.Beginning, 100)
 
                 Dim findItemResponse As Exchange.FindItemResponse = ewsService.FindItem(folderIdInbox, Exchange.MessagePropertyPath.AllPropertyPaths, inboxToWLBView)
+                Dim movedCount As Integer = 0
 
                 For i As Integer = 0 To findItemResponse.Items.Count - 1
                     'Move to WLB folder:
                     ewsService.MoveItem(findItemResponse.Items(i).ItemId, ExistingWLBFolder)
+                    movedCount += 1
 
                 Next
 
@@ -170,7 +173,7 @@ Partial Public Class clsWebService
                     Exit While
                 End If
 
-                initialViewOffset = findItemResponse.IndexedPagingOffset
+                initialViewOffset = findItemResponse.IndexedPagingOffset - movedCount
             End While
             Return "Done."
         Catch ex As Independentsoft.Exchange.ServiceRequestException
@@ -255,6 +258,7 @@ Partial Public Class clsWebService
                 Dim findItemResponse As Exchange.FindItemResponse = ewsService.FindItem(ExistingCalendarFolder, Exchange.MessagePropertyPath.AllPropertyPaths, CalendarToInboxView)
                 ' Counts every item returned, whether or not its move later succeeds.
                 WLBItemsCount += findItemResponse.Items.Count
+                Dim movedCount As Integer = 0
                 If bJustShowItemsCount = False Then
 
                     For i As Integer = 0 To findItemResponse.Items.Count - 1
@@ -263,6 +267,7 @@ Partial Public Class clsWebService
                         Try
                             ' A failed move is dropped so the remaining items are still moved.
                             ewsService.MoveItem(findItemResponse.Items(i).ItemId, folderIdInbox)
+                            movedCount += 1
                         Catch ex As Exception
 
                         End Try
@@ -273,7 +278,7 @@ Partial Public Class clsWebService
                     Exit While
                 End If
 
-                initialViewOffset = findItemResponse.IndexedPagingOffset
+                initialViewOffset = findItemResponse.IndexedPagingOffset - movedCount
             End While
             Log.Debug("WLBMoveToInbox Items: " & WLBItemsCount)
 
@@ -479,6 +484,7 @@ Partial Public Class clsWebService
             rulesResponse = ewsService.GetRules()
         Catch ex As System.TimeoutException
             ' A timeout while reading rules deletes nothing.
+            If NotCompletedUsersWLBDelete IsNot Nothing Then NotCompletedUsersWLBDelete.Remove(arg)
             Return False
         End Try
 

@@ -206,11 +206,13 @@ Partial Public Class clsWebService
             While True
                 Dim fview As New Exchange.IndexedPageView(pageOffset, Exchange.IndexBasePoint.Beginning, 100)
                 ' Each page asks for at most 100 items starting at pageOffset; the next page
-                ' starts at the offset the server returns, and the loop ends once that offset
-                ' reaches the total, so a single page of 40 hits ends after one call.
+                ' starts at the offset the server returns less the contacts deleted from this
+                ' page, and the loop ends once that offset reaches the total, so a single page
+                ' of 40 hits ends after one call.
                 Dim findResults As Exchange.FindItemResponse = myServiceService.FindItem(sFolder, Exchange.AppointmentPropertyPath.AllPropertyPaths, query, fview)
 
                 ' Filtern der Ergebnisse
+                Dim iDeleted As Integer = 0
                 For i As Integer = 0 To findResults.Items.Count - 1
                     If TypeOf findResults.Items(i) Is Exchange.Contact Then
                         ' Only the last Contact that matches across all pages is kept, so with
@@ -222,6 +224,7 @@ Partial Public Class clsWebService
                         ' and foundContact stays Nothing, so the creation branch runs afterwards.
                         If bforceCreateNew = True Then
                             myServiceService.DeleteItem(findResults.Items(i).ItemId, Exchange.DeleteType.HardDelete)
+                            iDeleted += 1
                             foundContact = Nothing
                         End If
                     End If
@@ -230,7 +233,7 @@ Partial Public Class clsWebService
                 If findResults.IndexedPagingOffset >= findResults.TotalItemsInView Then
                     Exit While
                 Else
-                    pageOffset = findResults.IndexedPagingOffset
+                    pageOffset = findResults.IndexedPagingOffset - iDeleted
                     ' Progress is reported as (offset reached, total items) and only for pages
                     ' before the last one, so a search with a single page raises no event.
                     RaiseEvent BgwInfo(findResults.IndexedPagingOffset, findResults.TotalItemsInView)
