@@ -478,8 +478,8 @@ Public Class ADController
 
                 ' Fallback: the domain name's own A records are tried one by one, and the first
                 ' IPv4 address that passes CheckAdController becomes the controller. If none
-                ' passes, adController keeps the value that failed above. Every error here is
-                ' swallowed, so the block after this Try decides the outcome.
+                ' passes, adController keeps the value that failed above. An error here is
+                ' rethrown to the constructor.
                 Try
 
                     ShowSplasher(clr(gSettings.UserLanguage).ReturnLngString(clsLanguageStringContainer.LngString.ErrorInfo) & ": " & adController, "")
@@ -505,7 +505,7 @@ Public Class ADController
                     LastSucessFullADController = adController
 
                 Catch ex2 As Exception
-
+                    Throw
                 End Try
             End Try
         Else
@@ -827,17 +827,18 @@ Public Class ADController
     ''' Adds the value to those already present rather than replacing them.
     ''' </summary>
     Public Sub SetProperty(ByVal userDistinguishedName As String, ByVal propertyName As String, ByVal propertyValue As String)
-        Dim modifiedUser As DirectoryEntry = GetUserDirectoryEntry(userDistinguishedName)
-        modifiedUser.Properties(propertyName).Add(propertyValue)
-        modifiedUser.CommitChanges()
+        Using modifiedUser As DirectoryEntry = GetUserDirectoryEntry(userDistinguishedName)
+            modifiedUser.Properties(propertyName).Add(propertyValue)
+            modifiedUser.CommitChanges()
+        End Using
     End Sub
 
     Public Sub RemovePropertyValue(ByVal userDistinguishedName As String, ByVal propertyName As String, ByVal propertyValue As String)
-        Dim modifiedUser As DirectoryEntry = GetUserDirectoryEntry(userDistinguishedName)
-        modifiedUser.Properties(propertyName).Remove(propertyValue)
-        modifiedUser.CommitChanges()
-        modifiedUser.RefreshCache()
-        modifiedUser.Close()
+        Using modifiedUser As DirectoryEntry = GetUserDirectoryEntry(userDistinguishedName)
+            modifiedUser.Properties(propertyName).Remove(propertyValue)
+            modifiedUser.CommitChanges()
+            modifiedUser.RefreshCache()
+        End Using
     End Sub
 
     ''' <summary>

@@ -504,6 +504,8 @@ Public Class AdController
                     Throw
                 End Try
             End Try
+        Else
+            CheckAdController(adController, zz, userName, password)
         End If
         ShowSplasher("AD-Server: " + adController, "")
 
@@ -557,9 +559,9 @@ Public Class AdController
 
                     Log.Debug("Store {0}", storeEntry.Properties("distinguishedName")(0))
                     Log.Debug("Server {0}", storeEntry.Properties("msExchOwningServer")(0))
-                    ' This is a prefix test on the owning server's DN, case-insensitive. A server
-                    ' name "EX1" also matches "cn=EX10,...".
-                    If CStr(storeEntry.Properties("msExchOwningServer")(0)).ToLower().StartsWith("cn=" & _exchangeServer.ToLower()) Then
+                    ' This is a prefix test on the owning server's DN, case-insensitive, up to the
+                    ' comma after the server name, so "EX1" does not match "cn=EX10,...".
+                    If CStr(storeEntry.Properties("msExchOwningServer")(0)).ToLower().StartsWith("cn=" & _exchangeServer.ToLower() & ",") Then
                         If Not String.IsNullOrEmpty(OnlyAddThisExchange) Then
                             ' A match at index 0 is not counted, only a match further inside the
                             ' store DN.
@@ -959,13 +961,13 @@ Public Class AdController
 
     Public Sub RemovePropertyValue(ByVal userDistinguishedName As String, ByVal propertyName As String, ByVal propertyValue As String)
 
-        Dim userEntry As DirectoryEntry = GetUserDirectoryEntry(userDistinguishedName)
-        ' Removes only that one value. Other values of the attribute stay.
-        userEntry.Properties(propertyName).Remove(propertyValue)
+        Using userEntry As DirectoryEntry = GetUserDirectoryEntry(userDistinguishedName)
+            ' Removes only that one value. Other values of the attribute stay.
+            userEntry.Properties(propertyName).Remove(propertyValue)
 
-        userEntry.CommitChanges()
-        userEntry.RefreshCache()
-        userEntry.Close()
+            userEntry.CommitChanges()
+            userEntry.RefreshCache()
+        End Using
 
 
     End Sub
@@ -1443,7 +1445,7 @@ Public Class AdController
         ElseIf sAmAccountNameOrEMail.IndexOf("@") > - 1 Then
             Return GetUserByMail(sAmAccountNameOrEMail)
         End If
-        Dim rootEntry As New DirectoryEntry
+        Dim rootEntry As DirectoryEntry = Nothing
 
         ' Here a UseOtherLdap value starting with "cn=" counts as unset and the default root is
         ' used. Most other methods use UseOtherLdap verbatim.
@@ -1483,6 +1485,7 @@ Public Class AdController
                 Log.Debug("GetUserBysAMAccountName - 3")
                 ' rootEntry may be the shared root entry from GetDirectoryObject.
                 rootEntry.Close()
+                searchResults.Dispose()
                 Try
 
 
@@ -1495,6 +1498,8 @@ Public Class AdController
 
             Next
         End If
+        searchResults.Dispose()
+        rootEntry.Close()
         Return Nothing
 
     End Function
@@ -2281,6 +2286,7 @@ Public Class AdController
 
                         ' Each member costs a second, full lookup by sAMAccountName.
                         Dim myuser As OofUser = Get_UserBysAmAccountName(CStr(objSamAccountName))
+                        If myuser Is Nothing Then Continue For
                         If CheckForAddUser(myuser) Then
 
                             ' A duplicate Login throws here. The outer Catch stops all remaining
