@@ -82,7 +82,7 @@ Public Class BatchForm
             btOk.Visible = False
             btCancel.Visible = False
 
-            btOk.PerformClick()
+            StartStop()
         End If
     End Sub
 

@@ -166,6 +166,7 @@ Public Class BatchFormNew
 
         Dim ulist As Generic.List(Of UserPropertiesInfo) = New Generic.List(Of UserPropertiesInfo)
 
+        Try
         ulist = modSome.gSettings.cWS.Service_Appointments_Get("")
 
         For i As Integer = 0 To ulist.Count - 1
@@ -205,7 +206,9 @@ Public Class BatchFormNew
 
         Next
 
-        Call Splasher.Close()
+        Finally
+            Call Splasher.Close()
+        End Try
     End Sub
 
     ''' <summary>

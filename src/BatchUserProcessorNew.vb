@@ -134,10 +134,11 @@ Public Class BatchUserProcessorNew
         BGWAddusers.WorkerReportsProgress = True
         BGWProcess.WorkerSupportsCancellation = True
         BGWProcess.WorkerReportsProgress = True
-        ' UsersErrorList, UsersOutOfOffice and MaxLicencesReached are not cleared here. They keep
-        ' their contents from an earlier run on the same instance.
+        ' UsersErrorList and MaxLicencesReached are not cleared here. They keep their contents
+        ' from an earlier run on the same instance.
         UsersList.Clear()
         UsersBaseList.Clear()
+        UsersOutOfOffice.Clear()
         bUsersListComplete = False
         Usersprocessed = 0
         bgwProcessCompleted = False
@@ -401,6 +402,9 @@ Public Class BatchUserProcessorNew
     Private Function CheckedNames() As List(Of String)
         Dim lst As New List(Of String)
         Dim sMain As MainForm = EntryPoint._context.MainForm
+        If sMain.InvokeRequired Then
+            Return CType(sMain.Invoke(New Func(Of List(Of String))(AddressOf CheckedNames)), List(Of String))
+        End If
         For Each itm As TreeNode In sMain.TreeView1.Nodes
             If itm.Checked Then lst.Add(itm.Text)
         Next
