@@ -785,9 +785,10 @@ Partial Public Class clsOoFReplacement
                 s1 = Replace(s1, "##oofforwardornotol", str_isMailForwardOL)
 
                 ' This uses the same true/false pairing as oofforwarduser, keyed on
-                ' str_isMailForward. Empty means the ##oofforwardtrue markers go through
-                ' ReplaceInHTM and the ##oofforwardfalse markers are erased; otherwise it is the
-                ' reverse. Both are settled before the bare "##oofforwardornot" replacement below.
+                ' str_isMailForward, which is empty only for an active forward. Empty means the
+                ' ##oofforwardfalse markers go through ReplaceInHTM and the ##oofforwardtrue
+                ' markers are erased; otherwise it is the reverse. Both are settled before the
+                ' bare "##oofforwardornot" replacement below.
                 If str_isMailForward = "" Then
                     s1 = Replace(s1, "@@oofforwardornot ", str_isMailForward)
                     s1 = ReplaceInHTM(s1, "##oofforwardornot")
