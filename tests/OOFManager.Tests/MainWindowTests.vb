@@ -13,10 +13,9 @@ Public Class MainWindowTests
             .From = Today.AddDays(-1), .To = Today.AddDays(1), .UserTimezone = "Europe/Berlin"}, Nothing)
         Try
             Using form As New MainForm
-                myAppShowUsersOOF = True   ' bcShowAllAbsentees
-                form.Init()
-                myAppShowUsersOOF = False
+                GetType(MainForm).GetMethod("bcShowAllAbsentees_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form, {Nothing, Nothing})
                 Assert.Equal("[usr-][jonas.richter@oof.local]", form.TreeView1.Nodes.Cast(Of TreeNode).Single.Name)
+                Assert.True(form.TreeView1.Enabled)
             End Using
         Finally
             gSettings.cWS.Service_Appointment_Delete(id)

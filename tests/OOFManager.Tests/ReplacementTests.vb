@@ -36,6 +36,9 @@ Public Class ReplacementTests
             Demoversion = False
             Assert.Equal("<p>Anna Berger</p><br />Berlin PC01", r.ReplaceHTMVariable(Anna(), template, False, New Settings))
             Assert.Equal("<p>Anna Berger</p><br />Extern<br />Berlin PC01", r.ReplaceHTMVariable(Anna(), template, True, New Settings))
+            Dim edges As String = "##oofinternalIntern<br>@@givenName<br>##oofexternalExtern" ' markers on the first and the last line
+            Assert.Equal("Anna<br />Extern", r.ReplaceHTMVariable(Anna(), edges, True, New Settings))
+            Assert.Equal("Intern<br />Anna<br />", r.ReplaceHTMVariable(Anna(), edges, False, New Settings))
         Finally
             Demoversion = wasDemo
         End Try

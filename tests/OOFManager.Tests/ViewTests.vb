@@ -77,6 +77,11 @@ Public Class UserViewTests
             Assert.Contains("Bin im Urlaub", oof.InternalReply.Message)
             Assert.Equal("Fischer, Ben [ben.fischer@oof.local]", res.GetForwardInfo().AltRecipient)
             view.Unfreeze()
+            Answering(AddressOf view.ForwardUserControl1.bnSelectUser.PerformClick) ' cancelled: Ben stays
+            view.Freeze()
+            view.SaveData(Nothing)
+            Assert.Equal("Fischer, Ben [ben.fischer@oof.local]", res.GetForwardInfo().AltRecipient)
+            view.Unfreeze()
             view.ForwardUserControl1.Forward = False
             view.Freeze()
             view.SaveData(Nothing)
