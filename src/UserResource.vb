@@ -69,55 +69,55 @@ Public Class UserResource
         Log.Debug("Shared_GetOptionsFromMailbox xMailBox: " & mailbox)
         Dim RootFolder As New StandardFolderId(StandardFolder.Root, ReadMailBox)
         Log.Debug("Shared_GetOptionsFromMailbox xRootFolder")
-        Dim RusO As OwaOptions = Nothing
+        Dim options As OwaOptions = Nothing
         Try
             Log.Debug("Shared_GetOptionsFromMailbox GetOptions: " & mailbox)
-            RusO = IService.GetOwaOptions(RootFolder)
+            options = IService.GetOwaOptions(RootFolder)
             Log.Debug("Shared_GetOptionsFromMailbox GetOptions done")
-            If RusO IsNot Nothing Then
+            If options IsNot Nothing Then
                 Log.Debug("InitMailbox read options OK" & mailbox)
                 Log.Debug("User OWA options BEFORE update -- START")
-                Log.Debug("AlwaysShowBcc:" & RusO.AlwaysShowBcc)
-                Log.Debug("AlwaysShowFrom:" & RusO.AlwaysShowFrom)
-                Log.Debug("AutoAddSignature:" & RusO.AutoAddSignature)
-                Log.Debug("AutoAddSignature:" & RusO.AutoAddSignatureOnReply)
-                Log.Debug("CheckNameInContactsFirst:" & RusO.CheckNameInContactsFirst)
-                Log.Debug("ComposeMarkup:" & RusO.ComposeMarkup)
-                Log.Debug("ConversationSortOrder:" & RusO.ConversationSortOrder)
-                Log.Debug("DateFormat:" & RusO.DateFormat)
-                Log.Debug("EmptyDeletedItemsOnLogoff:" & RusO.EmptyDeletedItemsOnLogoff)
-                Log.Debug("EnableReminders:" & RusO.EnableReminders)
-                Log.Debug("FirstWeekOfYear:" & RusO.FirstWeekOfYear)
-                Log.Debug("FontName:" & RusO.FontName)
-                Log.Debug("FontSize:" & RusO.FontSize)
-                Log.Debug("FontColor:" & RusO.FontColor)
-                Log.Debug("FontFlags:" & RusO.FontFlags)
-                Log.Debug("FormatBarState:" & RusO.FormatBarState)
-                Log.Debug("HideDeletedItems:" & RusO.HideDeletedItems)
-                Log.Debug("HourIncrement:" & RusO.HourIncrement)
-                Log.Debug("IsOptimizedForAccessibility:" & RusO.IsOptimizedForAccessibility)
-                Log.Debug("IsQuicklinksBarVisible:" & RusO.IsQuicklinksBarVisible)
-                Log.Debug("MarkAsReadDelayTime:" & RusO.MarkAsReadDelayTime)
-                Log.Debug("NewItemNotify:" & RusO.NewItemNotify)
-                Log.Debug("NextSelection:" & RusO.NextSelection)
-                Log.Debug("PreviewMarkAsRead:" & RusO.PreviewMarkAsRead)
-                Log.Debug("ReadReceipt:" & RusO.ReadReceipt)
-                Log.Debug("SendAsItemsCopiedTo:" & RusO.SendAsItemsCopiedTo)
-                Log.Debug("SendOnBehalfOfCopiedTo:" & RusO.SendOnBehalfOfCopiedTo)
-                Log.Debug("ShowTreeInListView:" & RusO.ShowTreeInListView)
-                Log.Debug("ShowWeekNumbers:" & RusO.ShowWeekNumbers)
-                Log.Debug("SignatureHtml:" & RusO.SignatureHtml)
-                Log.Debug("SignatureText:" & RusO.SignatureText)
-                Log.Debug("SpellingCheckBeforeSend:" & RusO.SpellingCheckBeforeSend)
-                Log.Debug("SpellingDictionaryLanguage:" & RusO.SpellingDictionaryLanguage)
-                Log.Debug("SpellingIgnoreMixedDigits:" & RusO.SpellingIgnoreMixedDigits)
-                Log.Debug("SpellingIgnoreUpperCase:" & RusO.SpellingIgnoreUpperCase)
-                Log.Debug("ThemeStorageId:" & RusO.ThemeStorageId)
-                Log.Debug("TimeFormat:" & RusO.TimeFormat)
-                Log.Debug("TimeZone:" & RusO.TimeZone)
-                Log.Debug("WeekStartDay:" & RusO.WeekStartDay)
+                Log.Debug("AlwaysShowBcc:" & options.AlwaysShowBcc)
+                Log.Debug("AlwaysShowFrom:" & options.AlwaysShowFrom)
+                Log.Debug("AutoAddSignature:" & options.AutoAddSignature)
+                Log.Debug("AutoAddSignature:" & options.AutoAddSignatureOnReply)
+                Log.Debug("CheckNameInContactsFirst:" & options.CheckNameInContactsFirst)
+                Log.Debug("ComposeMarkup:" & options.ComposeMarkup)
+                Log.Debug("ConversationSortOrder:" & options.ConversationSortOrder)
+                Log.Debug("DateFormat:" & options.DateFormat)
+                Log.Debug("EmptyDeletedItemsOnLogoff:" & options.EmptyDeletedItemsOnLogoff)
+                Log.Debug("EnableReminders:" & options.EnableReminders)
+                Log.Debug("FirstWeekOfYear:" & options.FirstWeekOfYear)
+                Log.Debug("FontName:" & options.FontName)
+                Log.Debug("FontSize:" & options.FontSize)
+                Log.Debug("FontColor:" & options.FontColor)
+                Log.Debug("FontFlags:" & options.FontFlags)
+                Log.Debug("FormatBarState:" & options.FormatBarState)
+                Log.Debug("HideDeletedItems:" & options.HideDeletedItems)
+                Log.Debug("HourIncrement:" & options.HourIncrement)
+                Log.Debug("IsOptimizedForAccessibility:" & options.IsOptimizedForAccessibility)
+                Log.Debug("IsQuicklinksBarVisible:" & options.IsQuicklinksBarVisible)
+                Log.Debug("MarkAsReadDelayTime:" & options.MarkAsReadDelayTime)
+                Log.Debug("NewItemNotify:" & options.NewItemNotify)
+                Log.Debug("NextSelection:" & options.NextSelection)
+                Log.Debug("PreviewMarkAsRead:" & options.PreviewMarkAsRead)
+                Log.Debug("ReadReceipt:" & options.ReadReceipt)
+                Log.Debug("SendAsItemsCopiedTo:" & options.SendAsItemsCopiedTo)
+                Log.Debug("SendOnBehalfOfCopiedTo:" & options.SendOnBehalfOfCopiedTo)
+                Log.Debug("ShowTreeInListView:" & options.ShowTreeInListView)
+                Log.Debug("ShowWeekNumbers:" & options.ShowWeekNumbers)
+                Log.Debug("SignatureHtml:" & options.SignatureHtml)
+                Log.Debug("SignatureText:" & options.SignatureText)
+                Log.Debug("SpellingCheckBeforeSend:" & options.SpellingCheckBeforeSend)
+                Log.Debug("SpellingDictionaryLanguage:" & options.SpellingDictionaryLanguage)
+                Log.Debug("SpellingIgnoreMixedDigits:" & options.SpellingIgnoreMixedDigits)
+                Log.Debug("SpellingIgnoreUpperCase:" & options.SpellingIgnoreUpperCase)
+                Log.Debug("ThemeStorageId:" & options.ThemeStorageId)
+                Log.Debug("TimeFormat:" & options.TimeFormat)
+                Log.Debug("TimeZone:" & options.TimeZone)
+                Log.Debug("WeekStartDay:" & options.WeekStartDay)
                 Log.Debug("User OWA options BEFORE update -- END")
-                Return RusO
+                Return options
             Else
                 Log.Debug("Shared_GetOptionsFromMailbox options are nothing " & mailbox)
                 Try
@@ -125,32 +125,32 @@ Public Class UserResource
                     ' for later calls made through IService.
                     IService.MailboxCulture = "de-DE"
                     Dim bNewMailbox As Boolean = False
-                    If RusO Is Nothing Then
-                        RusO = New OwaOptions()
+                    If options Is Nothing Then
+                        options = New OwaOptions()
                         bNewMailbox = True
                     End If
-                    RusO.SignatureHtml = "<html><body><b>" & "bralaria" & " INIT</b></body></html>"
-                    RusO.SignatureText = "" & "bralaria" & " INIT"
-                    RusO.AutoAddSignature = True
+                    options.SignatureHtml = "<html><body><b>" & "bralaria" & " INIT</b></body></html>"
+                    options.SignatureText = "" & "bralaria" & " INIT"
+                    options.AutoAddSignature = True
                     Dim xResponse As Response = Nothing
                     If bNewMailbox Then
                         Log.Debug("Shared_GetOptionsFromMailbox newmailbox")
-                        xResponse = IService.CreateOwaOptions(RusO, RootFolder)
+                        xResponse = IService.CreateOwaOptions(options, RootFolder)
                         Log.Debug("Shared_GetOptionsFromMailbox ResponseCode: " & xResponse.ResponseCode)
                         ' On this response code the options are written with UpdateOwaOptions
                         ' instead.
                         If xResponse.ResponseCode = 241 Then
-                            xResponse = IService.UpdateOwaOptions(RusO)
+                            xResponse = IService.UpdateOwaOptions(options)
                             Log.Debug("Shared_GetOptionsFromMailbox UpdateOptions1")
                         End If
                     Else
-                        xResponse = IService.UpdateOwaOptions(RusO)
+                        xResponse = IService.UpdateOwaOptions(options)
                         Log.Debug("Shared_GetOptionsFromMailbox UpdateOptions2")
                     End If
 
                     ' Read back so the caller gets the options as stored, not the local object.
-                    RusO = IService.GetOwaOptions(RootFolder)
-                    Return RusO
+                    options = IService.GetOwaOptions(RootFolder)
+                    Return options
                 Catch exA As ServiceRequestException
                     Log.Debug("Shared_GetOptionsFromMailbox exA:" & exA.Message)
                     Console.WriteLine("Error: " & exA.Message)
@@ -179,24 +179,24 @@ Public Class UserResource
                 info.Forward = info.ForwardDGN
             End If
 
-            Dim bsS As OofUser = UserFromAnyWhere.Instance.GetUserBysAmAccountName(info.Forward)
+            Dim forwardUser As OofUser = UserFromAnyWhere.Instance.GetUserBysAmAccountName(info.Forward)
 
-            If bsS IsNot Nothing Then
-                gSettings.mySelected_user.AltRecipient = bsS.OurDisplayName
-                gSettings.mySelected_user.AltRecipientmail = bsS.Mail
-                gSettings.mySelected_user.AltRecipienttelephoneNumber = bsS.TelephoneNumber
-                gSettings.mySelected_user.AltRecipientMobile = bsS.mobile
-                gSettings.mySelected_user.AltRecipientfacsimileTelephoneNumber = bsS.FacsimileTelephoneNumber
-                gSettings.mySelected_user.AltRecipienthomePhone = bsS.homePhone
-                gSettings.mySelected_user.altgivenName = bsS.givenName
-                gSettings.mySelected_user.altsn = bsS.sn
-                gSettings.mySelected_user.altTitle = bsS.title
-                gSettings.mySelected_user.altDisplayname = bsS.DisplayName
-                gSettings.mySelected_user.altPhysicalDeliveryOfficeName = bsS.PhysicalDeliveryOfficeName
+            If forwardUser IsNot Nothing Then
+                gSettings.mySelected_user.AltRecipient = forwardUser.OurDisplayName
+                gSettings.mySelected_user.AltRecipientmail = forwardUser.Mail
+                gSettings.mySelected_user.AltRecipienttelephoneNumber = forwardUser.TelephoneNumber
+                gSettings.mySelected_user.AltRecipientMobile = forwardUser.mobile
+                gSettings.mySelected_user.AltRecipientfacsimileTelephoneNumber = forwardUser.FacsimileTelephoneNumber
+                gSettings.mySelected_user.AltRecipienthomePhone = forwardUser.homePhone
+                gSettings.mySelected_user.altgivenName = forwardUser.givenName
+                gSettings.mySelected_user.altsn = forwardUser.sn
+                gSettings.mySelected_user.altTitle = forwardUser.title
+                gSettings.mySelected_user.altDisplayname = forwardUser.DisplayName
+                gSettings.mySelected_user.altPhysicalDeliveryOfficeName = forwardUser.PhysicalDeliveryOfficeName
 
                 ' xData is copied from index 1 to 14; index 0 is not copied.
                 For i As Integer = 1 To 14
-                    gSettings.mySelected_user.xData(i) = bsS.xData(i)
+                    gSettings.mySelected_user.xData(i) = forwardUser.xData(i)
                 Next
             End If
         End If
@@ -639,14 +639,14 @@ Public Class UserResource
                 If CheckHopsCount Then
                     Log.Info("Check Hops Count")
 
-                    Dim xsX As OofUser = UserFromAnyWhere.Instance().GetUserBysAmAccountName(User.AltRecipient)
-                    If xsX Is Nothing Then
+                    Dim deputy As OofUser = UserFromAnyWhere.Instance().GetUserBysAmAccountName(User.AltRecipient)
+                    If deputy Is Nothing Then
                         gSettings.ErrorMessages.Add(String.Format("Failed to process user (SetForwardInfo1) {0}: {1}", User.AltRecipient, "Can't Get user in any way"))
                     End If
-                    If xsX IsNot Nothing Then
-                        Dim x As New UserResource(xsX, "")
-                        xsX.OofSettings = x.GetOofSettings(False, gSettings.hk)
-                        If Not xsX.OofSettings.State = OutOfOfficeState.Disabled Then
+                    If deputy IsNot Nothing Then
+                        Dim x As New UserResource(deputy, "")
+                        deputy.OofSettings = x.GetOofSettings(False, gSettings.hk)
+                        If Not deputy.OofSettings.State = OutOfOfficeState.Disabled Then
                             ' A private field of another instance is readable here because both
                             ' objects share this class.
                             If x.cWS.GetForWardRuleAsRule IsNot Nothing Then
@@ -1113,27 +1113,27 @@ Public Class UserResource
 
     Private Sub SetValuesForForwarding(info As ForwardInfo)
         If info.Enabled Then
-            Dim bsS As OofUser = UserFromAnyWhere.Instance.GetUserBysAmAccountName(info.AltRecipient)
-            If bsS Is Nothing AndAlso info.AltRecipient.EndsWith("@customer.example") Then
+            Dim forwardUser As OofUser = UserFromAnyWhere.Instance.GetUserBysAmAccountName(info.AltRecipient)
+            If forwardUser Is Nothing AndAlso info.AltRecipient.EndsWith("@customer.example") Then
                 Dim xss As String = info.AltRecipient.Substring(0, info.AltRecipient.IndexOf("@"))
                 xss &= "@subsidiary.example"
-                bsS = UserFromAnyWhere.Instance.GetUserBysAmAccountName(xss)
+                forwardUser = UserFromAnyWhere.Instance.GetUserBysAmAccountName(xss)
             End If
-            If bsS IsNot Nothing Then
-                User.AltRecipient = bsS.OurDisplayName
-                User.AltRecipientmail = bsS.Mail
-                User.AltRecipienttelephoneNumber = bsS.TelephoneNumber
-                User.AltRecipientMobile = bsS.mobile
-                User.AltRecipientfacsimileTelephoneNumber = bsS.FacsimileTelephoneNumber
-                User.AltRecipienthomePhone = bsS.homePhone
-                User.altgivenName = bsS.givenName
-                User.altsn = bsS.sn
-                User.altTitle = bsS.title
-                User.altDisplayname = bsS.DisplayName
-                User.altPhysicalDeliveryOfficeName = bsS.PhysicalDeliveryOfficeName
+            If forwardUser IsNot Nothing Then
+                User.AltRecipient = forwardUser.OurDisplayName
+                User.AltRecipientmail = forwardUser.Mail
+                User.AltRecipienttelephoneNumber = forwardUser.TelephoneNumber
+                User.AltRecipientMobile = forwardUser.mobile
+                User.AltRecipientfacsimileTelephoneNumber = forwardUser.FacsimileTelephoneNumber
+                User.AltRecipienthomePhone = forwardUser.homePhone
+                User.altgivenName = forwardUser.givenName
+                User.altsn = forwardUser.sn
+                User.altTitle = forwardUser.title
+                User.altDisplayname = forwardUser.DisplayName
+                User.altPhysicalDeliveryOfficeName = forwardUser.PhysicalDeliveryOfficeName
 
                 For i As Integer = 1 To 14
-                    User.xData(i) = bsS.xData(i)
+                    User.xData(i) = forwardUser.xData(i)
                 Next
             End If
         End If
@@ -1360,8 +1360,8 @@ Public Class UserResource
     ''' set. Here a file name without "." is used whole.
     ''' </summary>
     Private Function MakeReplacementsBevoreConvert(myExtension As myFormat, FilenameSave As String, g As String, cUser As OofUser, mySettings As clsCISignSettings) As String
-        Dim XYZDateiI As String = FilenameSave.Substring(FilenameSave.LastIndexOf("\") + 1)
-        If XYZDateiI.Contains(".") Then XYZDateiI = XYZDateiI.Substring(0, XYZDateiI.LastIndexOf("."))
+        Dim fileBaseName As String = FilenameSave.Substring(FilenameSave.LastIndexOf("\") + 1)
+        If fileBaseName.Contains(".") Then fileBaseName = fileBaseName.Substring(0, fileBaseName.LastIndexOf("."))
 
         If myExtension = myFormat.htm Then
             g = g.Replace("&szlig;", "ß").Replace("&auml;", "ä").Replace("&Auml;", "Ä").Replace("&ouml;", "ö").Replace("&Ouml;", "Ö").Replace("&uuml;", "ü").Replace("&Uuml;", "Ü")
@@ -1371,13 +1371,13 @@ Public Class UserResource
         Try
             ' Names shorter than two characters make Substring throw. The empty catch then leaves
             ' the tokens in place.
-            Dim lcOfFile As String = XYZDateiI.Substring(XYZDateiI.Length - 2, 2)
+            Dim lcOfFile As String = fileBaseName.Substring(fileBaseName.Length - 2, 2)
             g = Replace(g, "@@r2cOfFile ", lcOfFile)
             g = Replace(g, "@@r2cOfFile", lcOfFile)
         Catch
         End Try
         Try
-            Dim lcOfFile As String = XYZDateiI.Substring(0, 2)
+            Dim lcOfFile As String = fileBaseName.Substring(0, 2)
             g = Replace(g, "@@l2cOfFile ", lcOfFile)
             g = Replace(g, "@@l2cOfFile", lcOfFile)
         Catch ex As Exception
@@ -1385,9 +1385,9 @@ Public Class UserResource
             g = Replace(g, "@@l2cOfFile", "")
         End Try
 
-        Dim strXPsOfFile As String = XYZDateiI
-        Dim strXPcOfFile As String = XYZDateiI
-        Dim strXPeOfFile As String = XYZDateiI
+        Dim strXPsOfFile As String = fileBaseName
+        Dim strXPcOfFile As String = fileBaseName
+        Dim strXPeOfFile As String = fileBaseName
 
         Try
             Dim iStart As Integer = strXPsOfFile.IndexOf(mySettings.INI_SepStart)
@@ -1437,9 +1437,9 @@ Public Class UserResource
             g = Replace(g, "@@xPeOfFile", "")
         End Try
 
-        g = clsReplacements.ReplaceByRbCfG(g, XYZDateiI, cUser, Nothing, mySettings)
+        g = clsReplacements.ReplaceByRbCfG(g, fileBaseName, cUser, Nothing, mySettings)
 
-        g = clsReplacements.ReplaceFormatRbc(g, XYZDateiI, myExtension, cUser, mySettings)
+        g = clsReplacements.ReplaceFormatRbc(g, fileBaseName, myExtension, cUser, mySettings)
         g = clsReplacements.DeleteIfEmpty(g, cUser, mySettings)
 
         'ReplaceGroup
@@ -1456,8 +1456,8 @@ Public Class UserResource
     ''' </summary>
     Private Function MakeReplacementsAfterConvert(myExtension As myFormat, FilenameSave As String, g As String, cUser As OofUser, mySettings As clsCISignSettings) As String
         Try
-            Dim XYZDateiI As String = FilenameSave.Substring(FilenameSave.LastIndexOf("\") + 1)
-            XYZDateiI = XYZDateiI.Substring(0, XYZDateiI.LastIndexOf("."))
+            Dim fileBaseName As String = FilenameSave.Substring(FilenameSave.LastIndexOf("\") + 1)
+            fileBaseName = fileBaseName.Substring(0, fileBaseName.LastIndexOf("."))
 
             ' Entities are decoded so values can be matched and inserted as plain characters. They
             ' are re-encoded at the end, which also encodes inserted values.
@@ -1469,7 +1469,7 @@ Public Class UserResource
             Try
                 ' Names shorter than two characters make Substring throw. The empty catch then
                 ' leaves the @@r2cOfFile tokens in place.
-                Dim lcOfFile As String = XYZDateiI.Substring(XYZDateiI.Length - 2, 2)
+                Dim lcOfFile As String = fileBaseName.Substring(fileBaseName.Length - 2, 2)
                 ' The token with its trailing space is replaced first, so the space goes away with
                 ' it. Example: "@@l2cOfFile Text" becomes "abText".
                 g = Replace(g, "@@r2cOfFile ", lcOfFile)
@@ -1477,7 +1477,7 @@ Public Class UserResource
             Catch
             End Try
             Try
-                Dim lcOfFile As String = XYZDateiI.Substring(0, 2)
+                Dim lcOfFile As String = fileBaseName.Substring(0, 2)
                 g = Replace(g, "@@l2cOfFile ", lcOfFile)
                 g = Replace(g, "@@l2cOfFile", lcOfFile)
             Catch ex As Exception
@@ -1485,9 +1485,9 @@ Public Class UserResource
                 g = Replace(g, "@@l2cOfFile", "")
             End Try
 
-            Dim strXPsOfFile As String = XYZDateiI
-            Dim strXPcOfFile As String = XYZDateiI
-            Dim strXPeOfFile As String = XYZDateiI
+            Dim strXPsOfFile As String = fileBaseName
+            Dim strXPcOfFile As String = fileBaseName
+            Dim strXPeOfFile As String = fileBaseName
 
             ' With "_" as INI_SepStart, "ab_cd-ef" gives "ab".
             Try
@@ -1542,9 +1542,9 @@ Public Class UserResource
                 g = Replace(g, "@@xPeOfFile", "")
             End Try
 
-            g = clsReplacements.ReplaceByRACfG(g, XYZDateiI, cUser, mySettings)
+            g = clsReplacements.ReplaceByRACfG(g, fileBaseName, cUser, mySettings)
 
-            g = clsReplacements.ReplaceFormatRac(g, XYZDateiI, myExtension, cUser, mySettings)
+            g = clsReplacements.ReplaceFormatRac(g, fileBaseName, myExtension, cUser, mySettings)
 
             If myExtension = myFormat.txt Then
                 ' Loops until no "@@Fill(" remains. Each ReplaceFillVarInTXT call has to remove at
@@ -1763,8 +1763,8 @@ Public Class UserResource
                         End If
                         Dim xsplit2() As String = sUbject.Split("["c)
 
-                        Dim sxsUbj As String = xsplit2(xsplit2.Length - 1).Replace("]", "")
-                        If xsplit(0) = sxsUbj Then
+                        Dim subjectTag As String = xsplit2(xsplit2.Length - 1).Replace("]", "")
+                        If xsplit(0) = subjectTag Then
                             If Not String.IsNullOrEmpty(xsplit(1)) Then
                                 xAppointment.Categories.Add(xsplit(1))
                                 Log.Debug("DateToLocalFolder2010: Category added: " & xsplit(1))
@@ -1920,8 +1920,8 @@ Public Class UserResource
                 If gSettings.hk.DEFSubject_All_Languages(icat).Recognition.ToLower = mySettingsOof.INI_StartUpLanguage.ToLower Then
                     Dim xsplit2() As String = sUbject.Split("["c)
 
-                    Dim SxdSsubject As String = xsplit2(xsplit2.Length - 1).Replace("]", "")
-                    If gSettings.hk.DEFSubject_All_Languages(icat).Subject = SxdSsubject Then
+                    Dim subjectTag As String = xsplit2(xsplit2.Length - 1).Replace("]", "")
+                    If gSettings.hk.DEFSubject_All_Languages(icat).Subject = subjectTag Then
                         If Not String.IsNullOrEmpty(gSettings.hk.DEFSubject_All_Languages(icat).Category) Then
                             ewsAppointment.Categories.Add(gSettings.hk.DEFSubject_All_Languages(icat).Category)
                             Log.Debug("DateToLocalFolder2010: Category added: " & gSettings.hk.DEFSubject_All_Languages(icat).Category)
