@@ -565,9 +565,9 @@ Partial Public Class clsWebService
     Private Function DoWorkHandlerDelete(arg As clsForwardInfo) As Boolean
         Log.Debug("DeleteDelegate 1")
 
-        Dim frR As Independentsoft.Exchange.GetRulesResponse = Nothing
+        Dim rulesResponse As Independentsoft.Exchange.GetRulesResponse = Nothing
         Try
-            frR = ewsService.GetRules
+            rulesResponse = ewsService.GetRules
         Catch ex As TimeoutException
             Log.Debug("TIMEOUT DeleteDelegate Ex:" + ex.ToString)
             ' Leaving here returns False, the Boolean default.
@@ -587,15 +587,15 @@ Partial Public Class clsWebService
             End If
 
             Dim RId As String = String.Empty
-            If frR Is Nothing Then
-                Log.Debug("DoWorkHandlerDelete frR is nothing!: " + arg.Mail)
+            If rulesResponse Is Nothing Then
+                Log.Debug("DoWorkHandlerDelete rulesResponse is nothing!: " + arg.Mail)
                 ' No rules response is treated as nothing to delete.
                 Return True
             End If
-            For i = 0 To frR.Rules.Count - 1
-                Log.Debug("DeleteDelegate 3: " + (frR.Rules.Count - 1).ToString)
+            For i = 0 To rulesResponse.Rules.Count - 1
+                Log.Debug("DeleteDelegate 3: " + (rulesResponse.Rules.Count - 1).ToString)
 
-                Dim Regel As Independentsoft.Exchange.Rule = frR.Rules(i)
+                Dim Regel As Independentsoft.Exchange.Rule = rulesResponse.Rules(i)
                 ' Case-insensitive name match. The loop does not stop after a match, so every rule
                 ' with this name is deleted.
                 If Regel.DisplayName.ToLower = "CI-Out-of-Office-Manager".ToLower Then
@@ -603,12 +603,12 @@ Partial Public Class clsWebService
                     RId = Regel.Id
                     Log.Debug("Rule found ID: " + RId)
 
-                    If frR.OutlookRuleBlobExists Then
+                    If rulesResponse.OutlookRuleBlobExists Then
                         ' A failure here is only logged, so the rule is still deleted below.
                         Try
-                            Log.Debug("frR OutlookRuleBlobExists: " + Regel.DisplayName)
+                            Log.Debug("rulesResponse OutlookRuleBlobExists: " + Regel.DisplayName)
                             ewsService.UpdateRule(Regel, True)
-                            Log.Debug("frR OutlookRuleBlob removed")
+                            Log.Debug("rulesResponse OutlookRuleBlob removed")
 
                         Catch ex As Exception
                             Log.Debug("DeleteDelegate OutlookRuleBlobExists Ex:" + ex.ToString)

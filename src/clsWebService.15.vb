@@ -4,11 +4,11 @@ Imports System.Net
 Partial Public Class clsWebService
 
     Public Function GetForWardRuleAsRule() As Rule
-        Dim frR As GetRulesResponse = Nothing
+        Dim rulesResponse As GetRulesResponse = Nothing
         Try
             ' A timeout leaves the function at once with Nothing. Other exceptions from this call
             ' are not caught here.
-            frR = ewsService.GetRules(ewsMailbox.EmailAddress)
+            rulesResponse = ewsService.GetRules(ewsMailbox.EmailAddress)
         Catch ext As TimeoutException
             Log.Debug("TIMEOUT GetForWardRuleAsRule Ex:" & ext.ToString())
             Exit Function
@@ -17,12 +17,12 @@ Partial Public Class clsWebService
 
             Log.Debug("GetForWardRuleAsRule 2")
             Dim RuleID As String = String.Empty
-            If frR Is Nothing Then
-                Log.Debug("GetForWardRuleAsRule frR is nothing!")
+            If rulesResponse Is Nothing Then
+                Log.Debug("GetForWardRuleAsRule rulesResponse is nothing!")
                 Return Nothing
 
             End If
-            Log.Debug("GetForWardRuleAsRule 2a: " & frR.Rules.Count)
+            Log.Debug("GetForWardRuleAsRule 2a: " & rulesResponse.Rules.Count)
 
             'Hier muss eben geprüft werden ob es mehrere Regeln mit dem Namen "CI-Out-of-Office-Manager" gibt, wenn ja, dann diese löschen
             'damit wenigstens da nicht mehr zwei parallele Regeln existieren
@@ -31,24 +31,24 @@ Partial Public Class clsWebService
             ' The first rule named CI-Out-of-Office-Manager (compared case-insensitively) is kept,
             ' and every later copy is deleted, so at most one remains. A failed UpdateRule is only
             ' logged, so the DeleteRule call still runs.
-            For iFAC As Integer = 0 To frR.Rules.Count - 1
-                If frR.Rules(iFAC).DisplayName.ToLower = "CI-Out-of-Office-Manager".ToLower Then
+            For iFAC As Integer = 0 To rulesResponse.Rules.Count - 1
+                If rulesResponse.Rules(iFAC).DisplayName.ToLower = "CI-Out-of-Office-Manager".ToLower Then
                     If _IAlreadyFoundOne Then
                         'Delete it!!!
-                        If frR.OutlookRuleBlobExists Then
+                        If rulesResponse.OutlookRuleBlobExists Then
                             'entfernen vom Blob
                             Try
-                                Log.Debug("frR OutlookRuleBlobExists: " & frR.Rules(iFAC).DisplayName)
-                                ewsService.UpdateRule(frR.Rules(iFAC), True)
-                                Log.Debug("frR OutlookRuleBlob removed")
+                                Log.Debug("rulesResponse OutlookRuleBlobExists: " & rulesResponse.Rules(iFAC).DisplayName)
+                                ewsService.UpdateRule(rulesResponse.Rules(iFAC), True)
+                                Log.Debug("rulesResponse OutlookRuleBlob removed")
                             Catch ex As Exception
                                 Log.Debug("DeleteDelegate OutlookRuleBlobExists Ex:" & ex.ToString())
 
                             End Try
 
                         End If
-                        Log.Debug("More then one Rule of CI-Ot-of-Office-Manger exist and will be deleted: " & frR.Rules(iFAC).Id)
-                        ewsService.DeleteRule(frR.Rules(iFAC).Id)
+                        Log.Debug("More then one Rule of CI-Ot-of-Office-Manger exist and will be deleted: " & rulesResponse.Rules(iFAC).Id)
+                        ewsService.DeleteRule(rulesResponse.Rules(iFAC).Id)
                         _bWasDeleted = True
 
                     End If
@@ -63,21 +63,21 @@ Partial Public Class clsWebService
             If _bWasDeleted Then
                 ' Reload after a delete so the next loop sees the server's current rules, not the
                 ' list that still holds the deleted copies.
-                frR = ewsService.GetRules(ewsMailbox.EmailAddress)
+                rulesResponse = ewsService.GetRules(ewsMailbox.EmailAddress)
 
             End If
 
             Dim _RLst As Rule
-            For [iF] As Integer = 0 To frR.Rules.Count - 1
-                Log.Debug("GetForWardRuleAsRule 3: " & ([iF] + 1).ToString & "-- of: " & frR.Rules.Count)
-                _RLst = frR.Rules([iF])
+            For [iF] As Integer = 0 To rulesResponse.Rules.Count - 1
+                Log.Debug("GetForWardRuleAsRule 3: " & ([iF] + 1).ToString & "-- of: " & rulesResponse.Rules.Count)
+                _RLst = rulesResponse.Rules([iF])
                 If _RLst.DisplayName.ToLower = "CI-Out-of-Office-Manager".ToLower Then
-                    If frR.OutlookRuleBlobExists Then
+                    If rulesResponse.OutlookRuleBlobExists Then
                         'entfernen vom Blob
                         Try
-                            Log.Debug("frR OutlookRuleBlobExists: " & _RLst.DisplayName)
+                            Log.Debug("rulesResponse OutlookRuleBlobExists: " & _RLst.DisplayName)
                             ewsService.UpdateRule(_RLst, True)
-                            Log.Debug("frR OutlookRuleBlob removed")
+                            Log.Debug("rulesResponse OutlookRuleBlob removed")
                         Catch ex As Exception
                             Log.Debug("DeleteDelegate OutlookRuleBlobExists Ex:" & ex.ToString())
 
@@ -123,9 +123,9 @@ Partial Public Class clsWebService
         Dim clsret As New ForwardInfo
         Try
 
-            Dim frR As GetRulesResponse = Nothing
+            Dim rulesResponse As GetRulesResponse = Nothing
             Try
-                frR = ewsService.GetRules()
+                rulesResponse = ewsService.GetRules()
             Catch ext As TimeoutException
                 Log.Debug("TIMEOUT RuleForwardingUser Ex:" & ext.ToString())
                 If NotCompletedUsers IsNot Nothing Then NotCompletedUsers.Remove(arg.Mail)
@@ -143,14 +143,14 @@ Partial Public Class clsWebService
                 End If
             End If
             Dim RuleID As String = String.Empty
-            If frR Is Nothing Then
-                Log.Debug("RuleForwardingUser frR is nothing!: " & arg.Mail)
+            If rulesResponse Is Nothing Then
+                Log.Debug("RuleForwardingUser rulesResponse is nothing!: " & arg.Mail)
                 Return Nothing
             End If
             Dim _RLst As Rule
-            For [iF] As Integer = 0 To frR.Rules.Count - 1
+            For [iF] As Integer = 0 To rulesResponse.Rules.Count - 1
                 Log.Debug("RuleForwardingUser 3")
-                _RLst = frR.Rules([iF])
+                _RLst = rulesResponse.Rules([iF])
                 If _RLst.DisplayName.ToLower = "CI-Out-of-Office-Manager".ToLower Then
                     Log.Debug("RuleForwardingUser 4")
                     RuleID = _RLst.Id

@@ -211,20 +211,20 @@ Partial Public Class clsWebService
             If Me.UseWIAWebService Then
 
                 Dim cred As System.Net.ICredentials = System.Net.CredentialCache.DefaultCredentials
-                Dim xDated As String = String.Empty
-                xDated = IIf(gSettings.hk.UseSSL2010, "https", "http") & "://" & EWS_URL & "/ews/Exchange.asmx"
-                Log.Debug("InitSession2010 - DEFCRED URL Exchange: " & xDated)
+                Dim serviceUrl As String = String.Empty
+                serviceUrl = IIf(gSettings.hk.UseSSL2010, "https", "http") & "://" & EWS_URL & "/ews/Exchange.asmx"
+                Log.Debug("InitSession2010 - DEFCRED URL Exchange: " & serviceUrl)
                 ' With MultiServer, a non-empty autodiscover result replaces the fixed URL, so
                 ' each mailbox is reached on its own server.
                 If gSettings.hk.MultiServer Then
-                    Dim xxDated As String = GetAutoDiscoverOutlookInfoICred(cred, EWS_URL, sMailbox)
-                    If Not String.IsNullOrEmpty(xxDated) Then xDated = xxDated
+                    Dim autodiscoverUrl As String = GetAutoDiscoverOutlookInfoICred(cred, EWS_URL, sMailbox)
+                    If Not String.IsNullOrEmpty(autodiscoverUrl) Then serviceUrl = autodiscoverUrl
                 End If
 
-                Me.CurrentServer = xDated
+                Me.CurrentServer = serviceUrl
 
-                Me.ewsService = New Service(xDated, cred)
-                Log.Debug("DEFCRED 1 URL Exchange: " & xDated)
+                Me.ewsService = New Service(serviceUrl, cred)
+                Log.Debug("DEFCRED 1 URL Exchange: " & serviceUrl)
 
                 ' A fixed version in the INI (any value above -1) skips the FindFolder round trip.
                 ' On this path the detected version numbers are only logged.
@@ -266,20 +266,20 @@ Partial Public Class clsWebService
                 End If
             Else
                 Dim cred As NetworkCredential = New NetworkCredential(Me.User, Me.Password, Me.Domain)
-                Dim xDated As String = String.Empty
+                Dim serviceUrl As String = String.Empty
 
                 Dim isCloudUser As Boolean = False
                 If isCloudUser AndAlso Not String.IsNullOrEmpty(mySettingsOof.INI_CloudServerServer) AndAlso Not mySettingsOof.INI_AutoDiscover Then
                     EWS_URL = mySettingsOof.INI_CloudServerServer
                 End If
-                xDated = IIf(gSettings.hk.UseSSL2010, "https", "http") & "://" & EWS_URL & "/ews/Exchange.asmx"
+                serviceUrl = IIf(gSettings.hk.UseSSL2010, "https", "http") & "://" & EWS_URL & "/ews/Exchange.asmx"
 
                 Dim DoAutodiscover As Boolean = False
 
                 ' Office 365 and the China cloud endpoint count as cloud. Cloud mode is switched
                 ' on and the multi-server autodiscover lookup is skipped.
-                If xDated.ToLower.Contains("outlook.office") Then DoAutodiscover = True
-                If xDated.ToLower.Contains("partner.outlook.cn") Then DoAutodiscover = True
+                If serviceUrl.ToLower.Contains("outlook.office") Then DoAutodiscover = True
+                If serviceUrl.ToLower.Contains("partner.outlook.cn") Then DoAutodiscover = True
 
 
                 Dim doMultiServer As Boolean = gSettings.hk.MultiServer
@@ -288,40 +288,40 @@ Partial Public Class clsWebService
 
                 If doMultiServer Then
                     If ADConnected Then
-                        Dim xxDated As String = GetAutoDiscoverOutlookInfoNWCred(cred, EWS_URL, sMailbox)
+                        Dim autodiscoverUrl As String = GetAutoDiscoverOutlookInfoNWCred(cred, EWS_URL, sMailbox)
                         ' If the lookup against the configured server finds nothing, the cloud
                         ' server is tried next.
-                        If String.IsNullOrEmpty(xxDated) AndAlso Not String.IsNullOrEmpty(mySettingsOof.INI_CloudServerServer) Then
-                            xxDated = GetAutoDiscoverOutlookInfoNWCred(cred, mySettingsOof.INI_CloudServerServer, sMailbox)
+                        If String.IsNullOrEmpty(autodiscoverUrl) AndAlso Not String.IsNullOrEmpty(mySettingsOof.INI_CloudServerServer) Then
+                            autodiscoverUrl = GetAutoDiscoverOutlookInfoNWCred(cred, mySettingsOof.INI_CloudServerServer, sMailbox)
                         End If
-                        If Not String.IsNullOrEmpty(xxDated) Then
-                            If xxDated.ToLower.EndsWith("|iscloud") Then
+                        If Not String.IsNullOrEmpty(autodiscoverUrl) Then
+                            If autodiscoverUrl.ToLower.EndsWith("|iscloud") Then
                                 DoAutodiscover = True
                             End If
-                            xxDated = xxDated.Replace("|iscloud", "")
-                            xDated = xxDated
+                            autodiscoverUrl = autodiscoverUrl.Replace("|iscloud", "")
+                            serviceUrl = autodiscoverUrl
                         ElseIf ewsService IsNot Nothing Then
-                            xDated = ewsService.Url
+                            serviceUrl = ewsService.Url
                         End If
                     Else
                         If mySettingsOof.INI_NoExchange = False Then
-                            Dim xxDated As String = GetAutoDiscoverOutlookInfoNWCred(cred, EWS_URL, sMailbox)
-                            If String.IsNullOrEmpty(xxDated) AndAlso Not String.IsNullOrEmpty(mySettingsOof.INI_CloudServerServer) Then
-                                xxDated = GetAutoDiscoverOutlookInfoNWCred(cred, mySettingsOof.INI_CloudServerServer, sMailbox)
+                            Dim autodiscoverUrl As String = GetAutoDiscoverOutlookInfoNWCred(cred, EWS_URL, sMailbox)
+                            If String.IsNullOrEmpty(autodiscoverUrl) AndAlso Not String.IsNullOrEmpty(mySettingsOof.INI_CloudServerServer) Then
+                                autodiscoverUrl = GetAutoDiscoverOutlookInfoNWCred(cred, mySettingsOof.INI_CloudServerServer, sMailbox)
                             End If
-                            If Not String.IsNullOrEmpty(xxDated) Then
-                                If xxDated.ToLower.EndsWith("|iscloud") Then
+                            If Not String.IsNullOrEmpty(autodiscoverUrl) Then
+                                If autodiscoverUrl.ToLower.EndsWith("|iscloud") Then
                                     DoAutodiscover = True
                                 End If
-                                xxDated = xxDated.Replace("|iscloud", "")
-                                xDated = xxDated
+                                autodiscoverUrl = autodiscoverUrl.Replace("|iscloud", "")
+                                serviceUrl = autodiscoverUrl
                                 ' In this branch a bare host name from autodiscover is wrapped
                                 ' into a full EWS URL.
-                                If Not xDated.ToLower.StartsWith("http") Then
-                                    xDated = IIf(gSettings.hk.UseSSL2010, "https", "http") & "://" & xxDated & "/ews/Exchange.asmx"
+                                If Not serviceUrl.ToLower.StartsWith("http") Then
+                                    serviceUrl = IIf(gSettings.hk.UseSSL2010, "https", "http") & "://" & autodiscoverUrl & "/ews/Exchange.asmx"
                                 End If
                             ElseIf ewsService IsNot Nothing Then
-                                xDated = ewsService.Url
+                                serviceUrl = ewsService.Url
                             End If
                         Else
                             ' With NoExchange, autodiscover runs only against the cloud server,
@@ -329,27 +329,27 @@ Partial Public Class clsWebService
                             ' falls back like an empty result.
                             Dim myCrypt As New CryptEncrypt
                             Dim myUser As String = myCrypt.PassWord_EnCrypt(mySettingsOof.INI_CloudServerUser)
-                            Dim xxDated As String = String.Empty
+                            Dim autodiscoverUrl As String = String.Empty
                             If Not String.IsNullOrEmpty(myUser) Then
                                 ' An empty cloud server defaults to outlook.office365.com, and
                                 ' that default is written back into the settings.
                                 If String.IsNullOrEmpty(mySettingsOof.INI_CloudServerServer) Then mySettingsOof.INI_CloudServerServer = "outlook.office365.com"
 
                                 Try
-                                    xxDated = GetAutoDiscoverOutlookInfoNWCred(cred, mySettingsOof.INI_CloudServerServer, sMailbox)
+                                    autodiscoverUrl = GetAutoDiscoverOutlookInfoNWCred(cred, mySettingsOof.INI_CloudServerServer, sMailbox)
                                 Catch ex As Exception
                                     Log.Error("InitSession2010 AutodiscoverServer: " & sMailbox & " - " & ex.Message)
                                 End Try
                             End If
 
-                            If Not String.IsNullOrEmpty(xxDated) Then
-                                If xxDated.ToLower.EndsWith("|iscloud") Then
+                            If Not String.IsNullOrEmpty(autodiscoverUrl) Then
+                                If autodiscoverUrl.ToLower.EndsWith("|iscloud") Then
                                     DoAutodiscover = True
                                 End If
-                                xxDated = xxDated.Replace("|iscloud", "")
-                                xDated = xxDated
+                                autodiscoverUrl = autodiscoverUrl.Replace("|iscloud", "")
+                                serviceUrl = autodiscoverUrl
                             ElseIf ewsService IsNot Nothing Then
-                                xDated = ewsService.Url
+                                serviceUrl = ewsService.Url
                             End If
                         End If
 
@@ -361,9 +361,9 @@ Partial Public Class clsWebService
                 If mySettingsOof.INI_NoExchange AndAlso Not DoAutodiscover Then
                     DoAutodiscover = True
                     If String.IsNullOrEmpty(mySettingsOof.INI_CloudServerServer) Then
-                        xDated = IIf(gSettings.hk.UseSSL2010, "https", "http") & "://outlook.office365.com/ews/Exchange.asmx"
+                        serviceUrl = IIf(gSettings.hk.UseSSL2010, "https", "http") & "://outlook.office365.com/ews/Exchange.asmx"
                     Else
-                        xDated = IIf(gSettings.hk.UseSSL2010, "https", "http") & "://" & mySettingsOof.INI_CloudServerServer & "/ews/Exchange.asmx"
+                        serviceUrl = IIf(gSettings.hk.UseSSL2010, "https", "http") & "://" & mySettingsOof.INI_CloudServerServer & "/ews/Exchange.asmx"
                     End If
 
                 End If
@@ -378,13 +378,13 @@ Partial Public Class clsWebService
                 ' version block below to its non-cached branch, so the version is set again rather
                 ' than reused.
                 If Not ewsService Is Nothing Then
-                    If ewsService.Url <> xDated Then
+                    If ewsService.Url <> serviceUrl Then
                         gSettings.rRequestServerVersion = -1
                     End If
                 End If
 
-                Me.CurrentServer = xDated
-                Log.Debug("InitSession2010 - NWCRED 1 URL Exchange: " & xDated & " --- IscloudUser: " & DoAutodiscover)
+                Me.CurrentServer = serviceUrl
+                Log.Debug("InitSession2010 - NWCRED 1 URL Exchange: " & serviceUrl & " --- IscloudUser: " & DoAutodiscover)
                 If DoAutodiscover Then
                     If gSettings.hk.IsCIPVerified AndAlso gSettings.hk.UseOauth Then
                         Dim bGetOauthToken As Boolean = False
@@ -441,7 +441,7 @@ Partial Public Class clsWebService
                         End If
 
 
-                        ' The OAuth path ignores xDated and always uses https with the portal's
+                        ' The OAuth path ignores serviceUrl and always uses https with the portal's
                         ' Office endpoint. token4Oauth must hold a JSON object with an
                         ' access_token member; any other content throws here, and the outer catch
                         ' rethrows it.
@@ -459,9 +459,9 @@ Partial Public Class clsWebService
                         Dim myCrypt As New CryptEncrypt
                         Dim myUser As String = myCrypt.PassWord_EnCrypt(mySettingsOof.INI_CloudServerUser)
                         Dim myPass As String = myCrypt.PassWord_EnCrypt(mySettingsOof.INI_CloudServerPass)
-                        Log.Debug("Create new Service with myCloudUser, myCloudPassword - URL: {0}", xDated)
+                        Log.Debug("Create new Service with myCloudUser, myCloudPassword - URL: {0}", serviceUrl)
                         Dim myCred As NetworkCredential = New NetworkCredential(myUser, myPass)
-                        ewsService = New Service(xDated, myCred)
+                        ewsService = New Service(serviceUrl, myCred)
                     End If
 
                 Else
@@ -469,7 +469,7 @@ Partial Public Class clsWebService
                     If Not gSettings.cWS Is Nothing Then spakeAccessService = gSettings.cWS.ewsService
                     ' An existing service object is kept as it is; a new one is built when none
                     ' exists yet, its URL differs, or it was an OAuth service.
-                    If ewsService Is Nothing OrElse ewsService.Url <> xDated OrElse ewsService.OAuthToken IsNot Nothing Then ewsService = New Service(xDated, cred)
+                    If ewsService Is Nothing OrElse ewsService.Url <> serviceUrl OrElse ewsService.OAuthToken IsNot Nothing Then ewsService = New Service(serviceUrl, cred)
 
                     ' The timer is Shared, so only the first instance on this path creates it. It
                     ' calls TimerElapsed every 60000 ms (one minute).
