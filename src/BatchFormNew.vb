@@ -178,13 +178,13 @@ Public Class BatchFormNew
                 ' 37.5, which rounds to 38. The last item shows (Count - 1) * 100 / Count, so 100
                 ' is never displayed. An empty list skips the loop, so there is no division by
                 ' zero.
-                Dim Proc As Integer = CInt((100 * i) / ulist.Count)
+                Dim iPercent As Integer = CInt((100 * i) / ulist.Count)
                 If modSome.mySettingsOof.INI_StartUpLanguage.StartsWith("en", StringComparison.InvariantCultureIgnoreCase) Then
                     Splasher.Status(1) = String.Format("Read: {0} - of: {1}", i, ulist.Count)
-                    Splasher.Status(2) = "Percent: " & Proc
+                    Splasher.Status(2) = "Percent: " & iPercent
                 Else
                     Splasher.Status(1) = String.Format("Lese: {0} - von: {1}", i, ulist.Count)
-                    Splasher.Status(2) = "Prozent: " & Proc
+                    Splasher.Status(2) = "Prozent: " & iPercent
                 End If
 
                 Dim User As UserPropertiesInfo = ulist.Item(i)

@@ -1217,9 +1217,9 @@ Public Class BatchUserProcessorNew
                 myUserResource.User = UserFromAnyWhere.Instance.GetUserBysAmAccountName(sNewToSearch)
 
                 If Not myUserResource.User Is Nothing Then
-                    Dim yHbc As New clsHandleUser(myUserResource.User, myUserResource, ProcessId)
+                    Dim migratedUserHandler As New clsHandleUser(myUserResource.User, myUserResource, ProcessId)
                     gSettings.ErrorMessages.Add("ReorganizeAppointmentsInCode for: " & myUserResource.User.Mail & " from: " & lgn)
-                    yHbc.ReorganizeAppointmentsInCode(myUserResource.User, lgn, myUserResource.User.Mail)
+                    migratedUserHandler.ReorganizeAppointmentsInCode(myUserResource.User, lgn, myUserResource.User.Mail)
                     gSettings.ErrorMessages.Add("ReorganizeAppointmentsInCode done for : " & myUserResource.User.Mail)
                 End If
 

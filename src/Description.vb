@@ -6,7 +6,7 @@ Public Class Description
     Private bLoadFailed As Boolean = False
 
     Public Property Name As String = String.Empty
-    Public Property hj As String = String.Empty
+    Public Property Text As String = String.Empty
 
     Public Function SaveDescription(sName As String, sDescription As String) As List(Of Description)
         Try
@@ -27,7 +27,7 @@ Public Class Description
                 'add
                 Dim objDes As New Description()
                 objDes.Name = sName
-                objDes.hj = sDescription
+                objDes.Text = sDescription
                 listDes.Add(objDes)
 
             End If
@@ -37,7 +37,7 @@ Public Class Description
             If File.Exists(sFileName) Then File.Delete(sFileName)
             Dim _file As New StreamWriter(sFileName, False, System.Text.Encoding.Default)
             For iIndex = 0 To listDes.Count - 1
-                _file.WriteLine(listDes.Item(iIndex).Name & ";" & listDes.Item(iIndex).hj)
+                _file.WriteLine(listDes.Item(iIndex).Name & ";" & listDes.Item(iIndex).Text)
             Next
             _file.Close()
         Catch ex As Exception
@@ -55,12 +55,12 @@ Public Class Description
             While _file.Peek > -1
                 Dim s As String = _file.ReadLine
                 If s.IndexOf(";") < 0 Then
-                    If listObject.Count > 0 Then listObject(listObject.Count - 1).hj &= Environment.NewLine & s
+                    If listObject.Count > 0 Then listObject(listObject.Count - 1).Text &= Environment.NewLine & s
                     Continue While
                 End If
                 Dim o As New Description
                 o.Name = s.Substring(0, s.IndexOf(";"))
-                o.hj = s.Substring(o.Name.Length + 1)
+                o.Text = s.Substring(o.Name.Length + 1)
 
                 listObject.Add(o)
             End While

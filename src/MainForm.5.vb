@@ -536,10 +536,10 @@ Partial Public Class MainForm
 
     Private Sub bcHelp_Click(sender As Object, e As CommandEventArgs) Handles bcHelp.Click
         Try
-            Dim sandy = "https://www.vendor-support.example/support/de/galveno-oof/"
+            Dim helpUrl = "https://www.vendor-support.example/support/de/galveno-oof/"
 
             Dim myProcess As New System.Diagnostics.Process
-            myProcess.StartInfo.FileName = sandy
+            myProcess.StartInfo.FileName = helpUrl
             myProcess.Start()
         Catch ex As Exception
             MessageBox.Show(ex.ToString)

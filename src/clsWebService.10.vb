@@ -131,9 +131,9 @@ Partial Public Class clsWebService
                 ' Both the stored body and the new one go through
                 ' xmlService_GetXmlFromCryptedString before comparing, so the body is rewritten
                 ' only when that result differs.
-                Dim sxnl1 = xmlService_GetXmlFromCryptedString(CType(Contact, Exchange.Item).BodyPlainText)
-                Dim sxnl2 = xmlService_GetXmlFromCryptedString(sXML)
-                If sxnl1 <> sxnl2 Then
+                Dim storedXml = xmlService_GetXmlFromCryptedString(CType(Contact, Exchange.Item).BodyPlainText)
+                Dim newXml = xmlService_GetXmlFromCryptedString(sXML)
+                If storedXml <> newXml Then
                     ' Updates go to BodyPlainText while a new contact gets an HTML Body.
                     ' Service_Contact_Read reads BodyPlainText first and falls back to Body.Text.
                     Dim myNewContactProp9 As New Independentsoft.Exchange.Property(Independentsoft.Exchange.ItemPropertyPath.BodyPlainText, sXML)
