@@ -151,15 +151,15 @@ Public Class BatchFormNew
                 End If
             End If
 
-            Splasher.Status(1) = "--------------------------------------------"
+            Splasher.Status(StatusLine.ProgessState) = "--------------------------------------------"
         Catch ex As Exception
 
         End Try
 
         If modSome.mySettingsOof.INI_StartUpLanguage.StartsWith("en", StringComparison.InvariantCultureIgnoreCase) Then
-            Splasher.Status(2) = "Process running..."
+            Splasher.Status(StatusLine.ProgessInfo) = "Process running..."
         Else
-            Splasher.Status(2) = "Prozess läuft..."
+            Splasher.Status(StatusLine.ProgessInfo) = "Prozess läuft..."
         End If
 
         Log.Debug("Reorganization Check Appointments...")
@@ -180,11 +180,11 @@ Public Class BatchFormNew
                 ' zero.
                 Dim iPercent As Integer = CInt((100 * i) / ulist.Count)
                 If modSome.mySettingsOof.INI_StartUpLanguage.StartsWith("en", StringComparison.InvariantCultureIgnoreCase) Then
-                    Splasher.Status(1) = String.Format("Read: {0} - of: {1}", i, ulist.Count)
-                    Splasher.Status(2) = "Percent: " & iPercent
+                    Splasher.Status(StatusLine.ProgessState) = String.Format("Read: {0} - of: {1}", i, ulist.Count)
+                    Splasher.Status(StatusLine.ProgessInfo) = "Percent: " & iPercent
                 Else
-                    Splasher.Status(1) = String.Format("Lese: {0} - von: {1}", i, ulist.Count)
-                    Splasher.Status(2) = "Prozent: " & iPercent
+                    Splasher.Status(StatusLine.ProgessState) = String.Format("Lese: {0} - von: {1}", i, ulist.Count)
+                    Splasher.Status(StatusLine.ProgessInfo) = "Prozent: " & iPercent
                 End If
 
                 Dim User As UserPropertiesInfo = ulist.Item(i)

@@ -204,10 +204,10 @@ Partial Public Class frmOptions
             .AllowDateTemplate = chkAllowTemplateInDate.Checked
             .ShowCalendarOptions = chkShowCalendarOptions.Checked
             .AllowRecurrenceApps = chkAllowRecurrenceApps.Checked
-            .maxAppointmentDuration = CInt(iudDuration.Value)
-            .maxLoadBevoreMonth = CInt(iudLoadBevoreMonth.Value)
-            .maxLoadAfterMonth = CInt(iudLoadAfterMonth.Value)
-            .maxLoadBevoreItems = CInt(iudLoadBevoreItems.Value)
+            .maxAppointmentDuration = iudDuration.Value
+            .maxLoadBevoreMonth = iudLoadBevoreMonth.Value
+            .maxLoadAfterMonth = iudLoadAfterMonth.Value
+            .maxLoadBevoreItems = iudLoadBevoreItems.Value
             .JustSwitchFullDay = chkJustSwitchFullDay.Checked
             .GroupTemplates = txtGroupTemplates.Text
 
@@ -264,7 +264,7 @@ Partial Public Class frmOptions
             .GroupADFilter1 = tbGroupADFilter1.Text
             .GroupADFilter2 = tbGroupADFilter2.Text
             .GroupADFilter3 = tbGroupADFilter3.Text
-            .BgwWorkersCount = CInt(bgwUpDown.Value)
+            .BgwWorkersCount = bgwUpDown.Value
 
             .ClpAdmin = tbClpAdmin.Text
             .ClpUser = tbClpUser.Text
