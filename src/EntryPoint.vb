@@ -151,7 +151,7 @@ Friend Class EntryPoint
                         'Logging step #2: Make sure that the folders we want exist, because NLog will not create these for us
                         EnsureDirectroyExist(LogFilePath)
                         'Logging step #3: Tell NLog where to place the log file(s)
-                        BrimeTia.ConfigureOOFLog(Log_File, False)
+                        OofLogger.ConfigureOOFLog(Log_File, False)
                     End If
 
                     If gSettings.cWS Is Nothing Then gSettings.cWS = New clsWebService(gSettings.hk, False)
@@ -194,7 +194,7 @@ Friend Class EntryPoint
                 'Logging step #2: Make sure that the folders we want exist, because NLog will not create these for us
                 EnsureDirectroyExist(LogFilePath)
                 'Logging step #3: Tell NLog where to place the log file(s)
-                BrimeTia.ConfigureOOFLog(Log_File, False)
+                OofLogger.ConfigureOOFLog(Log_File, False)
                 If ShowConfigurationAfterAuth Then MessageBox.Show("Debug: " & Log_File, clr(gSettings.UserLanguage).ReturnLngString(clsLanguageStringContainer.LngString.MsgInformation), MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
 
@@ -908,7 +908,7 @@ SerialChecked:
                 'Logging step #2: Make sure that the folders we want exist, because NLog will not create these for us
                 EnsureDirectroyExist(LogFilePath)
                 'Logging step #3: Tell NLog where to place the log file(s)
-                BrimeTia.ConfigureOOFLog(Log_File, False)
+                OofLogger.ConfigureOOFLog(Log_File, False)
                 myADcontroller = New AdController(gSettings.hk.Domain, gSettings.hk.User, gSettings.hk.Password, gSettings.hk.ExchangeServer, "")
                 ResetUserOOF(UserDialog_User)
                 Exit Sub

@@ -10,7 +10,7 @@ Imports NLog
 ''' any Exchange call.
 ''' </summary>
 Public Class UserResource
-    ReadOnly Log As BrimeTia = LogManager.GetCurrentClassLogger(GetType(BrimeTia))
+    ReadOnly Log As OofLogger = LogManager.GetCurrentClassLogger(GetType(OofLogger))
 
     Public Enum myFormat
         htm = 0

@@ -2,7 +2,7 @@ Imports NLog.Layouts
 Imports NLog.Targets
 Imports NLog.Targets.Wrappers
 
-Public Class BrimeTia
+Public Class OofLogger
     Inherits NLog.Logger
 
     Public Sub SetLogPropertiesOOF(ProcessId As String, eMail As String)
