@@ -617,8 +617,8 @@ Public Class clsHandleUser
             Exit Sub
         End If
 
-        Dim internalReply As String = resource.ReplaceTextVariables(SelectedTemplate_in_Mainform, templateString, UserAppointments, New ForwardInfo(), userInfo, True, gSettings.hk)
-        Dim externalReply As String = resource.ReplaceTextVariables(SelectedTemplate_in_Mainform, templateString, UserAppointments, New ForwardInfo(), userInfo, False, gSettings.hk)
+        Dim externalReply As String = resource.ReplaceTextVariables(SelectedTemplate_in_Mainform, templateString, UserAppointments, New ForwardInfo(), userInfo, True, gSettings.hk)
+        Dim internalReply As String = resource.ReplaceTextVariables(SelectedTemplate_in_Mainform, templateString, UserAppointments, New ForwardInfo(), userInfo, False, gSettings.hk)
 
         Dim INITOOFSTATE As Boolean = True
         ' With IgnoreAbsenceUsers set, mailboxes that are not Disabled keep their replies.
@@ -631,9 +631,9 @@ Public Class clsHandleUser
                 ' The template text is used only when NoMessageChange is False. The state is never
                 ' changed here, so the current settings are written back with the new replies.
                 user.OofSettings.ExternalReply = New Exchange.ReplyBody()
-                user.OofSettings.ExternalReply.Message = internalReply
+                user.OofSettings.ExternalReply.Message = externalReply
                 user.OofSettings.InternalReply = New Exchange.ReplyBody()
-                user.OofSettings.InternalReply.Message = externalReply
+                user.OofSettings.InternalReply.Message = internalReply
             End If
 
             resource.SetOofSettings(user.OofSettings, gSettings.hk)
@@ -890,8 +890,8 @@ Public Class clsHandleUser
                             End If
 
                             ' Replace variables
-                            internalReply = resource.ReplaceTextVariables(tmpltCheck, templateString, UserAppointments, forwardInfo, appointment, True, gSettings.hk)
-                            externalReply = resource.ReplaceTextVariables(tmpltCheck, templateString, UserAppointments, forwardInfo, appointment, False, gSettings.hk)
+                            externalReply = resource.ReplaceTextVariables(tmpltCheck, templateString, UserAppointments, forwardInfo, appointment, True, gSettings.hk)
+                            internalReply = resource.ReplaceTextVariables(tmpltCheck, templateString, UserAppointments, forwardInfo, appointment, False, gSettings.hk)
                         Else
                             ' DEFAULT-TEMPLATE
                             Dim templateString As String = String.Empty
@@ -915,12 +915,12 @@ Public Class clsHandleUser
                             Dim UserAppointments2 As List(Of UserPropertiesInfo) = UserAppointments
 
                             ' Replace variables
-                            internalReply = resource.ReplaceTextVariables(tmpltCheck2, templateString, UserAppointments2, forwardInfo, appointment, True, gSettings.hk)
-                            externalReply = resource.ReplaceTextVariables(tmpltCheck2, templateString, UserAppointments2, forwardInfo, appointment, False, gSettings.hk)
+                            externalReply = resource.ReplaceTextVariables(tmpltCheck2, templateString, UserAppointments2, forwardInfo, appointment, True, gSettings.hk)
+                            internalReply = resource.ReplaceTextVariables(tmpltCheck2, templateString, UserAppointments2, forwardInfo, appointment, False, gSettings.hk)
                         End If
 
                         Dim sSignature As String = String.Empty
-                        If internalReply.Contains("$OWA-Signature$") Then
+                        If externalReply.Contains("$OWA-Signature$") Then
                             sSignature = _resource.GetOwaSignature(user.Mail)
                             ' This keeps only the HTML between <body ...> and </body>. For
                             ' example, "<html><body class=x>Hi</body></html>" gives "Hi". Without
@@ -938,10 +938,10 @@ Public Class clsHandleUser
                                     End If
                                 End Try
                             End If
-                            internalReply = internalReply.Replace("$OWA-Signature$", sSignature)
+                            externalReply = externalReply.Replace("$OWA-Signature$", sSignature)
                         End If
-                        If externalReply.Contains("$OWA-Signature$") Then
-                            ' A signature already fetched and cut for the internal reply is
+                        If internalReply.Contains("$OWA-Signature$") Then
+                            ' A signature already fetched and cut for the external reply is
                             ' reused. It has no "<body" left, so it is not cut again.
                             If String.IsNullOrEmpty(sSignature) Then
                                 sSignature = _resource.GetOwaSignature(user.Mail)
@@ -958,7 +958,7 @@ Public Class clsHandleUser
                                     End If
                                 End Try
                             End If
-                            externalReply = externalReply.Replace("$OWA-Signature$", sSignature)
+                            internalReply = internalReply.Replace("$OWA-Signature$", sSignature)
                         End If
 
                         If ooftimeset = True Then
@@ -1018,9 +1018,9 @@ Public Class clsHandleUser
 
                         If NoMessageChange = False Then
                             user.OofSettings.ExternalReply = New Exchange.ReplyBody()
-                            user.OofSettings.ExternalReply.Message = internalReply
+                            user.OofSettings.ExternalReply.Message = externalReply
                             user.OofSettings.InternalReply = New Exchange.ReplyBody()
-                            user.OofSettings.InternalReply.Message = externalReply
+                            user.OofSettings.InternalReply.Message = internalReply
                         End If
 
                         ' ExtSend 2 sets All and 1 sets Known. Any other value sets None.
@@ -1203,16 +1203,16 @@ Public Class clsHandleUser
             userInfo.TTo = String.Empty
 
             UserAppointments.Clear()
-            Dim internalReply As String = resource.ReplaceTextVariables(SelectedTemplate_in_Mainform, templateString, UserAppointments, forwardInfo, userInfo, True, gSettings.hk)
-            Dim externalReply As String = resource.ReplaceTextVariables(SelectedTemplate_in_Mainform, templateString, UserAppointments, forwardInfo, userInfo, False, gSettings.hk)
+            Dim externalReply As String = resource.ReplaceTextVariables(SelectedTemplate_in_Mainform, templateString, UserAppointments, forwardInfo, userInfo, True, gSettings.hk)
+            Dim internalReply As String = resource.ReplaceTextVariables(SelectedTemplate_in_Mainform, templateString, UserAppointments, forwardInfo, userInfo, False, gSettings.hk)
 
             user.OofSettings.State = Exchange.OutOfOfficeState.Enabled
 
             If NoMessageChange = False Then
                 user.OofSettings.ExternalReply = New Exchange.ReplyBody()
-                user.OofSettings.ExternalReply.Message = internalReply
+                user.OofSettings.ExternalReply.Message = externalReply
                 user.OofSettings.InternalReply = New Exchange.ReplyBody()
-                user.OofSettings.InternalReply.Message = externalReply
+                user.OofSettings.InternalReply.Message = internalReply
             End If
 
             resource.SetOofSettings(user.OofSettings, gSettings.hk)
@@ -1244,16 +1244,16 @@ Public Class clsHandleUser
         UserAppointments.Clear()
         ' "NotDefinedEmpty" with an empty template string builds the replies without any template
         ' text.
-        Dim internalReply As String = resource.ReplaceTextVariables("NotDefinedEmpty", templateString, UserAppointments, forwardInfo, userInfo, True, gSettings.hk)
-        Dim externalReply As String = resource.ReplaceTextVariables("NotDefinedEmpty", templateString, UserAppointments, forwardInfo, userInfo, False, gSettings.hk)
+        Dim externalReply As String = resource.ReplaceTextVariables("NotDefinedEmpty", templateString, UserAppointments, forwardInfo, userInfo, True, gSettings.hk)
+        Dim internalReply As String = resource.ReplaceTextVariables("NotDefinedEmpty", templateString, UserAppointments, forwardInfo, userInfo, False, gSettings.hk)
 
         user.OofSettings.State = Exchange.OutOfOfficeState.Disabled
 
         If NoMessageChange = False Then
             user.OofSettings.ExternalReply = New Exchange.ReplyBody()
-            user.OofSettings.ExternalReply.Message = internalReply
+            user.OofSettings.ExternalReply.Message = externalReply
             user.OofSettings.InternalReply = New Exchange.ReplyBody()
-            user.OofSettings.InternalReply.Message = externalReply
+            user.OofSettings.InternalReply.Message = internalReply
         End If
         ' When forced back into the office, the audience is always set to All.
         user.OofSettings.ExternalAudience = Exchange.ExternalAudience.All
