@@ -465,8 +465,6 @@ Partial Public Class clsWebService
                     End If
 
                 Else
-                    Dim spakeAccessService As Service = Nothing
-                    If Not gSettings.cWS Is Nothing Then spakeAccessService = gSettings.cWS.ewsService
                     ' An existing service object is kept as it is; a new one is built when none
                     ' exists yet, its URL differs, or it was an OAuth service.
                     If ewsService Is Nothing OrElse ewsService.Url <> serviceUrl OrElse ewsService.OAuthToken IsNot Nothing Then ewsService = New Service(serviceUrl, cred)
