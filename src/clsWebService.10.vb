@@ -142,9 +142,6 @@ Partial Public Class clsWebService
                     Contact = myServiceService.GetContact(CType(Contact, Exchange.Item).ItemId)
                 End If
 
-                user.Mail = oldMail
-                user.Login = oldLogin
-
                 Return True
             End If
 
@@ -162,9 +159,6 @@ Partial Public Class clsWebService
             myNewContact.Email1Type = "SMTP"
             myNewContact.Body = New Independentsoft.Exchange.Body(sXML) With {.Type = Independentsoft.Exchange.BodyType.HTML}
             myServiceService.CreateItem(myNewContact, myFolder)
-
-            user.Mail = oldMail
-            user.Login = oldLogin
 
             Return True
         Catch ex As Independentsoft.Exchange.ServiceRequestException
