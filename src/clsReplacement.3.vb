@@ -283,13 +283,12 @@ Partial Public Class clsOoFReplacement
             temp = Replace(temp, "@@otherIpPhone", _user.otherIpPhone)
             temp = Replace(temp, "##otherIpPhone", _user.otherIpPhone)
 
-            ' The info_Enter forms are handled before the bare info forms for the same prefix
-            ' reason. Both forms are driven only by _user.info being empty.
+            ' The info_Enter forms are handled before the bare info forms, and the bare ones after
+            ' the numbered info0x forms, for the same prefix reason. Both are driven only by
+            ' _user.info being empty.
             If _user.info = "" Then
                 temp = Replace(temp, "@@info_Enter ", _user.info)
                 temp = ReplaceInTXT(temp, "##info_Enter")
-                temp = Replace(temp, "@@info ", _user.info)
-                temp = ReplaceInTXT(temp, "##info")
             End If
             ' ReDim Preserve on a Nothing array just creates ten slots (0 to 9), so the numbered
             ' info loop below can index up to 9.
@@ -312,6 +311,10 @@ Partial Public Class clsOoFReplacement
                 temp = Replace(temp, "@@info0" & i.ToString, _user.InfoArr(i))
                 temp = Replace(temp, "##info0" & i.ToString, _user.InfoArr(i))
             Next
+            If _user.info = "" Then
+                temp = Replace(temp, "@@info ", _user.info)
+                temp = ReplaceInTXT(temp, "##info")
+            End If
             ' The plain info tokens are replaced only after info_Enter and the numbered info0x
             ' tokens. "@@info" is a prefix of all of them and would otherwise split them.
             temp = Replace(temp, "@@info_Enter", _user.info)

@@ -267,14 +267,11 @@ Partial Public Class clsOoFReplacement
                 ' Both info_Enter and the numbered info00 to info09 tokens begin with "@@info" or
                 ' "##info". They are all resolved before the bare info replacement further down.
                 ' If the bare one ran first, "@@info_Enter" would become the info text followed by
-                ' "_Enter", and "@@info03" the info text followed by "03". The spaced "@@info "
-                ' removal here cannot touch them, because the character after "info" in those
-                ' tokens is not a space.
+                ' "_Enter", and "@@info03" the info text followed by "03". The removal of the
+                ' lines with a bare "##info" likewise waits until the numbered tokens are filled.
                 If _user.info = "" Then
                     s1 = Replace(s1, "@@info_Enter ", _user.info)
                     s1 = ReplaceInHTM(s1, "##info_Enter")
-                    s1 = Replace(s1, "@@info ", _user.info)
-                    s1 = ReplaceInHTM(s1, "##info")
                 End If
                 ' InfoArr is created with ten empty entries when missing, so the loop below can
                 ' always index 0 to 9. An existing array must hold at least ten entries. A shorter
@@ -298,6 +295,10 @@ Partial Public Class clsOoFReplacement
                     s1 = Replace(s1, "@@info0" & i.ToString, _user.InfoArr(i))
                     s1 = Replace(s1, "##info0" & i.ToString, _user.InfoArr(i))
                 Next
+                If _user.info = "" Then
+                    s1 = Replace(s1, "@@info ", _user.info)
+                    s1 = ReplaceInHTM(s1, "##info")
+                End If
                 ' Only the info_Enter form converts line breaks to <br>; the plain info form keeps
                 ' the stored line breaks.
                 Dim tInfo As String = Replace(_user.info, Environment.NewLine, "<br>")

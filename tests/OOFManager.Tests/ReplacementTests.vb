@@ -8,6 +8,12 @@ Public Class ReplacementTests
             .logonWorkstations = "PC01", .oofFrom = "2025-03-03", .oofTo = "2025-03-07"}
     End Function
 
+    Private Shared Function WithRoom() As OofUser
+        Dim user As OofUser = Anna()
+        user.InfoArr = {"", "5", "", "", "", "", "", "", "", ""}
+        Return user
+    End Function
+
     <Fact>
     Public Sub TextTemplateForInternalAndExternalReplies()
         Dim template As String = "Hallo @@givenName @@initials @@sn" & vbCrLf &
@@ -22,6 +28,7 @@ Public Class ReplacementTests
         Assert.Equal(lines & vbCrLf & "Intern: Raum 1", r.ReplaceTxTVariable(Anna(), template, False, New Settings))
         Assert.Equal(lines & vbCrLf & "Extern: Bitte spaeter", r.ReplaceTxTVariable(Anna(), template, True, New Settings))
         Assert.Equal("bis 2025-03-07", r.ReplaceTxTVariable(Anna(), "bis ##oofto", True, New Settings With {.DateFormatString = "yyyy-MM-dd"}))
+        Assert.Equal("Zimmer 5", r.ReplaceTxTVariable(WithRoom(), "##info" & vbCrLf & "Zimmer ##info01", True, New Settings)) ' empty info, numbered info set
     End Sub
 
     <Fact>
@@ -39,6 +46,7 @@ Public Class ReplacementTests
             Dim edges As String = "##oofinternalIntern<br>@@givenName<br>##oofexternalExtern" ' markers on the first and the last line
             Assert.Equal("Anna<br />Extern", r.ReplaceHTMVariable(Anna(), edges, True, New Settings))
             Assert.Equal("Intern<br />Anna<br />", r.ReplaceHTMVariable(Anna(), edges, False, New Settings))
+            Assert.Equal("Zimmer 5", r.ReplaceHTMVariable(WithRoom(), "##info<br>Zimmer ##info01", True, New Settings))
         Finally
             Demoversion = wasDemo
         End Try
