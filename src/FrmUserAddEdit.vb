@@ -128,8 +128,8 @@ Public Class frmUserAddEdit
 
             'Get User
             Dim tmpUser As OofUser = UserFromAnyWhere.Instance().GetUserBysAmAccountName(tbUser.Text)
-            ' Here the "$memberof=" test reads the user box, but the placeholder is still built
-            ' from the alias text.
+            ' Here the "$memberof=" test reads the user box, and the placeholder is built from it,
+            ' so a changed alias still finds the entry's row.
             If Not tbUser.Text.ToLower.StartsWith("$memberof=") Then
                 If tmpUser Is Nothing Then
                     MessageBox.Show(clr(gSettings.UserLanguage).ReturnLngString(clsLanguageStringContainer.LngString.UserNotFound), clr(gSettings.UserLanguage).ReturnLngString(clsLanguageStringContainer.LngString.ErrorInfo), MessageBoxButtons.OK, MessageBoxIcon.Hand)
@@ -139,9 +139,9 @@ Public Class frmUserAddEdit
 
             Else
 
-                tmpUser = New OofUser(tbAlias.Text)
-                tmpUser.Login = tbAlias.Text
-                tmpUser.Mail = tbAlias.Text
+                tmpUser = New OofUser(tbUser.Text)
+                tmpUser.Login = tbUser.Text
+                tmpUser.Mail = tbUser.Text
 
             End If
 
@@ -336,7 +336,7 @@ Public Class frmUserAddEdit
             End If
 
             SelectedUser = UserFromAnyWhere.Instance().GetUserBysAmAccountName(SelectedGALUser.Mail)
-            tbUser.Text = SelectedUser.OurDisplayName
+            If SelectedUser IsNot Nothing Then tbUser.Text = SelectedUser.OurDisplayName ' not found: newr reports it
 
             ShowOnlyUserdialog = GlobalShowOnlyUserdialog
 

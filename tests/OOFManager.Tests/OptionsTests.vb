@@ -21,6 +21,18 @@ Public Class OptionsTests
                 End Sub)
             Assert.Contains(f.GridEX2.GetRows(), Function(r) CStr(r.Cells("ID").Value) = "david.klein@oof.local")
             Assert.Contains(gSettings.cWS.Service_UsersTable_Read_All(), Function(u) u.Usr_id = "david.klein@oof.local")
+            Answering(AddressOf f.btNewUser.PerformClick,
+                Sub(dlg)
+                    CType(dlg, frmUserAddEdit).tbAlias.Text = "$memberof=Sales Team"
+                    CType(dlg, frmUserAddEdit).cmdOK.PerformClick()
+                End Sub)
+            f.GridEX2.Row = Array.FindIndex(f.GridEX2.GetRows(), Function(r) CStr(r.Cells("ID").Value) = "$memberof=Sales Team")
+            Answering(AddressOf f.btEditUser.PerformClick,
+                Sub(dlg)
+                    CType(dlg, frmUserAddEdit).tbAlias.Text = "Sales friends" ' the group entry keeps its one row
+                    CType(dlg, frmUserAddEdit).cmdOK.PerformClick()
+                End Sub)
+            Assert.Equal({"$memberof=Sales Team"}, gSettings.hk.UsersTable.Where(Function(u) u.UserAlias = "Sales friends" OrElse u.Usr_id.StartsWith("$")).Select(Function(u) u.Usr_id))
 
             f.txtName.Text = "OOF Team"
             f.tbcGroup.Text = "Cloud Team"
