@@ -354,8 +354,8 @@ Partial Public Class clsWebService
         sTemplateNameClear = sTemplateNameClear.Substring(0, sTemplateNameClear.Length - 4) & ".htm"
       End If
     End If
-    If sTemplateName.LastIndexOf("\") > -1 Then
-      sTemplateNameClear = sTemplateName.Substring(sTemplateName.LastIndexOf("\") + 1)
+    If sTemplateNameClear.LastIndexOf("\") > -1 Then
+      sTemplateNameClear = sTemplateNameClear.Substring(sTemplateNameClear.LastIndexOf("\") + 1)
     End If
 
     Dim sSearchFor As String = "_ci-oof-template_" & sTemplateNameClear & "@defaultdomain.com"

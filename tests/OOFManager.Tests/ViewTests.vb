@@ -181,6 +181,7 @@ Public Class TemplateTests
             f.btOk.PerformClick()
             Assert.Equal(name, f.SelectedTemplate)
             Assert.Contains("Auf Dienstreise", gSettings.cWS.Service_Template_Read(f.SelectedTemplate))
+            Assert.Contains("Auf Dienstreise", gSettings.cWS.Service_Template_Read("C:\Vorlagen\Dienstreise.txt"))
 
             Answering(AddressOf f.btDelete.PerformClick, Yes)
             Assert.DoesNotContain(name, gSettings.cWS.Service_Template_List_All())
