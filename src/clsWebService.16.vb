@@ -191,7 +191,7 @@ Partial Public Class clsWebService
         Call InitServiceMailbox()
 
         'First check if ControllerMove folder exist -> if not create it:
-        Dim ExistingMoveFolder As Exchange.FolderId = GetMoveFolderID(sMailbox)
+        Dim ExistingMoveFolder As Exchange.FolderId = GetMoveFolderID(sNewFolderName)
         If ExistingMoveFolder Is Nothing Then
             Dim newFolder As Exchange.Folder
             ' Created with the calendar folder class so it can hold appointments.
@@ -199,7 +199,7 @@ Partial Public Class clsWebService
 
             myServiceService.CreateFolder(newFolder, Exchange.StandardFolder.MailboxRoot)
 
-            ExistingMoveFolder = GetWLBFolderID(sMailbox)
+            ExistingMoveFolder = GetMoveFolderID(sNewFolderName)
             If ExistingMoveFolder Is Nothing Then
                 Return False
             End If
