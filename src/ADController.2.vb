@@ -1573,7 +1573,7 @@ Public Class ADController
                 Dim strDeGr() As String = MyDefinedGroups.Split(";"c)
                 Dim i As Integer = 0
                 Do While i <= strDeGr.GetUpperBound(0) - 1
-                    searcher.Filter = strDeGr(1)
+                    searcher.Filter = strDeGr(i + 1)
                     i += 2
                 Loop
 
