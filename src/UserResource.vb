@@ -154,11 +154,9 @@ Public Class UserResource
                 Catch exA As ServiceRequestException
                     Log.Debug("Shared_GetOptionsFromMailbox exA:" & exA.Message)
                     Console.WriteLine("Error: " & exA.Message)
-                    Console.Read()
                 Catch exA As Net.WebException
                     Log.Debug("Shared_GetOptionsFromMailbox exA2:" & exA.Message)
                     Console.WriteLine("Error: " & exA.Message)
-                    Console.Read()
                 End Try
             End If
         Catch ex1 As ServiceRequestException
@@ -217,8 +215,8 @@ Public Class UserResource
     ''' <summary>
     ''' Writes the current state as Disabled, then writes the original state again, so the server
     ''' applies the same settings anew. When the state is Disabled, nothing is written. Each
-    ''' SetOofSettings call rewrites the messages and times of oof in place, so the second write
-    ''' sends the values left by the first.
+    ''' SetOofSettings call rewrites the messages of oof in place, so the second write sends the
+    ''' messages left by the first; the times stay as read.
     ''' </summary>
     Public Sub ResetOOF()
         Dim oof As OutOfOffice = GetOofSettings(False, gSettings.hk)
@@ -274,14 +272,15 @@ Public Class UserResource
         End If
         If User IsNot Nothing Then
 
+            Dim sMail As String = User.Mail ' the user's own address stays as it is
             If User.Mail.ToLower = "admin@customer-de.example" Then
-                User.Mail = "developer@vendor.example"
+                sMail = "developer@vendor.example"
             End If
 
-            If cWS.InitSession2010(User.Mail) Then
-                Log.Info("-- GetOofSettings 1: " & User.Mail)
+            If cWS.InitSession2010(sMail) Then
+                Log.Info("-- GetOofSettings 1: " & sMail)
 
-                myResponseFromEWS = cWS.WebServiceGet(User.Mail)
+                myResponseFromEWS = cWS.WebServiceGet(sMail)
 
                 Log.Trace("--> GetOofSettings: 2")
 
@@ -311,8 +310,8 @@ Public Class UserResource
     End Function
 
     ''' <summary>
-    ''' Writes a fresh OutOfOffice built from oofSettings, but oofSettings is also changed in place.
-    ''' Its duration is converted to UTC and its messages are replaced by their HTML form. A session
+    ''' Writes a fresh OutOfOffice built from oofSettings, but oofSettings is also changed in place:
+    ''' its messages are replaced by their HTML form (its duration is sent as UTC, but kept). A session
     ''' that cannot be opened returns silently, and a failed write is logged, not thrown.
     ''' </summary>
     Public Sub SetOofSettings(oofSettings As OutOfOffice, cSettings As Settings)
@@ -334,20 +333,24 @@ Public Class UserResource
                 ' The stored times are read as wall-clock times in gSettings.Tzi and sent as UTC.
                 ' Example: 09:00 in W. Europe Standard Time in summer becomes 07:00. When Tzi is
                 ' the machine's own zone, the times are sent unchanged.
+                ' The converted times go into locals, so oofSettings keeps its wall-clock times and a
+                ' second write of the same object is not shifted again.
+                Dim startTime As Date = oofSettings.Duration.StartTime
+                Dim endTime As Date = oofSettings.Duration.EndTime
                 If gSettings.Tzi IsNot Nothing AndAlso gSettings.Tzi.Id <> TimeZoneInfo.Local.Id Then
                     ' SpecifyKind to Unspecified is needed because ConvertTimeBySystemTimeZoneId
                     ' throws when a Local or Utc kind does not match the source zone passed in.
-                    oofSettings.Duration.StartTime = DateTime.SpecifyKind(oofSettings.Duration.StartTime, DateTimeKind.Unspecified)
-                    oofSettings.Duration.StartTime = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(oofSettings.Duration.StartTime,
+                    startTime = DateTime.SpecifyKind(startTime, DateTimeKind.Unspecified)
+                    startTime = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(startTime,
                         gSettings.Tzi.Id,
                         TimeZoneInfo.Utc.Id)
-                    oofSettings.Duration.EndTime = DateTime.SpecifyKind(oofSettings.Duration.EndTime, DateTimeKind.Unspecified)
-                    oofSettings.Duration.EndTime = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(oofSettings.Duration.EndTime,
+                    endTime = DateTime.SpecifyKind(endTime, DateTimeKind.Unspecified)
+                    endTime = TimeZoneInfo.ConvertTimeBySystemTimeZoneId(endTime,
                         gSettings.Tzi.Id,
                         TimeZoneInfo.Utc.Id)
                 End If
 
-                oofSettingsEWS.Duration = New TimeDuration(oofSettings.Duration.StartTime, oofSettings.Duration.EndTime)
+                oofSettingsEWS.Duration = New TimeDuration(startTime, endTime)
             End If
             Log.Trace("SetOofSettings - 1")
             ' The external reply is converted first so that an empty internal reply can fall back
@@ -554,7 +557,9 @@ Public Class UserResource
                 info.AltRecipient = gSettings.mySelected_user.AltRecipient
                 If Not String.IsNullOrEmpty(info.AltRecipient) Then
                     smail = info.AltRecipient
-                    info.AltRecipient = UserFromAnyWhere.Instance.GetUserBysAmAccountName(gSettings.mySelected_user.AltRecipient).OurDisplayName
+                    Dim forwardUser As OofUser = UserFromAnyWhere.Instance.GetUserBysAmAccountName(gSettings.mySelected_user.AltRecipient)
+                    If forwardUser Is Nothing Then Return New ForwardInfo With {.AltRecipient = String.Format("Error:{0}", smail)}
+                    info.AltRecipient = forwardUser.OurDisplayName
                 End If
                 info.DeliverAndRedirect = gSettings.mySelected_user.DeliverAndRedirect
 
@@ -646,7 +651,7 @@ Public Class UserResource
                     If deputy IsNot Nothing Then
                         Dim x As New UserResource(deputy, "")
                         deputy.OofSettings = x.GetOofSettings(False, gSettings.hk)
-                        If Not deputy.OofSettings.State = OutOfOfficeState.Disabled Then
+                        If deputy.OofSettings IsNot Nothing AndAlso Not deputy.OofSettings.State = OutOfOfficeState.Disabled Then
                             ' A private field of another instance is readable here because both
                             ' objects share this class.
                             If x.cWS.GetForWardRuleAsRule IsNot Nothing Then

@@ -22,6 +22,14 @@ Public Class UserResourceTests
         Assert.True(back.DeliverAndRedirect)
         res.ResetForwardInfo()
         Assert.Equal("", res.GetForwardInfo().AltRecipient)
+        Try ' directory-only mode: a deputy the directory does not know comes back marked
+            gSettings.hk.ForwardOverADOnly = True
+            gSettings.mySelected_user = New OofUser("clara.hoffmann") With {.AltRecipient = "nobody"}
+            Assert.Equal("Error:nobody", res.GetForwardInfo().AltRecipient)
+        Finally
+            gSettings.hk.ForwardOverADOnly = False
+            gSettings.mySelected_user = Nothing
+        End Try
     End Sub
 
     <Fact>
